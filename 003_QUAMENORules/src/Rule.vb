@@ -313,6 +313,17 @@ Public Class Rule
     End Function
 
     ''' <summary>
+    ''' Forgets the patterns that failed to compile, so they are tried again.
+    ''' </summary>
+    Public Shared Sub ClearRegexFailures()
+        SyncLock RegexCache
+            For Each sPattern As String In RegexCache.Where(Function(kv) kv.Value Is Nothing).Select(Function(kv) kv.Key).ToList
+                RegexCache.Remove(sPattern)
+            Next
+        End SyncLock
+    End Sub
+
+    ''' <summary>
     ''' The lock is needed because the cache is shared by all rules. An invalid pattern is
     ''' cached as Nothing so it is not recompiled on every song.
     ''' </summary>

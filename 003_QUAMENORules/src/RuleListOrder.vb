@@ -1,5 +1,5 @@
 ''' <summary>
-''' Declared without explicit values: None is 0 and RandomUnique is 1.
+''' Declared without explicit values: None is 0, RandomUnique is 1 and SortOrder is 2.
 ''' </summary>
 Public Enum RuleListOrder
     ''' <summary>
@@ -11,4 +11,9 @@ Public Enum RuleListOrder
     ''' items listed in random order with no duplicates
     ''' </summary>
     RandomUnique
+
+    ''' <summary>
+    ''' items listed by file name
+    ''' </summary>
+    SortOrder
 End Enum
