@@ -53,13 +53,13 @@ namespace VMMSHOW
         // Local (same-process) renderer: the UI thread drops control messages here instead
         // of a self-addressed UDP socket, and a dedicated thread drains it. No loopback.
         public static readonly ConcurrentQueue<string> LocalMessages = new ConcurrentQueue<string>();
-        public static quamenoRules.Rules rulesImages;
-        public static quamenoRules.VideoRules rulesVideos;
+        public static QUAMENORules.Rules rulesImages;
+        public static QUAMENORules.VideoRules rulesVideos;
 
         public static frmDisplay fDisplayForm = null;
 
-        public static quamenoRules.RuleList _RuleList;
-        public static quamenoRules.RuleList _RuleListV;
+        public static QUAMENORules.RuleList _RuleList;
+        public static QUAMENORules.RuleList _RuleListV;
         public static string sName;
         public static string sSystemID;
         public static string sPublicLanguage;
@@ -161,6 +161,7 @@ namespace VMMSHOW
         public enum NetworkMode
         {
             None = 0,
+            Off = None,
             LAN = 1,
             Both = 2
         }

@@ -696,8 +696,8 @@ namespace VMMSHOW
             try
             {
                 // Snapshot the two shared rule stores under RulesSwapLock.
-                quamenoRules.Rules rules_ImagesSnap;
-                quamenoRules.VideoRules rules_VideosSnap;
+                QUAMENORules.Rules rules_ImagesSnap;
+                QUAMENORules.VideoRules rules_VideosSnap;
                 lock (Module1.RulesSwapLock)
                 {
                     rules_ImagesSnap = Module1.rulesImages;
@@ -705,10 +705,10 @@ namespace VMMSHOW
                 }
                 // GetRules runs on the local copies outside the lock, so the lock is held only for
                 // the two reads.
-                quamenoRules.RuleList fresh_Images = rules_ImagesSnap.GetRules(song);
-                quamenoRules.RuleList fresh_Videos = rules_VideosSnap.GetRules(song);
-                fresh_Images.Order = quamenoRules.RuleListOrder.SortOrder;
-                fresh_Videos.Order = quamenoRules.RuleListOrder.SortOrder;
+                QUAMENORules.RuleList fresh_Images = rules_ImagesSnap.GetRules(song);
+                QUAMENORules.RuleList fresh_Videos = rules_VideosSnap.GetRules(song);
+                fresh_Images.Order = QUAMENORules.RuleListOrder.SortOrder;
+                fresh_Videos.Order = QUAMENORules.RuleListOrder.SortOrder;
                 Module1._RuleList = fresh_Images;
                 Module1._RuleListV = fresh_Videos;
                 Module1.ShowDebug("Rules reloaded: " + fresh_Images.Count + " slides, " + fresh_Videos.Count + " videos for the current song");
@@ -732,8 +732,8 @@ namespace VMMSHOW
 
             // Read the rule stores once under the swap lock, then build this song's
             // lists from the local copies.
-            quamenoRules.Rules rules_ImagesSnap;
-            quamenoRules.VideoRules rules_VideosSnap;
+            QUAMENORules.Rules rules_ImagesSnap;
+            QUAMENORules.VideoRules rules_VideosSnap;
             lock (Module1.RulesSwapLock)
             {
                 rules_ImagesSnap = Module1.rulesImages;
@@ -777,8 +777,8 @@ namespace VMMSHOW
             {
                 Module1.ShowDebug(Module1._RuleListV[i - 1].File);
             }
-            Module1._RuleList.Order = quamenoRules.RuleListOrder.SortOrder;
-            Module1._RuleListV.Order = quamenoRules.RuleListOrder.SortOrder;
+            Module1._RuleList.Order = QUAMENORules.RuleListOrder.SortOrder;
+            Module1._RuleListV.Order = QUAMENORules.RuleListOrder.SortOrder;
             
             sTitle = GetValueByKey(Song, Conversions.ToString(38));
             sTitleH = GetValueByKey(Song, Conversions.ToString(39));

@@ -10,7 +10,8 @@ using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using Microsoft.VisualBasic.CompilerServices;
 using ABX.VideoPlayer;
-using quamenoRules;
+using QUAMENORules;
+using Rule = QUAMENORules.Rule;
 using System.Media;
 
 namespace VMMSHOW

@@ -8,14 +8,6 @@ namespace VMMSHOW
 {
     public partial class frmDisplay : Form
     {
-        private enum SlideLoad : int
-        {
-            Loaded,
-            Missing,
-            Failed,
-            Unavailable
-        }
-
         /// <summary>
         /// Fixed zoom percentages in ascending order; 100 is the unscaled size.
         /// </summary>

@@ -3,7 +3,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using quamenoRules;
+using QUAMENORules;
 
 namespace VMMSHOW
 {

@@ -18,7 +18,7 @@ using TenTec.Windows.iGridLib;
 using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.UltraWinTabControl;
 using VMMSHOW;
-using quamenoRules;
+using QUAMENORules;
 using static VMMSHOW.Module1;
 
 namespace VMMSHOW
@@ -681,8 +681,8 @@ namespace VMMSHOW
             lyricsPane1.Initialize(RClickMenu, Module1._MyFontProperties.LyricsBackcolor);
             lyricsPane2.Initialize(RClickMenu, Module1._MyFontProperties.LyricsBackcolor);
 
-            quamenoRules.Rules.PathReachable = sFile => RootReachable(sFile);
-            quamenoRules.Rules.PathSlow = MarkRootDown;
+            QUAMENORules.Rules.PathReachable = sFile => RootReachable(sFile);
+            QUAMENORules.Rules.PathSlow = MarkRootDown;
 
             // Nothing can play without FFmpeg, so the program exits with code 1. The log call is
             // wrapped so a logging failure cannot keep the message box from showing.

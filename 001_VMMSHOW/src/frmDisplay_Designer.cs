@@ -1,4 +1,3 @@
-using Infragistics.Shared;
 using Infragistics.Win;
 using Infragistics.Win.Misc;
 using Infragistics.Win.UltraWinEditors;
@@ -19,7 +18,6 @@ using System.Runtime.CompilerServices;
 using System.Threading.Tasks;
 using System.Windows.Forms;
 using TenTec.Windows.iGridLib;
-using VMMRULES;
 using VMMSHOW;
 using static System.Math;
 

@@ -8,12 +8,10 @@ using System.IO;
 using System.Text;
 using System.Windows.Forms;
 using System.Xml;
-using ABXLib;
 using TenTec.Windows.iGridLib;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using Infragistics.Win.UltraWinTabControl;
-using Infragistics.Win.UltraWinTabs;
 using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.Misc;
 using static VMMSHOW.Module1;
@@ -301,7 +299,7 @@ namespace VMMSHOW
             {
                 try
                 {
-                    rulesVideos = new quamenoRules.VideoRules();
+                    rulesVideos = new QUAMENORules.VideoRules();
                     return null;
                 }
                 catch (Exception ex)
@@ -332,7 +330,7 @@ namespace VMMSHOW
                     // On the sixth attempt, or on "NORULES", the filter is false and the exception
                     // goes to the outer catch. Six attempts with five 500 ms pauses add up to
                     // about 2.5 s.
-                    try { rulesImages = new quamenoRules.Rules("C:\\AMPS\\quameno\\xml\\Rules.xml"); break; }
+                    try { rulesImages = new QUAMENORules.Rules("C:\\AMPS\\quameno\\xml\\Rules.xml"); break; }
                     catch (Exception ex) when (attempt < 6 && ex.Message != "NORULES" &&
                         (ex is IOException || ex is UnauthorizedAccessException || ex is XmlException))
                     {
@@ -360,7 +358,7 @@ namespace VMMSHOW
 
             // Video rules are optional at launch - if the database is missing or
             // unreadable, quamenoShow still opens with image rules only.
-            string dbPath = quamenoRules.QuamenoDatabase.DatabasePathForReading();
+            string dbPath = QUAMENORules.QuamenoDatabase.DatabasePathForReading();
             Exception videoRulesError = null;
             // A missing database is reported at once, without going through the retry pauses in
             // LoadVideoRules.
@@ -383,7 +381,7 @@ namespace VMMSHOW
                 frmFancyMsgBox.ShowMsg("Unable to read the video rules from the database:\r\n" + videoRulesError.Message + "\r\n\r\nquamenoShow will try again when you press Go; otherwise the show will run without videos.", MsgBoxStyle.OkOnly, "AMPSvmm: Error");
                 // An empty rule set replaces the failed one, so rulesVideos is never null for
                 // GetRuleCounts and SkippedRows below.
-                rulesVideos = new quamenoRules.VideoRules(false);
+                rulesVideos = new QUAMENORules.VideoRules(false);
             }
 
             GetRuleCounts(ref iRuleCount, ref iRuleCountV);

@@ -1,4 +1,3 @@
-using Infragistics;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinEditors;
 using Microsoft.VisualBasic;

@@ -1,7 +1,6 @@
 using System.Data.Odbc;
 using System.Windows.Forms;
 using ABX.VideoPlayer;
-using RulesDB;
 using System.Drawing.Imaging;
 
 namespace VMMSHOW

@@ -4,7 +4,7 @@ using System.Linq;
 using System.Text;
 using System.Threading;
 using System.Windows.Forms;
-using quamenoRules;
+using QUAMENORules;
 
 namespace VMMSHOW
 {
