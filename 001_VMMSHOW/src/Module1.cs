@@ -333,7 +333,7 @@ namespace VMMSHOW
                 // No refit is needed when the window is already at the system DPI or WinForms
                 // already reports the window's DPI. A zero from either call means the DPI is
                 // unknown and nothing is done.
-                if (dpi == 0 || system == 0 || dpi == system || f.DeviceDpi == (int)dpi) return;
+                if (dpi == 0 || system == 0 || dpi == system || DeviceDpiOf(f) == (int)dpi) return;
                 Point loc = f.Location;
                 Size before = f.Size;
                 Screen primary = Screen.PrimaryScreen;     // force a per-monitor DPI pass now
@@ -356,6 +356,14 @@ namespace VMMSHOW
             }
             catch (Exception ex) { LogQuietly(ex); }
         }
+        // Control.DeviceDpi, or 96 under Mono, whose Windows Forms has no DeviceDpi and draws at
+        // 96 dpi: the missing member throws when the method naming it is compiled.
+        public static int DeviceDpiOf(Control c)
+        {
+            try { return ReadDeviceDpi(c); } catch (MissingMethodException) { return 96; }
+        }
+        private static int ReadDeviceDpi(Control c) { return c.DeviceDpi; }
+
         public static PicFadeMode GetRandomFade()
         {
             // Fisher-Yates bag: every transition comes once per round, so the same one

@@ -95,7 +95,7 @@ namespace VMMSHOW
         {
             // DeviceDpi needs a handle. Example: 144 dpi gives a scale of 1.5, so the 32 px
             // minimum height becomes 48.
-            get { return (IsHandleCreated ? DeviceDpi : SystemDpi()) / 96f; }
+            get { return (IsHandleCreated ? Module1.DeviceDpiOf(this) : SystemDpi()) / 96f; }
         }
 
         // DPI read before the handle exists: the process-wide raw system value.
@@ -357,7 +357,7 @@ namespace VMMSHOW
             g.Clear(PaneColor());
             Color fill = ItemFill();
             if (fill.IsEmpty || Width < 8 || Height < 6) return;
-            float dpi = DeviceDpi / 96f;
+            float dpi = Module1.DeviceDpiOf(this) / 96f;
             g.SmoothingMode = SmoothingMode.AntiAlias;
             // The fill is inset 2 px per side at 96 dpi. Example: a 200x36 item gives a 195x31
             // fill rectangle at (2,2).

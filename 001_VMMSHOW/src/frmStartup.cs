@@ -228,6 +228,13 @@ namespace VMMSHOW
         public frmStartup()
         {
             InitializeComponent();
+            // Mono's Windows Forms has no DpiChanged: the missing member throws when the method
+            // naming it is compiled, and there are no DPI changes to follow.
+            try { WatchDpiChanged(); } catch (MissingMethodException) { }
+        }
+
+        private void WatchDpiChanged()
+        {
             DpiChanged += (s, e) =>
                 // BeginInvoke defers the label re-measure until the DPI change has been handled.
                 BeginInvoke(new System.Action(() => RefreshAfterDpiChange(this)));

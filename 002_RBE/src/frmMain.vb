@@ -141,6 +141,7 @@ Public Class frmMain
             End Try
             Me.LockSave()
         Else
+            bLoadClean = False
             Me.rText1.Text = sActivePath & vbCrLf & "Load Error"
             Me.LockSave()
         End If
@@ -309,11 +310,11 @@ Public Class frmMain
         For Each xRow In Me.iGridFiles.Rows
             Me.sActivePath = xRow.Cells("fullpath").Text
 
+            ' Reset for each file so that a file whose load fails is not saved with the
+            ' previous file's contents.
+            Me.bLoadClean = False
             If IO.File.Exists(sActivePath) Then
 
-                ' Reset for each file so that a file whose load fails is not saved with the
-                ' previous file's contents.
-                Me.bLoadClean = False
                 Try
                     Me.rText1.LoadFile(sActivePath)
                     Me.bLoadClean = True

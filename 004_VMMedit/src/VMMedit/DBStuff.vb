@@ -1,8 +1,6 @@
 Option Explicit On
 Imports System.Data
 Imports System.Data.OleDb
-Imports ABX.VideoPlayer.Player
-Imports ABX.VideoPlayer.Common
 Imports TenTec.Windows.iGridLib
 Imports QUAMENORules
 

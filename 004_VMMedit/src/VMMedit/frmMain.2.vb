@@ -2,7 +2,6 @@ Option Strict Off
 Imports ABX.VideoPlayer
 Imports System.Math
 Imports Infragistics.Win
-Imports Infragistics.Win.UltraWinTabControl
 Imports System.ComponentModel
 Imports System.Threading
 

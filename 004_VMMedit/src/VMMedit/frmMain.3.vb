@@ -98,6 +98,13 @@ Namespace VMMedit
         bgwData.RunWorkerAsync(SnapshotFilterRows())
     End Sub
 
+    ''' <summary>
+    ''' Status bar busy light: ImageListBusy holds busy_ready.png (0) and busy_busy.png (1).
+    ''' </summary>
+    Private Sub SetBusyIcon(ByVal bBusy As Boolean)
+        sbBusy.Image = ImageListBusy.Images(If(bBusy, 1, 0))
+    End Sub
+
     Private Sub bgwData_DoWork(sender As Object, e As DoWorkEventArgs)
         Dim rows As FilterRow() = DirectCast(e.Argument, FilterRow())
         Dim newstate As Boolean() = DoFilter(rows)

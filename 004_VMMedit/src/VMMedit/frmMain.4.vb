@@ -1,16 +1,12 @@
 Imports QUAMENORules
-Imports QUAMENORules.modPictures
-Imports System.Media
 
 Imports ABX.VideoPlayer
 Imports System.Threading
 Imports System.IO
 Imports System.Xml
 Imports TenTec.Windows.iGridLib
-Imports PlayProgressBar4
 Imports Microsoft.Win32
 Imports VMMedit.modTraverse
-Imports SQLXDb
 
 Namespace VMMedit
 Partial Public Class frmMain

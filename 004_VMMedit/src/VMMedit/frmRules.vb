@@ -351,11 +351,11 @@ Public Class frmRules
                 If row.Cells("Data").Value <> "" AndAlso row.Cells("Value").Value <> "" Then
                     Dim PV As New Generic.List(Of QUAMENORules.Value)
                     ' store value from row in our temporary list's element
-                    Dim ComparisonOperator As QUAMENORules.ValueCompareType = QUAMENORules.ValueCompareType.Equality
+                    Dim ComparisonOperator As QUAMENORules.ValueCompareType = QUAMENORules.ValueCompareType.CaseIgnoreMatch
                     ' Anything other than "contains", including an empty cell, is treated as
                     ' equality.
                     If CStr(row.Cells("EQ").Value) = "contains" Then
-                        ComparisonOperator = QUAMENORules.ValueCompareType.Contains
+                        ComparisonOperator = QUAMENORules.ValueCompareType.CaseIgnoreContains
                     End If
                     Dim newValue As New QUAMENORules.Value(row.Cells("Value").Value, ComparisonOperator)
                     ' store rule and values to _rule
@@ -417,12 +417,12 @@ Public Class frmRules
                 For Each val As QUAMENORules.Value In _rule.FieldValues(item)
                     Dim NewRow As iGRow = iGridRules.Rows.Add()
                     NewRow.Cells("Data").Value = item
-                    If val.Compare = QUAMENORules.ValueCompareType.Equality Then
+                    If val.Compare = QUAMENORules.ValueCompareType.CaseIgnoreMatch Then
                         NewRow.Cells("EQ").Value = "equals"
                     Else
                         NewRow.Cells("EQ").Value = "contains"
                     End If
-                    NewRow.Cells("Value").Value = val.Value
+                    NewRow.Cells("Value").Value = val.a
 
                     NewRow.Cells("Value").DropDownControl = _fields(item)
                     NewRow.Cells("Value").Style.TypeFlags = iGCellTypeFlags.DropDownList

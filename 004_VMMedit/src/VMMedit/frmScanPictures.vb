@@ -269,7 +269,7 @@ Public Class frmScanPictures
     For i = 1 To kw.Length - 3
       If _fields.IsField(kw(i)) Then
         Value.doc = newRule.doc
-        newRule.Add(kw(i), New Value(kw(i + 1), ValueCompareType.Like))
+        newRule.Add(kw(i), New Value(kw(i + 1), ValueCompareType.CaseIgnoreMatch))
         newRule.CalcRegularExpression()
         Exit For
       End If

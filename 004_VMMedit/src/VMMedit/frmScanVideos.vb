@@ -228,7 +228,7 @@ Public Class frmScanVideos
         For i As Integer = 1 To items.Length - 3
             If _fields.IsField(items(i)) Then
                 QUAMENORules.Value.doc = myRule.doc
-                myRule.Add(items(i), New QUAMENORules.Value(items(i + 1), QUAMENORules.ValueCompareType.Exact))
+                myRule.Add(items(i), New QUAMENORules.Value(items(i + 1), QUAMENORules.ValueCompareType.CaseIgnoreMatch))
                 myRule.CalcRegularExpression()
                 ' Only the first folder name that is a field becomes a rule condition.
                 Exit For

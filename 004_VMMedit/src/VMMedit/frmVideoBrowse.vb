@@ -54,6 +54,13 @@ Public Class frmVideoBrowse
 
     Private rootAvailable As New Dictionary(Of String, Boolean)(StringComparer.OrdinalIgnoreCase)
     Private busyIcons() As Image
+    ''' <summary>
+    ''' Status bar busy light: ImageListBusy holds busy_ready.png (0) and busy_busy.png (1).
+    ''' </summary>
+    Private Sub SetBusyIcon(ByVal bBusy As Boolean)
+        sbBusy.Image = ImageListBusy.Images(If(bBusy, 1, 0))
+    End Sub
+
     Private Sub btnExit_Click(sender As System.Object, e As System.EventArgs) Handles btnExit.Click
         CheckCancelPreview()
         DoCheckExit()
@@ -1572,7 +1579,7 @@ Public Class frmVideoBrowse
             If _fields.IsField(vals(i)) Then
 
                 Value.doc = mRule.doc
-                mRule.Add(vals(i), New Value(vals(i + 1), ValueCompareType.CompareEqual))
+                mRule.Add(vals(i), New Value(vals(i + 1), ValueCompareType.CaseIgnoreMatch))
 
                 mRule.CalcRegularExpression()
                 Exit For

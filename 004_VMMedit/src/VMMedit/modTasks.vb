@@ -1,6 +1,5 @@
 Imports System
 Imports System.IO
-Imports TenTec
 Imports TenTec.Windows.iGridLib
 Namespace VMMedit
 Module modTasks

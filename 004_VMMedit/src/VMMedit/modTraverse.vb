@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Security.Cryptography
 
 Namespace VMMedit
 ''' <summary>
