@@ -1,0 +1,647 @@
+// Stand-in for TenTec.Windows.iGridLib, the commercial 10Tec iGrid WinForms grid control, which no
+// package registry serves. It holds only the types, members, events and enum values that this
+// project's callers use (001 frmMetaDataExplorer, 002 frmMain, 004's VB editor). Rows, columns and
+// cells live in the classes below; a DataGridView in virtual mode draws them and takes the user's
+// clicks, selections, sorting and edits. Column keys are matched without regard to case.
+// Grouping by the user is not offered: GroupObject.Count stays 0 and no group rows are made.
+// Under Mono this uses only what Mono's Windows Forms has (no DPI members, no Windows DLL calls).
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Data;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace TenTec.Windows.iGridLib
+{
+    // GoFirstRow is 6: 004 frmMain.5.vb passes CType(6, iGActions) to get a current row.
+    public enum iGActions { RowUp, RowDown, PgUp, PgDn, GoNextRow, CurRowFirst, GoFirstRow = 6, DeselectAllRows, UnselectAllRows, EndEdit, ColBestFit }
+    public enum iGRowType { Normal, AutoGroupRow, Total }
+    [Flags] public enum iGCellTypeFlags { DropDownList = 1 }
+    // 0, the default, commits the new value.
+    public enum iGEditResult { Cancel = 1 }
+    // 0, the default, selects one row at a time.
+    public enum iGSelectionMode { MultiSimple = 1, MultiExtended = 2 }
+    // 0, the default, does not sort.
+    public enum iGSortType { ByValue = 1 }
+    // 0, the default, is left aligned.
+    public enum iGContentAlignment { MiddleRight = 1 }
+
+    public class iGCurRowChangedEventArgs : EventArgs { }
+    public class iGCurCellChangeRequestEventArgs : EventArgs { }
+    public class iGColHdrMouseEnterLeaveEventArgs : EventArgs { }
+    public class iGColHdrMouseUpEventArgs : EventArgs
+    {
+        public iGColHdrMouseUpEventArgs(int colIndex, MouseButtons button, Rectangle bounds) { ColIndex = colIndex; Button = button; Bounds = bounds; }
+        public int ColIndex { get; }
+        public MouseButtons Button { get; }
+        public Rectangle Bounds { get; }
+    }
+    public class iGRequestEditEventArgs : EventArgs
+    {
+        public iGRequestEditEventArgs(int colIndex) { ColIndex = colIndex; }
+        public int ColIndex { get; }
+        public bool DoDefault { get; set; } = true;
+    }
+    public class iGBeforeCommitEditEventArgs : EventArgs
+    {
+        public iGBeforeCommitEditEventArgs(int colIndex, object newValue) { ColIndex = colIndex; NewValue = newValue; }
+        public int ColIndex { get; }
+        public object NewValue { get; set; }
+        public iGEditResult Result { get; set; }
+    }
+    public class iGAfterCommitEditEventArgs : EventArgs
+    {
+        public iGAfterCommitEditEventArgs(int rowIndex, int colIndex) { RowIndex = rowIndex; ColIndex = colIndex; }
+        public int RowIndex { get; }
+        public int ColIndex { get; }
+    }
+    public class iGCellDynamicFormattingEventArgs : EventArgs
+    {
+        public iGCellDynamicFormattingEventArgs(int rowIndex, int colIndex) { RowIndex = rowIndex; ColIndex = colIndex; }
+        public int RowIndex { get; }
+        public int ColIndex { get; }
+        public Color BackColor { get; set; }
+    }
+
+    public delegate void iGCurRowChangedEventHandler(object sender, iGCurRowChangedEventArgs e);
+    public delegate void iGRequestEditEventHandler(object sender, iGRequestEditEventArgs e);
+    public delegate void iGCellDynamicFormattingEventHandler(object sender, iGCellDynamicFormattingEventArgs e);
+    public delegate void iGBeforeCommitEditEventHandler(object sender, iGBeforeCommitEditEventArgs e);
+    public delegate void iGAfterCommitEditEventHandler(object sender, iGAfterCommitEditEventArgs e);
+    public delegate void iGColHdrMouseEnterLeaveEventHandler(object sender, iGColHdrMouseEnterLeaveEventArgs e);
+    public delegate void iGColHdrMouseUpEventHandler(object sender, iGColHdrMouseUpEventArgs e);
+
+    public class iGCellStyle
+    {
+        public iGCellStyle() { }
+        public iGCellStyle(bool designerDefault) { }
+        public string FormatString { get; set; }
+        public IFormatProvider FormatProvider { get; set; }
+        public iGContentAlignment TextAlign { get; set; }
+        public iGCellTypeFlags TypeFlags { get; set; }
+        public object DropDownControl { get; set; }
+    }
+    public class iGColHdrStyle
+    {
+        public iGColHdrStyle() { }
+        public iGColHdrStyle(bool designerDefault) { }
+    }
+    public class iGColPattern { public iGCellStyle CellStyle { get; set; } public iGColHdrStyle ColHdrStyle { get; set; } }
+    public class iGRowPattern
+    {
+        internal iGrid Grid;
+        int _height;
+        public int Height { get { return _height; } set { _height = value; Grid?.Changed(true); } }
+        public int NormalCellHeight { get; set; }
+    }
+    public class iGHeader
+    {
+        internal iGrid Grid;
+        public int Height { get { return Grid.View.ColumnHeadersHeight; } set { Grid.View.ColumnHeadersHeight = Math.Max(4, value); } }
+    }
+    public class iGRowHeader
+    {
+        internal iGrid Grid;
+        public int Width { get { return Grid.View.RowHeadersVisible ? Grid.View.RowHeadersWidth : 0; } set { Grid.View.RowHeadersVisible = value > 0; Grid.View.RowHeadersWidth = Math.Max(4, value); } }
+    }
+    public class iGRowTextCol { public iGCellStyle CellStyle { get; set; } }
+    public class iGTreeLines { public Color Color { get; set; } }
+    public class iGScrollBarSettings { public double Opacity { get; set; } }
+    // Nothing is drawn for the group box, so it takes no height.
+    public class iGGroupBox { public bool Visible { get; set; } public int Height { get { return 0; } } }
+    public class iGGroupObject { public int Count { get { return 0; } } }
+
+    /// <summary>The column layout as a string: "key|visible|width" per column, in display order, joined by ";".</summary>
+    public class iGLayoutObject
+    {
+        internal iGrid Grid;
+        public string Text
+        {
+            get
+            {
+                Grid.ReadLayoutFromView();
+                return string.Join(";", Grid.Cols.OrderBy(c => c.Order).Select(c => c.Key + "|" + (c.Visible ? "1" : "0") + "|" + c.Width));
+            }
+            set
+            {
+                string[] parts = (value ?? "").Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
+                int n = 0;
+                foreach (string p in parts)
+                {
+                    string[] f = p.Split('|');
+                    iGCol col = Grid.Cols.Find(f[0]);
+                    if (col == null || f.Length < 3) continue;
+                    col.Order = n++;
+                    col.Visible = f[1] == "1";
+                    col.Width = int.Parse(f[2]);
+                }
+                foreach (iGCol col in Grid.Cols.Where(c => parts.All(p => Grid.Cols.Find(p.Split('|')[0]) != c)).ToList())
+                    col.Order = n++;
+                Grid.Changed(true);
+            }
+        }
+    }
+
+    public class iGDropDownListItem { internal iGDropDownListItem(object value) { Value = value; } public object Value { get; } }
+    public class iGDropDownListItemCollection : IEnumerable<iGDropDownListItem>
+    {
+        readonly List<iGDropDownListItem> _items = new List<iGDropDownListItem>();
+        public iGDropDownListItem Add(object value) { var it = new iGDropDownListItem(value); _items.Add(it); return it; }
+        public IEnumerator<iGDropDownListItem> GetEnumerator() { return _items.GetEnumerator(); }
+        IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }
+    }
+    public class iGDropDownList { public iGDropDownListItemCollection Items { get; } = new iGDropDownListItemCollection(); }
+
+    public class iGCell
+    {
+        readonly iGRow _row;
+        readonly iGCol _col;
+        object _value;
+        iGCellStyle _style;
+        internal iGCell(iGRow row, iGCol col) { _row = row; _col = col; }
+        public object Value { get { return _value; } set { _value = value; _row.Grid?.Repaint(); } }
+        public object AuxValue { get; set; }
+        public object DropDownControl { get; set; }
+        public iGCellStyle Style { get { return _style ?? (_style = new iGCellStyle()); } }
+
+        /// <summary>The value formatted through the cell's or else the column's FormatString and FormatProvider.</summary>
+        public string Text
+        {
+            get
+            {
+                if (_value == null || _value is DBNull) return "";
+                string fmt = _style?.FormatString ?? _col?.CellStyle.FormatString;
+                IFormatProvider fp = _style?.FormatProvider ?? _col?.CellStyle.FormatProvider;
+                if (fmt != null) return string.Format(fp, fmt, _value);
+                return Convert.ToString(_value, fp);
+            }
+        }
+        internal iGDropDownList DropDownList
+        {
+            get { return (DropDownControl ?? _style?.DropDownControl ?? _col?.CellStyle.DropDownControl) as iGDropDownList; }
+        }
+        internal iGContentAlignment Align { get { return _style != null && _style.TextAlign != 0 ? _style.TextAlign : _col.CellStyle.TextAlign; } }
+    }
+
+    public class iGCol
+    {
+        internal iGrid Grid;
+        internal int Order;
+        string _key;
+        object _text;
+        bool _visible = true;
+        int _width;
+        public string Key { get { return _key; } set { _key = value; } }
+        public object Text { get { return _text; } set { _text = value; Grid?.Changed(true); } }
+        public bool Visible { get { return _visible; } set { _visible = value; Grid?.Changed(true); } }
+        public int Width { get { return _width; } set { _width = value; Grid?.Changed(true); } }
+        public iGCellStyle CellStyle { get; } = new iGCellStyle();
+        public iGSortType SortType { get; set; }
+        public bool AllowGrouping { get; set; }
+        internal int Index { get { return Grid.Cols.IndexOf(this); } }
+
+        /// <summary>Sets the width that fits the header and every row's text.</summary>
+        public void AutoWidth()
+        {
+            Font font = Grid.Font;
+            int w = TextRenderer.MeasureText(Convert.ToString(_text) ?? "", font).Width;
+            foreach (iGRow r in Grid.Rows)
+                if (r.Visible) w = Math.Max(w, TextRenderer.MeasureText(r.Cells[Index].Text, font).Width);
+            Width = w + 12;
+        }
+    }
+
+    public class iGColCollection : IEnumerable<iGCol>
+    {
+        readonly iGrid _grid;
+        readonly List<iGCol> _cols = new List<iGCol>();
+        internal iGColCollection(iGrid grid) { _grid = grid; }
+        public iGCol Add() { var c = new iGCol { Grid = _grid, Order = _cols.Count }; _cols.Add(c); _grid.Changed(true); return c; }
+        public iGCol Add(string key, string text) { iGCol c = Add(); c.Key = key; c.Text = text; return c; }
+        public void AddRange(int count) { for (int i = 0; i < count; i++) Add(); }
+        public void Clear() { _cols.Clear(); _grid.Changed(true); }
+        public void AutoWidth() { foreach (iGCol c in _cols) c.AutoWidth(); }
+        public int Count { get { return _cols.Count; } }
+        public iGCol this[int index] { get { return _cols[index]; } }
+        public iGCol this[string key] { get { return Find(key) ?? throw new ArgumentException("No column has the key " + key + "."); } }
+        internal iGCol Find(string key) { return _cols.FirstOrDefault(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase)); }
+        internal int IndexOf(iGCol col) { return _cols.IndexOf(col); }
+        public IEnumerator<iGCol> GetEnumerator() { return _cols.GetEnumerator(); }
+        IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }
+    }
+
+    public class iGRowCellCollection
+    {
+        readonly iGRow _row;
+        readonly Dictionary<iGCol, iGCell> _cells = new Dictionary<iGCol, iGCell>();
+        internal iGRowCellCollection(iGRow row) { _row = row; }
+        public iGCell this[int colIndex] { get { return Get(_row.Grid.Cols[colIndex]); } }
+        public iGCell this[string colKey] { get { return Get(_row.Grid.Cols[colKey]); } }
+        internal iGCell Get(iGCol col)
+        {
+            iGCell c;
+            if (!_cells.TryGetValue(col, out c)) _cells[col] = c = new iGCell(_row, col);
+            return c;
+        }
+    }
+
+    public class iGRow
+    {
+        internal iGrid Grid;
+        internal int RowIndex;
+        internal bool IsSelected;
+        bool _visible = true;
+        int _height;
+        internal iGRow(iGrid grid) { Grid = grid; Cells = new iGRowCellCollection(this); RowTextCell = new iGCell(this, null); }
+        public iGRowCellCollection Cells { get; }
+        public iGCell RowTextCell { get; }
+        public int Index { get { return RowIndex; } }
+        public object Tag { get; set; }
+        public iGRowType Type { get { return iGRowType.Normal; } }
+        public int Level { get { return 0; } }
+        public bool Visible { get { return _visible; } set { _visible = value; Grid.Changed(true); } }
+        public bool Selected { get { return IsSelected; } set { IsSelected = value; Grid.Changed(false); } }
+        public int Height { get { return _height; } set { _height = value; Grid.Changed(true); } }
+        public void EnsureVisible() { Grid.ScrollTo = this; Grid.Changed(false); }
+    }
+
+    public class iGRowCollection : IEnumerable<iGRow>
+    {
+        readonly iGrid _grid;
+        internal readonly List<iGRow> List = new List<iGRow>();
+        internal iGRowCollection(iGrid grid) { _grid = grid; }
+        public iGRow Add() { var r = new iGRow(_grid) { RowIndex = List.Count }; List.Add(r); _grid.Changed(true); return r; }
+        public void AddRange(int count) { for (int i = 0; i < count; i++) Add(); }
+        public int Count { get { return List.Count; } }
+        public iGRow this[int index] { get { return List[index]; } }
+        public void Clear() { List.Clear(); _grid.Changed(true); _grid.SetCurRow(null, false); }
+        /// <summary>Removes a row. When it was the current row, the row that takes its place becomes current.</summary>
+        public void RemoveAt(int index)
+        {
+            iGRow r = List[index];
+            List.RemoveAt(index);
+            Renumber();
+            _grid.Changed(true);
+            if (r == _grid.CurRow) _grid.SetCurRow(List.Count == 0 ? null : List[Math.Min(index, List.Count - 1)], false);
+        }
+        internal void Renumber() { for (int i = 0; i < List.Count; i++) List[i].RowIndex = i; }
+        public IEnumerator<iGRow> GetEnumerator() { return List.GetEnumerator(); }
+        IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }
+    }
+
+    public class iGSelectedRowsCollection : IEnumerable<iGRow>
+    {
+        readonly List<iGRow> _rows;
+        internal iGSelectedRowsCollection(IEnumerable<iGRow> rows) { _rows = rows.ToList(); }
+        public int Count { get { return _rows.Count; } }
+        public iGRow this[int index] { get { return _rows[index]; } }
+        public IEnumerator<iGRow> GetEnumerator() { return _rows.GetEnumerator(); }
+        IEnumerator IEnumerable.GetEnumerator() { return GetEnumerator(); }
+    }
+
+    public class iGCellCollection
+    {
+        readonly iGrid _grid;
+        internal iGCellCollection(iGrid grid) { _grid = grid; }
+        public iGCell this[int rowIndex, int colIndex] { get { return _grid.Rows[rowIndex].Cells[colIndex]; } }
+        public iGCell this[int rowIndex, string colKey] { get { return _grid.Rows[rowIndex].Cells[colKey]; } }
+    }
+
+    public class iGrid : Control, ISupportInitialize
+    {
+        internal readonly DataGridView View;
+        List<iGRow> _shown = new List<iGRow>();
+        iGRow _cur;
+        int _updates;
+        bool _dirty, _rebuild, _pending, _syncing, _sortDesc, _autoResizeCols;
+        iGCol _sortCol;
+        int _builtRowHeight;
+        Color _selBack, _selFore;
+        internal iGRow ScrollTo;
+
+        public iGrid()
+        {
+            View = new DataGridView
+            {
+                Dock = DockStyle.Fill, VirtualMode = true, AllowUserToAddRows = false, AllowUserToDeleteRows = false,
+                AllowUserToResizeRows = false, AllowUserToOrderColumns = true, RowHeadersVisible = false, MultiSelect = false,
+                SelectionMode = DataGridViewSelectionMode.CellSelect, BackgroundColor = SystemColors.Window,
+                ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing,
+            };
+            Controls.Add(View);
+            Cols = new iGColCollection(this);
+            Rows = new iGRowCollection(this);
+            Cells = new iGCellCollection(this);
+            DefaultRow = new iGRowPattern { Grid = this };
+            DefaultAutoGroupRow = new iGRowPattern();
+            Header = new iGHeader { Grid = this };
+            RowHeader = new iGRowHeader { Grid = this };
+            LayoutObject = new iGLayoutObject { Grid = this };
+
+            View.CellValueNeeded += (s, e) => { if (e.RowIndex < _shown.Count && e.ColumnIndex < Cols.Count) e.Value = _shown[e.RowIndex].Cells[e.ColumnIndex].Text; };
+            View.CellFormatting += View_CellFormatting;
+            View.CurrentCellChanged += (s, e) =>
+            {
+                if (_syncing) return;
+                DataGridViewCell c = View.CurrentCell;
+                SetCurRow(c == null || c.RowIndex >= _shown.Count ? null : _shown[c.RowIndex], false);
+            };
+            View.SelectionChanged += (s, e) =>
+            {
+                if (_syncing) return;
+                var sel = new HashSet<int>();
+                foreach (DataGridViewCell c in View.SelectedCells) sel.Add(c.RowIndex);
+                for (int i = 0; i < _shown.Count; i++) _shown[i].IsSelected = sel.Contains(i);
+                SelectionChanged?.Invoke(this, EventArgs.Empty);
+            };
+            View.CellBeginEdit += View_CellBeginEdit;
+            View.CellValuePushed += (s, e) => Commit(_shown[e.RowIndex], Cols[e.ColumnIndex], e.Value);
+            View.CellMouseEnter += (s, e) => { if (e.RowIndex == -1 && e.ColumnIndex >= 0) ColHdrMouseEnter?.Invoke(this, new iGColHdrMouseEnterLeaveEventArgs()); };
+            View.CellMouseLeave += (s, e) => { if (e.RowIndex == -1 && e.ColumnIndex >= 0) ColHdrMouseLeave?.Invoke(this, new iGColHdrMouseEnterLeaveEventArgs()); };
+            View.CellMouseUp += (s, e) =>
+            {
+                if (e.RowIndex == -1 && e.ColumnIndex >= 0)
+                    ColHdrMouseUp?.Invoke(this, new iGColHdrMouseUpEventArgs(e.ColumnIndex, e.Button, View.GetCellDisplayRectangle(e.ColumnIndex, -1, false)));
+            };
+            View.ColumnHeaderMouseClick += (s, e) => { if (e.Button == MouseButtons.Left && Cols[e.ColumnIndex].SortType == iGSortType.ByValue) Sort(Cols[e.ColumnIndex]); };
+            View.ColumnWidthChanged += (s, e) => { if (!_syncing && View.AutoSizeColumnsMode != DataGridViewAutoSizeColumnsMode.Fill) Cols[e.Column.Index].Width = e.Column.Width; };
+            View.Click += (s, e) => OnClick(e);
+            View.DoubleClick += (s, e) => OnDoubleClick(e);
+            View.KeyDown += (s, e) => OnKeyDown(e);
+        }
+
+        public iGColCollection Cols { get; }
+        public iGRowCollection Rows { get; }
+        public iGCellCollection Cells { get; }
+        public iGColPattern DefaultCol { get; } = new iGColPattern();
+        public iGRowPattern DefaultRow { get; }
+        public iGRowPattern DefaultAutoGroupRow { get; }
+        public iGHeader Header { get; }
+        public iGRowHeader RowHeader { get; }
+        public iGRowTextCol RowTextCol { get; } = new iGRowTextCol();
+        public iGCol TreeCol { get; set; }
+        public iGTreeLines TreeLines { get; } = new iGTreeLines();
+        public iGScrollBarSettings ScrollBarSettings { get; } = new iGScrollBarSettings();
+        public iGGroupBox GroupBox { get; } = new iGGroupBox();
+        public iGGroupObject GroupObject { get; } = new iGGroupObject();
+        public iGLayoutObject LayoutObject { get; }
+        public iGSelectedRowsCollection SelectedRows { get { return new iGSelectedRowsCollection(Rows.Where(r => r.IsSelected)); } }
+
+        public bool ReadOnly { get { return View.ReadOnly; } set { View.ReadOnly = value; } }
+        public bool RowMode
+        {
+            get { return View.SelectionMode == DataGridViewSelectionMode.FullRowSelect; }
+            set { View.SelectionMode = value ? DataGridViewSelectionMode.FullRowSelect : DataGridViewSelectionMode.CellSelect; }
+        }
+        iGSelectionMode _selectionMode;
+        public iGSelectionMode SelectionMode { get { return _selectionMode; } set { _selectionMode = value; View.MultiSelect = value != 0; } }
+        public bool SingleClickEdit
+        {
+            get { return View.EditMode == DataGridViewEditMode.EditOnEnter; }
+            set { View.EditMode = value ? DataGridViewEditMode.EditOnEnter : DataGridViewEditMode.EditOnKeystrokeOrF2; }
+        }
+        public bool AutoResizeCols { get { return _autoResizeCols; } set { _autoResizeCols = value; Changed(true); } }
+        public Color BackColorOddRows { get; set; }
+        public Color BackColorEvenRows { get; set; }
+        public Color SelRowsBackColor
+        {
+            get { return _selBack; }
+            set { _selBack = value; View.DefaultCellStyle.SelectionBackColor = value.IsEmpty ? SystemColors.Highlight : value; }
+        }
+        public Color SelRowsForeColor
+        {
+            get { return _selFore; }
+            set { _selFore = value; View.DefaultCellStyle.SelectionForeColor = value.IsEmpty ? SystemColors.HighlightText : value; }
+        }
+
+        public event iGCurRowChangedEventHandler CurRowChanged;
+        public event EventHandler SelectionChanged;
+#pragma warning disable CS0067 // raised after grouping, which this stand-in does not offer
+        public event EventHandler AfterContentsGrouped;
+#pragma warning restore CS0067
+        public event iGRequestEditEventHandler RequestEdit;
+        public event iGBeforeCommitEditEventHandler BeforeCommitEdit;
+        public event iGAfterCommitEditEventHandler AfterCommitEdit;
+        public event iGCellDynamicFormattingEventHandler CellDynamicFormatting;
+        public event iGColHdrMouseEnterLeaveEventHandler ColHdrMouseEnter;
+        public event iGColHdrMouseEnterLeaveEventHandler ColHdrMouseLeave;
+        public event iGColHdrMouseUpEventHandler ColHdrMouseUp;
+
+        /// <summary>The current row; setting it raises CurRowChanged when it changes.</summary>
+        public iGRow CurRow { get { return _cur; } set { SetCurRow(value, true); } }
+
+        internal void SetCurRow(iGRow row, bool fromCode)
+        {
+            if (row == _cur) return;
+            _cur = row;
+            if (_selectionMode == 0 && row != null)
+            {
+                foreach (iGRow r in Rows) r.IsSelected = false;
+                row.IsSelected = true;
+            }
+            if (fromCode) Changed(false);
+            CurRowChanged?.Invoke(this, new iGCurRowChangedEventArgs());
+        }
+
+        public void BeginUpdate() { _updates++; }
+        public void EndUpdate() { if (_updates > 0 && --_updates == 0 && _dirty) Changed(false); }
+        void ISupportInitialize.BeginInit() { BeginUpdate(); }
+        void ISupportInitialize.EndInit() { EndUpdate(); }
+
+        public int GetPreferredRowHeight(bool cells, bool rowText) { return TextRenderer.MeasureText("Ag", Font).Height + 4; }
+
+        public void PerformAction(iGActions action)
+        {
+            List<iGRow> vis = Rows.Where(r => r.Visible).ToList();
+            int page = IsHandleCreated ? Math.Max(1, View.DisplayedRowCount(false)) : 10;
+            switch (action)
+            {
+                case iGActions.CurRowFirst:
+                    // Raises CurRowChanged also when the first row already was current (002's batch reloads the editor so).
+                    if (vis.Count > 0 && vis[0] == _cur) CurRowChanged?.Invoke(this, new iGCurRowChangedEventArgs());
+                    else SetCurRow(vis.FirstOrDefault(), true);
+                    break;
+                case iGActions.GoFirstRow: SetCurRow(vis.FirstOrDefault(), true); break;
+                case iGActions.GoNextRow:
+                case iGActions.RowDown: MoveCur(vis, 1); break;
+                case iGActions.RowUp: MoveCur(vis, -1); break;
+                case iGActions.PgDn: MoveCur(vis, page); break;
+                case iGActions.PgUp: MoveCur(vis, -page); break;
+                case iGActions.DeselectAllRows:
+                case iGActions.UnselectAllRows: foreach (iGRow r in Rows) r.IsSelected = false; Changed(false); break;
+                case iGActions.EndEdit: View.EndEdit(); break;
+                case iGActions.ColBestFit: Cols.AutoWidth(); break;
+            }
+        }
+
+        void MoveCur(List<iGRow> vis, int step)
+        {
+            if (vis.Count == 0) return;
+            int i = _cur == null ? -1 : vis.IndexOf(_cur);
+            SetCurRow(vis[i < 0 ? 0 : Math.Max(0, Math.Min(vis.Count - 1, i + step))], true);
+        }
+
+        /// <summary>Fills the rows from the command's reader. Fields go to the column of the same key
+        /// (any case); fields without one get a new column. When keepCols is False the columns are made anew.</summary>
+        public void FillWithData(IDbCommand command, bool keepCols)
+        {
+            BeginUpdate();
+            try
+            {
+                Rows.Clear();
+                if (!keepCols) Cols.Clear();
+                using (IDataReader rd = command.ExecuteReader())
+                {
+                    var map = new iGCol[rd.FieldCount];
+                    for (int i = 0; i < map.Length; i++)
+                        map[i] = Cols.Find(rd.GetName(i)) ?? Cols.Add(rd.GetName(i), rd.GetName(i));
+                    while (rd.Read())
+                    {
+                        iGRow row = Rows.Add();
+                        for (int i = 0; i < map.Length; i++) row.Cells.Get(map[i]).Value = rd.GetValue(i);
+                    }
+                }
+            }
+            finally { EndUpdate(); }
+        }
+
+        void Sort(iGCol col)
+        {
+            _sortDesc = col == _sortCol && !_sortDesc;
+            _sortCol = col;
+            Comparison<iGRow> cmp = (a, b) => CompareValues(a.Cells.Get(col).Value, b.Cells.Get(col).Value);
+            var sorted = Rows.List.OrderBy(r => r, Comparer<iGRow>.Create(_sortDesc ? (a, b) => cmp(b, a) : cmp)).ToList();
+            Rows.List.Clear();
+            Rows.List.AddRange(sorted);
+            Rows.Renumber();
+            Changed(true);
+        }
+
+        static int CompareValues(object a, object b)
+        {
+            bool na = a == null || a is DBNull, nb = b == null || b is DBNull;
+            if (na || nb) return na == nb ? 0 : na ? -1 : 1;
+            if (a.GetType() == b.GetType() && a is IComparable) return ((IComparable)a).CompareTo(b);
+            return string.Compare(a.ToString(), b.ToString(), StringComparison.CurrentCultureIgnoreCase);
+        }
+
+        void Commit(iGRow row, iGCol col, object value)
+        {
+            var b = new iGBeforeCommitEditEventArgs(col.Index, value);
+            BeforeCommitEdit?.Invoke(this, b);
+            if (b.Result == iGEditResult.Cancel) return;
+            row.Cells.Get(col).Value = b.NewValue;
+            AfterCommitEdit?.Invoke(this, new iGAfterCommitEditEventArgs(row.Index, col.Index));
+        }
+
+        void View_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
+        {
+            iGRow row = _shown[e.RowIndex];
+            iGCol col = Cols[e.ColumnIndex];
+            var a = new iGRequestEditEventArgs(e.ColumnIndex);
+            RequestEdit?.Invoke(this, a);
+            if (!a.DoDefault) { e.Cancel = true; return; }
+            iGDropDownList list = row.Cells.Get(col).DropDownList;
+            if (list == null) return;
+            // A drop-down cell is edited in a list box laid over the cell.
+            e.Cancel = true;
+            var box = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Bounds = View.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, false) };
+            foreach (iGDropDownListItem it in list.Items) box.Items.Add(it.Value);
+            box.SelectedItem = row.Cells.Get(col).Value;
+            box.SelectionChangeCommitted += (s, x) => { Commit(row, col, box.SelectedItem); View.Focus(); };
+            box.LostFocus += (s, x) => BeginInvoke((MethodInvoker)(() => { View.Controls.Remove(box); box.Dispose(); }));
+            View.Controls.Add(box);
+            box.Focus();
+            box.DroppedDown = true;
+        }
+
+        void View_CellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
+        {
+            if (e.RowIndex < 0 || e.RowIndex >= _shown.Count || e.ColumnIndex >= Cols.Count) return;
+            iGRow row = _shown[e.RowIndex];
+            Color back = e.RowIndex % 2 == 0 ? BackColorOddRows : BackColorEvenRows;
+            if (CellDynamicFormatting != null)
+            {
+                var a = new iGCellDynamicFormattingEventArgs(row.Index, e.ColumnIndex);
+                CellDynamicFormatting(this, a);
+                if (!a.BackColor.IsEmpty) back = a.BackColor;
+            }
+            if (!back.IsEmpty) e.CellStyle.BackColor = back;
+            if (row.Cells.Get(Cols[e.ColumnIndex]).Align == iGContentAlignment.MiddleRight) e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleRight;
+        }
+
+        internal void ReadLayoutFromView()
+        {
+            if (View.ColumnCount != Cols.Count) return;
+            for (int i = 0; i < Cols.Count; i++) Cols[i].Order = View.Columns[i].DisplayIndex;
+        }
+
+        internal void Repaint() { if (_updates == 0) View.Invalidate(); }
+
+        /// <summary>Marks the view out of date; it is brought up to date once the current message is handled.</summary>
+        internal void Changed(bool structure)
+        {
+            _dirty = true;
+            _rebuild |= structure;
+            if (_updates > 0 || _pending || !IsHandleCreated) return;
+            _pending = true;
+            BeginInvoke((MethodInvoker)Sync);
+        }
+
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); _rebuild = true; Sync(); }
+        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); View.Focus(); }
+        protected override void OnContextMenuStripChanged(EventArgs e) { base.OnContextMenuStripChanged(e); View.ContextMenuStrip = ContextMenuStrip; }
+
+        void Sync()
+        {
+            _pending = false;
+            if (_updates > 0 || IsDisposed) return;
+            _dirty = false;
+            _syncing = true;
+            try
+            {
+                if (_rebuild)
+                {
+                    _rebuild = false;
+                    int first = View.RowCount > 0 ? View.FirstDisplayedScrollingRowIndex : -1;
+                    ReadLayoutFromView();
+                    View.RowCount = 0;
+                    View.Columns.Clear();
+                    View.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None;
+                    foreach (iGCol c in Cols)
+                    {
+                        var vc = new DataGridViewTextBoxColumn
+                        {
+                            HeaderText = Convert.ToString(c.Text), Visible = c.Visible,
+                            SortMode = c.SortType == iGSortType.ByValue ? DataGridViewColumnSortMode.Programmatic : DataGridViewColumnSortMode.NotSortable,
+                        };
+                        if (c.Width > 0) { vc.Width = c.Width; vc.FillWeight = c.Width; }
+                        View.Columns.Add(vc);
+                    }
+                    foreach (iGCol c in Cols.OrderBy(c => c.Order)) View.Columns[c.Index].DisplayIndex = Math.Min(c.Order, Cols.Count - 1);
+                    if (_autoResizeCols) View.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
+                    if (DefaultRow.Height > 0) View.RowTemplate.Height = DefaultRow.Height;
+                    _shown = Rows.Where(r => r.Visible).ToList();
+                    if (View.ColumnCount > 0) View.RowCount = _shown.Count;
+                    for (int i = 0; i < View.RowCount; i++) if (_shown[i].Height > 0) View.Rows[i].Height = _shown[i].Height;
+                    if (first >= 0 && first < View.RowCount) View.FirstDisplayedScrollingRowIndex = first;
+                }
+                int cur = _cur == null ? -1 : _shown.IndexOf(_cur);
+                DataGridViewColumn vis = View.Columns.GetFirstColumn(DataGridViewElementStates.Visible);
+                if (cur >= 0 && cur < View.RowCount && vis != null) View.CurrentCell = View[vis.Index, cur];
+                else if (View.CurrentCell != null) View.CurrentCell = null;
+                View.ClearSelection();
+                if (RowMode)
+                    for (int i = 0; i < View.RowCount; i++) if (_shown[i].IsSelected) View.Rows[i].Selected = true;
+                int scroll = ScrollTo == null ? -1 : _shown.IndexOf(ScrollTo);
+                ScrollTo = null;
+                if (scroll >= 0 && scroll < View.RowCount && !View.Rows[scroll].Displayed) View.FirstDisplayedScrollingRowIndex = scroll;
+                View.Invalidate();
+            }
+            finally { _syncing = false; }
+        }
+    }
+}
