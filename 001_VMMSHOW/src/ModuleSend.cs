@@ -15,6 +15,8 @@ namespace VMMSHOW
         public static String sDisplayID = "1";
         public static String sScroll = "0";
         public static int iUDPSendPort = 8081;
+        // Where UDPBlast sends: display.ini [System] SendAddress, the broadcast address by default.
+        public static String sUDPSendAddress = "255.255.255.255";
         public static frmTransmitMain fTransmitMain;
         public static String sRegID;
         public static String sSystemSendID;
@@ -122,7 +124,7 @@ namespace VMMSHOW
         {
             // Broadcast from every local IPv4 address; each send uses its own
             // short-lived socket.
-            string sDestinationAddress = "255.255.255.255";
+            string sDestinationAddress = sUDPSendAddress;
             UdpClient uClient_2 = null;
 
             try

@@ -22,6 +22,7 @@ namespace VMMSHOW
             // instead of choosing its own.
             StartPosition = FormStartPosition.Manual;
             ShowInTaskbar = false;
+            try { HookDpiChanged(); } catch (TypeLoadException) { }
         }
 
         protected override bool ShowWithoutActivation
@@ -30,11 +31,13 @@ namespace VMMSHOW
         }
 
         // Pixel-mapped full-screen cover: content must never rescale on a per-monitor DPI change.
-        protected override void OnDpiChanged(DpiChangedEventArgs e)
+        // Mono's Windows Forms has no DpiChanged (an OnDpiChanged override keeps the form from
+        // loading there): the hook then fails when it is compiled, and nothing rescales anyway.
+        private void CurtainBackdrop_DpiChanged(object sender, DpiChangedEventArgs e)
         {
             e.Cancel = true;
-            base.OnDpiChanged(e);
         }
+        private void HookDpiChanged() { DpiChanged += CurtainBackdrop_DpiChanged; }
 
         protected override CreateParams CreateParams
         {

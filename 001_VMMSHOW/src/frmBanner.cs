@@ -107,7 +107,8 @@ public partial class frmBanner : System.Windows.Forms.Form
             sFileName = "";
         }
 
-        sFullPath = sBrowsePath + sFileName;
+        // Combined as a path, so that on Linux it names the file inside the listed folder.
+        sFullPath = Path.Combine(sBrowsePath, sFileName);
         txtPath.Text = sFullPath;
         if (!string.IsNullOrEmpty(sFileName))
         {

@@ -245,6 +245,7 @@ namespace VMMSHOW
             // started on demand.
             VideoSkipTimer.Interval = 5000;
             this.InitializeComponent();
+            try { HookDpiChanged(); } catch (TypeLoadException) { }
         }
 
         /// <summary>
@@ -270,12 +271,15 @@ namespace VMMSHOW
 
         private float ScreenScaleFactor => BaseScaleFactor * ZoomFactor;
 
-        protected override void OnDpiChanged(DpiChangedEventArgs e) {
+        private void frmDisplay_DpiChanged(object sender, DpiChangedEventArgs e) {
             // Cancelling stops Windows Forms from rescaling the form itself on a DPI change.
             // Layout is scaled from the pixel size instead.
             e.Cancel = true;
-            base.OnDpiChanged(e);
         }
+
+        // Mono's Windows Forms has no DpiChanged (an OnDpiChanged override keeps the form from
+        // loading there): the hook then fails when it is compiled, and nothing rescales anyway.
+        private void HookDpiChanged() { DpiChanged += frmDisplay_DpiChanged; }
 
         public static int ValidZoom(int value) {
             // Any value outside ZoomLevels falls back to 100.
@@ -594,7 +598,9 @@ namespace VMMSHOW
         private void frmDisplay_Load(object sender, EventArgs e) {
             // ES_CONTINUOUS keeps the system and display awake for as long as the process runs,
             // not just for one call.
-            SetThreadExecutionState(ES_CONTINUOUS | ES_SYSTEM_REQUIRED | ES_DISPLAY_REQUIRED);
+            // kernel32 is Windows only: elsewhere the call is missing and the screen is left as it is.
+            try { SetThreadExecutionState(ES_CONTINUOUS | ES_SYSTEM_REQUIRED | ES_DISPLAY_REQUIRED); }
+            catch (Exception ex) when (ex is DllNotFoundException || ex is EntryPointNotFoundException) { }
 
             // Made direct children of the form and raised, so the video and the bottom panel sit
             // above the stage. The bottom panel is raised after the video, so it stays on top of

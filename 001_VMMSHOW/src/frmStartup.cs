@@ -230,7 +230,7 @@ namespace VMMSHOW
             InitializeComponent();
             // Mono's Windows Forms has no DpiChanged: the missing member throws when the method
             // naming it is compiled, and there are no DPI changes to follow.
-            try { WatchDpiChanged(); } catch (MissingMethodException) { }
+            try { WatchDpiChanged(); } catch (MissingMethodException) { } catch (TypeLoadException) { }
         }
 
         private void WatchDpiChanged()

@@ -28,6 +28,13 @@ namespace VMMSHOW
         // a playing signal older than this no longer describes a current song
         private static readonly TimeSpan WaitingSignalAge = TimeSpan.FromMinutes(20);
 
+        // The signal folder as watched and listed, and the start of its files' names. Under Mono
+        // a C:\AMPS\... path is one name in the working folder, so there the player's files are
+        // names in the working folder that start with the signal folder's path.
+        private static readonly bool bPathsAsNames = System.IO.Path.DirectorySeparatorChar != '\\';
+        private static readonly string SIGNAL_FOLDER = bPathsAsNames ? "." : PATH_VMMPLAY;
+        private static readonly string SIGNAL_PREFIX = bPathsAsNames ? PATH_VMMPLAY : "";
+
         #endregion
 
 
@@ -242,7 +249,7 @@ namespace VMMSHOW
         {
             // A missing folder throws here and is ignored. StartWatcher creates the folder
             // afterwards.
-            foreach (var sFolder in new[] { @"C:\AMPS\vmmplay\" })
+            foreach (var sFolder in new[] { SIGNAL_FOLDER })
             {
                 var objFolder = new System.IO.DirectoryInfo(sFolder);
                 try
@@ -252,7 +259,7 @@ namespace VMMSHOW
                     // Newest by creation time, with the name breaking ties. Null when no
                     // playing.*.signal file exists.
                     var objNewest = System.Linq.Enumerable.LastOrDefault(System.Linq.Enumerable.ThenBy(
-                        System.Linq.Enumerable.OrderBy(objFolder.GetFiles("playing.*.signal"), f => f.CreationTimeUtc), f => f.Name));
+                        System.Linq.Enumerable.OrderBy(objFolder.GetFiles(SIGNAL_PREFIX + "playing.*.signal"), f => f.CreationTimeUtc), f => f.Name));
                     // Kept only if under WaitingSignalAge old and its .xml partner exists. A lone
                     // .signal is deleted below like any other file.
                     if (objNewest != null && DateTime.UtcNow - objNewest.CreationTimeUtc < WaitingSignalAge
@@ -263,7 +270,7 @@ namespace VMMSHOW
                         _waitingSignal = sKeep;
                     }
 
-                    foreach (var objFile in objFolder.GetFiles())
+                    foreach (var objFile in objFolder.GetFiles(SIGNAL_PREFIX + "*"))
                     {
                         if (string.Equals(objFile.FullName, sKeep, StringComparison.OrdinalIgnoreCase)
                             || string.Equals(objFile.FullName, sKeepXml, StringComparison.OrdinalIgnoreCase))
@@ -322,9 +329,9 @@ namespace VMMSHOW
         {
             try
             {
-                var objFolder = new System.IO.DirectoryInfo(@"C:\AMPS\vmmplay\");
+                var objFolder = new System.IO.DirectoryInfo(SIGNAL_FOLDER);
                 var objNewest = System.Linq.Enumerable.LastOrDefault(System.Linq.Enumerable.ThenBy(
-                    System.Linq.Enumerable.OrderBy(objFolder.GetFiles("playing.*.signal"), f => f.CreationTimeUtc), f => f.Name));
+                    System.Linq.Enumerable.OrderBy(objFolder.GetFiles(SIGNAL_PREFIX + "playing.*.signal"), f => f.CreationTimeUtc), f => f.Name));
                 if (objNewest != null
                     && DateTime.UtcNow - objNewest.CreationTimeUtc < WaitingSignalAge
                     && System.IO.File.Exists(System.IO.Path.ChangeExtension(objNewest.FullName, ".xml")))
@@ -389,7 +396,9 @@ namespace VMMSHOW
         private void PrepareSystem()
         {
             // system ID and UDP send port from the ini
+            objQuamenoIni.Load(); // not loaded yet when /lang=he skipped it at start-up
             sSystemID = objQuamenoIni.GetString("System", "SID", "AMPS");
+            sUDPSendAddress = objQuamenoIni.GetString("System", "SendAddress", "255.255.255.255");
             string sPortInstance = objQuamenoIni.GetInteger("System", "Port", 8081).ToString();
             try
             {
@@ -420,18 +429,21 @@ namespace VMMSHOW
         private void StartWatcher()
         {
             myWatcher.Renamed += FileRenamed;
+            // Mono moves a file by link and unlink, so a signal renamed into place by a Mono
+            // program shows up as created.
+            if (bPathsAsNames) myWatcher.Created += FileRenamed;
             myWatcher.Error += WatcherError;
 
             try
             {
-                var objSignalFolder = new System.IO.DirectoryInfo(@"C:\AMPS\vmmplay\");
+                var objSignalFolder = new System.IO.DirectoryInfo(SIGNAL_FOLDER);
 
                 if (!objSignalFolder.Exists)
                 {
                     objSignalFolder.Create();
                 }
 
-                myWatcher.Path = @"C:\AMPS\vmmplay\";
+                myWatcher.Path = SIGNAL_FOLDER;
                 myWatcher.IncludeSubdirectories = false;
                 myWatcher.EnableRaisingEvents = true;
 
@@ -472,11 +484,11 @@ namespace VMMSHOW
                 // Events are off while Path changes, so no event fires for a half-set watcher.
                 myWatcher.EnableRaisingEvents = false;
 
-                System.IO.Directory.CreateDirectory(@"C:\AMPS\vmmplay\");
+                System.IO.Directory.CreateDirectory(SIGNAL_FOLDER);
 
-                if ((myWatcher.Path ?? "") != @"C:\AMPS\vmmplay\")
+                if ((myWatcher.Path ?? "") != SIGNAL_FOLDER)
                 {
-                    myWatcher.Path = @"C:\AMPS\vmmplay\";
+                    myWatcher.Path = SIGNAL_FOLDER;
                     myWatcher.IncludeSubdirectories = false;
                 }
 
@@ -536,10 +548,11 @@ namespace VMMSHOW
             ShowSend();
         }
 
-        private void FileRenamed(object s, System.IO.RenamedEventArgs e)
+        private void FileRenamed(object s, System.IO.FileSystemEventArgs e)
         {
             // a signal renamed into place is complete: process it
-            if (!e.FullPath.EndsWith(".signal", StringComparison.OrdinalIgnoreCase)) return;
+            if (!e.FullPath.EndsWith(".signal", StringComparison.OrdinalIgnoreCase)
+                || !e.Name.StartsWith(SIGNAL_PREFIX, StringComparison.OrdinalIgnoreCase)) return;
             // Runs on the watcher's thread, not the UI thread.
             ProcessSignal(e.FullPath);
         }
@@ -596,7 +609,9 @@ namespace VMMSHOW
                 {
                     try
                     {
-                        xmlDocument.Load(sXMLPath);
+                        // Through a stream: Load(path) takes the path as a URI, which Mono
+                        // reads as C:/AMPS/..., another file than the signal's.
+                        using (var objXmlFile = System.IO.File.OpenRead(sXMLPath)) xmlDocument.Load(objXmlFile);
                         break;
                     }
                     catch (System.IO.IOException) when (iTry < SIGNAL_READ_TRIES)
@@ -661,10 +676,10 @@ namespace VMMSHOW
                     return; // cleared (Operation=clr) since the last song: AMPS plays nothing
                 }
 
-                var objFolder = new System.IO.DirectoryInfo(@"C:\AMPS\vmmplay\");
+                var objFolder = new System.IO.DirectoryInfo(SIGNAL_FOLDER);
                 // newest signal wins; the name breaks ties between equal creation times
                 var objNewest = System.Linq.Enumerable.LastOrDefault(System.Linq.Enumerable.ThenBy(
-                    System.Linq.Enumerable.OrderBy(objFolder.GetFiles("playing.*.signal"), f => f.CreationTimeUtc), f => f.Name));
+                    System.Linq.Enumerable.OrderBy(objFolder.GetFiles(SIGNAL_PREFIX + "playing.*.signal"), f => f.CreationTimeUtc), f => f.Name));
                 // LastWriteTime in local time here, creation time above for ordering. Only a
                 // signal written in the last minute is re-sent, and it is marked Resend.
                 if (objNewest != null
@@ -826,7 +841,7 @@ namespace VMMSHOW
         {
             try
             {
-                var signalFiles = new System.IO.DirectoryInfo(@"C:\AMPS\vmmplay\").GetFiles("playing.*.signal");
+                var signalFiles = new System.IO.DirectoryInfo(SIGNAL_FOLDER).GetFiles(SIGNAL_PREFIX + "playing.*.signal");
                 // For example, 25 signals means the 5 oldest are deleted, each with its .xml.
                 if (signalFiles.Length <= SIGNALS_KEPT) return;
                 foreach (var objFile in System.Linq.Enumerable.Take(System.Linq.Enumerable.ThenBy(

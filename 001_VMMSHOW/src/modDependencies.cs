@@ -97,7 +97,9 @@ namespace VMMSHOW
             uint uOldMode = 0;
             // Only restored if setting it worked; bModeSet guards against putting back an uOldMode
             // that was never filled in.
-            bool bModeSet = SetThreadErrorMode(SEM_FAILCRITICALERRORS, ref uOldMode);
+            bool bModeSet = false;
+            // Off Windows (Mono) kernel32 has no SetThreadErrorMode and there is no dialog to hold back.
+            try { bModeSet = SetThreadErrorMode(SEM_FAILCRITICALERRORS, ref uOldMode); } catch (EntryPointNotFoundException) { } catch (DllNotFoundException) { }
             try
             {
                 CheckAll(appDir, problems);

@@ -273,7 +273,10 @@ namespace VMMSHOW
         {
             try
             {
-                var files = new DirectoryInfo("C:\\AMPS\\LOG\\").GetFiles(DUMP_PREFIX + "*.txt");
+                // Listed through the full path of the pattern: where C:\AMPS\LOG\ is no folder (the
+                // dumps are then names in the working folder) the same names are still found.
+                var sPattern = Path.GetFullPath("C:\\AMPS\\LOG\\" + DUMP_PREFIX + "*.txt");
+                var files = new DirectoryInfo(Path.GetDirectoryName(sPattern)).GetFiles(Path.GetFileName(sPattern));
                 if (files.Length <= DUMPS_KEPT)
                     return;
                 // The stamp is fixed-width and sorts as text in date order, so name order deletes
