@@ -465,6 +465,8 @@ namespace VMMSHOW
             // Tag must convert to an integer. A Tag that does not convert throws here.
             Module1.iModeSet = Conversions.ToInteger(item.Tag);
             Module1.iDisplayMode = Module1.iModeSet;
+            Module1.objQuamenoIni.WriteInteger("Display", "Mode", Module1.iModeSet);
+            Module1.objQuamenoIni.Flush();
             CheckBoxModeMenu();
         }
 

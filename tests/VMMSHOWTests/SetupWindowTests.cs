@@ -166,6 +166,7 @@ namespace VMMSHOWTests
                 Ui.Call(setup, "mnuHideBanner_Click", null, System.EventArgs.Empty);
             });
             Assert.Equal(3, Module1.iDisplayMode);
+            Assert.Equal(3, Module1.objQuamenoIni.GetInteger("Display", "Mode", 0));
             Assert.True(setup.mnuMode3.Checked);
             Assert.False(setup.mnuMode0.Checked);
             Assert.False(bBannerBox);
