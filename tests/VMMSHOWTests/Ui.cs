@@ -117,6 +117,9 @@ namespace VMMSHOWTests
             Directory.CreateDirectory(banners);
             using (System.Drawing.Bitmap b = new System.Drawing.Bitmap(60, 8))
                 b.Save(Path.Combine(banners, "banner1.bmp"), System.Drawing.Imaging.ImageFormat.Bmp);
+            // A transmitter started by a test sends to this machine only.
+            File.WriteAllText(XML + "display.ini", "[System]\r\nSendAddress=127.0.0.1\r\n");
+            VMMSHOW.ModuleSend.sUDPSendAddress = "127.0.0.1";
             return dir;
         }
 
