@@ -1,6 +1,6 @@
 ''' <summary>
-''' The rules that fit one song. NextRule walks them in the chosen Order and gives Nothing
-''' once after the last one; the call after that starts a new round.
+''' The rules that fit one song. NextRule walks them in the chosen Order and starts a new
+''' round after the last one; it gives Nothing only when the list is empty.
 ''' </summary>
 Public Class RuleList
     Private ReadOnly _list As New List(Of Rule)
@@ -57,6 +57,8 @@ Public Class RuleList
 
     Public ReadOnly Property NextRule() As Rule
         Get
+            If _list.Count = 0 Then Return Nothing
+            If _sequence IsNot Nothing AndAlso _next >= _sequence.Count Then _sequence = Nothing
             If _sequence Is Nothing Then
                 _sequence = New List(Of Rule)(_list)
                 _next = 0
@@ -73,10 +75,6 @@ Public Class RuleList
                     Case RuleListOrder.SortOrder
                         _sequence = _sequence.OrderBy(Function(r) r.File, StringComparer.OrdinalIgnoreCase).ToList
                 End Select
-            End If
-            If _next >= _sequence.Count Then
-                _sequence = Nothing
-                Return Nothing
             End If
             _next += 1
             Return _sequence(_next - 1)

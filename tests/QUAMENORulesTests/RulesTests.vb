@@ -69,17 +69,16 @@ Public Class RulesTests
     End Sub
 
     <Fact>
-    Public Sub NextRuleWalksInOrderThenEnds()
+    Public Sub NextRuleWalksInOrderAndStartsOver()
         Dim l As New RuleList
+        Assert.Null(l.NextRule)
         For Each s As String In {"c.jpg", "a.jpg", "b.jpg"}
             l.Add(NewRule(s, "Artist", "x", ValueCompareType.CaseIgnoreMatch))
         Next
         l.Order = RuleListOrder.SortOrder
-        Assert.Equal({"a.jpg", "b.jpg", "c.jpg"}, {l.NextRule.File, l.NextRule.File, l.NextRule.File})
-        Assert.Null(l.NextRule)
+        Assert.Equal({"a.jpg", "b.jpg", "c.jpg", "a.jpg"}, {l.NextRule.File, l.NextRule.File, l.NextRule.File, l.NextRule.File})
         l.Order = RuleListOrder.RandomUnique
         Dim seen As New List(Of String) From {l.NextRule.File, l.NextRule.File, l.NextRule.File}
-        Assert.Null(l.NextRule)
         Assert.Equal({"a.jpg", "b.jpg", "c.jpg"}, seen.OrderBy(Function(s) s).ToArray)
     End Sub
 
