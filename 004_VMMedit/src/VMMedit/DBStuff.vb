@@ -270,7 +270,8 @@ Module DBStuff
             Dim myCmd As Object = myCon.GetCommand
             ' ExistsAccess runs on its own connection and decides update versus insert, so a file
             ' already catalogued by path, name and extension is updated rather than added twice.
-            If ExistsAccess(myFSO) Then
+            Dim bExists As Boolean = ExistsAccess(myFSO)
+            If bExists Then
                 ' The provider binds parameters by position, not by name, so the Adds below follow
                 ' the order the placeholders appear in this text (p3, p4, p5, p7, then p1, p2,
                 ' p6). Reordering either the SQL or the Adds swaps values between columns.
@@ -296,7 +297,9 @@ Module DBStuff
                 myCmd.Parameters.Add("@p6", OleDb.OleDbType.VarWChar).Value = LCase(myFSO.ext)
                 myCmd.Parameters.Add("@p7", OleDb.OleDbType.LongVarWChar).Value = myFSO.RuleXML
             End If
-            AddRowAccess = myCmd.ExecuteScalar
+            ' Counts a new row only; an updated file gives 0.
+            AddRowAccess = myCmd.ExecuteNonQuery
+            If bExists Then AddRowAccess = 0
         Finally
             myCon.Release()
         End Try

@@ -134,10 +134,10 @@ Public Class clsFile
         Get
             ' A separator is added only when missing: Path "C:\Videos" and Name "a.mp4" give
             ' "C:\Videos\a.mp4". A Nothing Path throws.
-            If Path.EndsWith("\") Then
+            If Path.EndsWith(IO.Path.DirectorySeparatorChar) Then
                 Return Path & Name
             Else
-                Return Path & "\" & Name
+                Return Path & IO.Path.DirectorySeparatorChar & Name
             End If
         End Get
     End Property

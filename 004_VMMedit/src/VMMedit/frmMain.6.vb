@@ -497,7 +497,7 @@ Partial Public Class frmMain
         pnlEditVideoButtons.Visible = bShown
     End Sub
 
-    Private Sub btPreview_Click(sender As Object, e As EventArgs) Handles btPreview.Click
+    Private Sub btPreview_Click(sender As Object, e As EventArgs) Handles btPreview.Click, PlayToolStripMenuItem.Click
         DoTryPreview()
     End Sub
 

@@ -91,9 +91,26 @@ Public Class frmRules
         If Not _rule.Advanced Then
             ' This is set after Cols.AutoWidth so that it overrides the automatic width. It scales
             ' with DPI; at 144 DPI the width is 110 * 1.5 = 165.
-            iGridRules.Cols("EQ").Width = CInt(110.0F * (Me.DeviceDpi / 96.0F)) 'An 'equals'-operator is nowhere near that wide!
+            iGridRules.Cols("EQ").Width = CInt(110.0F * (FormDpi() / 96.0F)) 'An 'equals'-operator is nowhere near that wide!
         End If
     End Sub
+
+    ''' <summary>
+    ''' Me.DeviceDpi, or 96 under Mono, whose Windows Forms lacks DeviceDpi: the missing member
+    ''' throws when the method naming it is compiled.
+    ''' </summary>
+    Private Function FormDpi() As Integer
+        Try
+            Return ReadDeviceDpi()
+        Catch ex As MissingMethodException
+            Return 96
+        End Try
+    End Function
+
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Function ReadDeviceDpi() As Integer
+        Return Me.DeviceDpi
+    End Function
 
     Private Sub btDelete_Click(sender As Object, e As EventArgs) Handles btDelete.Click
         If Not iGridRules.CurRow Is Nothing Then

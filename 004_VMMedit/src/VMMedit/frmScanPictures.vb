@@ -216,6 +216,7 @@ Public Class frmScanPictures
                 '**** Extract each rule for this file
                 For Each node As Xml.XmlElement In doc.SelectNodes("/QUAMENO/Rule")
                   Dim nodeRule As New Rule(node)
+                  nodeRule.File = oFSO.FullName
                   lstRuleXMLs.Add(node.OuterXml)
                 Next
               End If
@@ -261,7 +262,7 @@ Public Class frmScanPictures
     '**** Use the core rules for this
     Dim newRule As Rule = New Rule
     newRule.File = path
-    Dim kw() As String = path.Split("\"c)
+    Dim kw() As String = path.Split("\"c, IO.Path.DirectorySeparatorChar)
     Dim i As Integer
     ' Part 0 is the drive and the last part is the file name, so kw(i + 1) is always a folder. For
     ' C:\A\B\C\x.jpg, i runs 1 to 2. If B is a field, the rule gets B Like "C". Only the first
@@ -308,7 +309,7 @@ Public Class frmScanPictures
 
     ' A trailing backslash is added only when the text is longer than one character. The check
     ' below uses the amended text.
-    If txtSourcePath.Text.Length > 1 Then If Not txtSourcePath.Text.EndsWith("\") Then txtSourcePath.Text &= "\"
+    If txtSourcePath.Text.Length > 1 Then If Not txtSourcePath.Text.EndsWith(Path.DirectorySeparatorChar) Then txtSourcePath.Text &= Path.DirectorySeparatorChar
     sCheckPath = txtSourcePath.Text
     If sCheckPath = "" Then
       bSourceOnline = False

@@ -276,8 +276,8 @@ Public Class frmScanVideos
     Private Sub CheckSourcePath()
         ' Paths longer than one character get a trailing backslash, so the text compares equal to
         ' FolderBrowser.SelectedPath set below.
-        If txtSourcePath.Text.Length > 1 AndAlso Not txtSourcePath.Text.EndsWith("\") Then
-            txtSourcePath.Text = txtSourcePath.Text & "\"
+        If txtSourcePath.Text.Length > 1 AndAlso Not txtSourcePath.Text.EndsWith(Path.DirectorySeparatorChar) Then
+            txtSourcePath.Text = txtSourcePath.Text & Path.DirectorySeparatorChar
         End If
 
         Dim sPath As String = txtSourcePath.Text

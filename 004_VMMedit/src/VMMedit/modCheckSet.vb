@@ -120,7 +120,7 @@ Module modCheckSet
 
                 ' blank2010.mdb must sit beside the executable. If it is missing the copy throws
                 ' and the Catch cleans up.
-                File.Copy(My.Application.Info.DirectoryPath & "\blank2010.mdb", sTempPath)
+                File.Copy(Path.Combine(My.Application.Info.DirectoryPath, "blank2010.mdb"), sTempPath)
                 DoMakeTables(sTempPath)
 
                 File.Move(sTempPath, sPath)

@@ -112,8 +112,8 @@ Module modTasks
     Public Function BuildFullPath(ByVal sPath As String, ByVal sFile As String) As String
         ' For example, "D:\Video" and "a.avi" give "D:\Video\a.avi", and a trailing backslash is
         ' not doubled.
-        If Not sPath.EndsWith("\") Then
-            sPath &= "\"
+        If Not sPath.EndsWith(IO.Path.DirectorySeparatorChar) Then
+            sPath &= IO.Path.DirectorySeparatorChar
         End If
         Return sPath & sFile
     End Function
