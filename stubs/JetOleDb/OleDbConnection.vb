@@ -55,8 +55,11 @@ Namespace Global.System.Data.OleDb
             _conn.Open()
         End Sub
 
+        ''' <summary>
+        ''' The next Open reads the connection string again, as Jet does.
+        ''' </summary>
         Public Sub Close() Implements IDbConnection.Close
-            If _conn IsNot Nothing Then _conn.Close()
+            Dispose()
         End Sub
 
         Public Function CreateCommand() As OleDbCommand
