@@ -57,6 +57,8 @@ Public Class frmMain
         Me.LockSave()
         PrepareGridFiles()
 
+        ' Mono leaves the text box inside a fixed-size tool strip item at no width.
+        Me.txtSourcePath.TextBox.Size = Me.txtSourcePath.Size
         Me.txtSourcePath.Text = "c:\amps\"
         PopulateFileList(Me.txtSourcePath.Text)
 
