@@ -3,7 +3,10 @@
 // project's callers use (001 frmMetaDataExplorer, 002 frmMain, 004's VB editor). Rows, columns and
 // cells live in the classes below; a DataGridView in virtual mode draws them and takes the user's
 // clicks, selections, sorting and edits. Column keys are matched without regard to case.
-// Grouping by the user is not offered: GroupObject.Count stays 0 and no group rows are made.
+// Grouping: with the group box shown (a strip above the rows), a column header dragged onto it
+// groups the rows by that column: they are ordered by the grouped columns and an AutoGroupRow row
+// (Level = its depth, RowTextCell = the group's value) goes above each group, whose rows then have
+// Level = the number of grouped columns. A click on a column in the box takes it out again.
 // Under Mono this uses only what Mono's Windows Forms has (no DPI members, no Windows DLL calls).
 using System;
 using System.Collections;
@@ -18,7 +21,7 @@ namespace TenTec.Windows.iGridLib
 {
     // GoFirstRow is 6: 004 frmMain.5.vb passes CType(6, iGActions) to get a current row.
     public enum iGActions { RowUp, RowDown, PgUp, PgDn, GoNextRow, CurRowFirst, GoFirstRow = 6, DeselectAllRows, UnselectAllRows, EndEdit, ColBestFit }
-    public enum iGRowType { Normal, AutoGroupRow, Total }
+    public enum iGRowType { Normal, AutoGroupRow }
     [Flags] public enum iGCellTypeFlags { DropDownList = 1 }
     // 0, the default, commits the new value.
     public enum iGEditResult { Cancel = 1 }
@@ -110,9 +113,29 @@ namespace TenTec.Windows.iGridLib
     public class iGRowTextCol { public iGCellStyle CellStyle { get; set; } }
     public class iGTreeLines { public Color Color { get; set; } }
     public class iGScrollBarSettings { public double Opacity { get; set; } }
-    // Nothing is drawn for the group box, so it takes no height.
-    public class iGGroupBox { public bool Visible { get; set; } public int Height { get { return 0; } } }
-    public class iGGroupObject { public int Count { get { return 0; } } }
+    /// <summary>The strip above the rows that shows the grouped columns; it takes height only when shown.</summary>
+    public class iGGroupBox
+    {
+        internal iGrid Grid;
+        bool _visible;
+        public bool Visible { get { return _visible; } set { _visible = value; Grid.Box.Visible = value; } }
+        public int Height { get { return _visible ? Grid.Box.Height : 0; } }
+    }
+    /// <summary>The grouped columns, outermost first. Adding or removing one groups the rows anew.</summary>
+    public class iGGroupObject
+    {
+        internal iGrid Grid;
+        internal readonly List<iGCol> Cols = new List<iGCol>();
+        public int Count { get { return Cols.Count; } }
+        public void Add(string colKey)
+        {
+            iGCol col = Grid.Cols[colKey];
+            if (Cols.Contains(col)) return;
+            Cols.Add(col);
+            Grid.Regroup();
+        }
+        internal void Remove(iGCol col) { Cols.Remove(col); Grid.Regroup(); }
+    }
 
     /// <summary>The column layout as a string: "key|visible|width" per column, in display order, joined by ";".</summary>
     public class iGLayoutObject
@@ -172,9 +195,11 @@ namespace TenTec.Windows.iGridLib
         {
             get
             {
-                if (_value == null || _value is DBNull) return "";
                 string fmt = _style?.FormatString ?? _col?.CellStyle.FormatString;
                 IFormatProvider fp = _style?.FormatProvider ?? _col?.CellStyle.FormatProvider;
+                // An empty value is "" unless the column's formatter gives it a text (004 shows "No").
+                if (_value == null || _value is DBNull)
+                    return (fp?.GetFormat(typeof(ICustomFormatter)) as ICustomFormatter)?.Format(null, _value, fp) ?? "";
                 if (fmt != null) return string.Format(fp, fmt, _value);
                 return Convert.ToString(_value, fp);
             }
@@ -200,7 +225,7 @@ namespace TenTec.Windows.iGridLib
         public int Width { get { return _width; } set { _width = value; Grid?.Changed(true); } }
         public iGCellStyle CellStyle { get; } = new iGCellStyle();
         public iGSortType SortType { get; set; }
-        public bool AllowGrouping { get; set; }
+        public bool AllowGrouping { get; set; } = true;
         internal int Index { get { return Grid.Cols.IndexOf(this); } }
 
         /// <summary>Sets the width that fits the header and every row's text.</summary>
@@ -222,7 +247,7 @@ namespace TenTec.Windows.iGridLib
         public iGCol Add() { var c = new iGCol { Grid = _grid, Order = _cols.Count }; _cols.Add(c); _grid.Changed(true); return c; }
         public iGCol Add(string key, string text) { iGCol c = Add(); c.Key = key; c.Text = text; return c; }
         public void AddRange(int count) { for (int i = 0; i < count; i++) Add(); }
-        public void Clear() { _cols.Clear(); _grid.Changed(true); }
+        public void Clear() { _cols.Clear(); _grid.GroupObject.Cols.Clear(); _grid.RefreshGroupBox(); _grid.Changed(true); }
         public void AutoWidth() { foreach (iGCol c in _cols) c.AutoWidth(); }
         public int Count { get { return _cols.Count; } }
         public iGCol this[int index] { get { return _cols[index]; } }
@@ -253,6 +278,8 @@ namespace TenTec.Windows.iGridLib
         internal iGrid Grid;
         internal int RowIndex;
         internal bool IsSelected;
+        internal iGRowType RowType;
+        internal int GroupLevel;
         bool _visible = true;
         int _height;
         internal iGRow(iGrid grid) { Grid = grid; Cells = new iGRowCellCollection(this); RowTextCell = new iGCell(this, null); }
@@ -260,8 +287,9 @@ namespace TenTec.Windows.iGridLib
         public iGCell RowTextCell { get; }
         public int Index { get { return RowIndex; } }
         public object Tag { get; set; }
-        public iGRowType Type { get { return iGRowType.Normal; } }
-        public int Level { get { return 0; } }
+        public iGRowType Type { get { return RowType; } }
+        /// <summary>A group row's depth (0 outermost); a normal row is one level below the deepest group.</summary>
+        public int Level { get { return RowType == iGRowType.Normal ? Grid.GroupObject.Count : GroupLevel; } }
         public bool Visible { get { return _visible; } set { _visible = value; Grid.Changed(true); } }
         public bool Selected { get { return IsSelected; } set { IsSelected = value; Grid.Changed(false); } }
         public int Height { get { return _height; } set { _height = value; Grid.Changed(true); } }
@@ -283,6 +311,9 @@ namespace TenTec.Windows.iGridLib
         {
             iGRow r = List[index];
             List.RemoveAt(index);
+            // Group rows left with no rows under them go too.
+            for (int i = List.Count - 1; i >= 0; i--)
+                if (List[i].Type != iGRowType.Normal && (i == List.Count - 1 || List[i + 1].Level <= List[i].Level)) List.RemoveAt(i);
             Renumber();
             _grid.Changed(true);
             if (r == _grid.CurRow) _grid.SetCurRow(List.Count == 0 ? null : List[Math.Min(index, List.Count - 1)], false);
@@ -313,6 +344,9 @@ namespace TenTec.Windows.iGridLib
     public class iGrid : Control, ISupportInitialize
     {
         internal readonly DataGridView View;
+        internal readonly FlowLayoutPanel Box;
+        iGCol _dragCol;
+        Font _bold;
         List<iGRow> _shown = new List<iGRow>();
         iGRow _cur;
         int _updates;
@@ -331,7 +365,9 @@ namespace TenTec.Windows.iGridLib
                 SelectionMode = DataGridViewSelectionMode.CellSelect, BackgroundColor = SystemColors.Window,
                 ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing,
             };
+            Box = new FlowLayoutPanel { Dock = DockStyle.Top, Height = 30, Padding = new Padding(2), BackColor = SystemColors.ControlDark, Visible = false };
             Controls.Add(View);
+            Controls.Add(Box);
             Cols = new iGColCollection(this);
             Rows = new iGRowCollection(this);
             Cells = new iGCellCollection(this);
@@ -340,8 +376,18 @@ namespace TenTec.Windows.iGridLib
             Header = new iGHeader { Grid = this };
             RowHeader = new iGRowHeader { Grid = this };
             LayoutObject = new iGLayoutObject { Grid = this };
+            GroupBox = new iGGroupBox { Grid = this };
+            GroupObject = new iGGroupObject { Grid = this };
+            RefreshGroupBox();
 
-            View.CellValueNeeded += (s, e) => { if (e.RowIndex < _shown.Count && e.ColumnIndex < Cols.Count) e.Value = _shown[e.RowIndex].Cells[e.ColumnIndex].Text; };
+            View.CellValueNeeded += (s, e) =>
+            {
+                if (e.RowIndex >= _shown.Count || e.ColumnIndex >= Cols.Count) return;
+                iGRow row = _shown[e.RowIndex];
+                // A group row shows its text, indented by its level, in the first column shown.
+                if (row.Type == iGRowType.Normal) e.Value = row.Cells[e.ColumnIndex].Text;
+                else if (e.ColumnIndex == View.Columns.Cast<DataGridViewColumn>().Where(c => c.Visible).OrderBy(c => c.DisplayIndex).FirstOrDefault()?.Index) e.Value = new string(' ', 4 * row.Level) + row.RowTextCell.Text;
+            };
             View.CellFormatting += View_CellFormatting;
             View.CurrentCellChanged += (s, e) =>
             {
@@ -371,6 +417,18 @@ namespace TenTec.Windows.iGridLib
             View.Click += (s, e) => OnClick(e);
             View.DoubleClick += (s, e) => OnDoubleClick(e);
             View.KeyDown += (s, e) => OnKeyDown(e);
+            // A column header dragged onto the group box groups the rows by that column.
+            View.MouseDown += (s, e) =>
+            {
+                DataGridView.HitTestInfo h = View.HitTest(e.X, e.Y);
+                _dragCol = e.Button == MouseButtons.Left && h.Type == DataGridViewHitTestType.ColumnHeader && Cols[h.ColumnIndex].AllowGrouping ? Cols[h.ColumnIndex] : null;
+            };
+            View.MouseUp += (s, e) =>
+            {
+                iGCol col = _dragCol;
+                _dragCol = null;
+                if (col != null && Box.Visible && Box.ClientRectangle.Contains(Box.PointToClient(View.PointToScreen(e.Location)))) GroupObject.Add(col.Key);
+            };
         }
 
         public iGColCollection Cols { get; }
@@ -385,8 +443,8 @@ namespace TenTec.Windows.iGridLib
         public iGCol TreeCol { get; set; }
         public iGTreeLines TreeLines { get; } = new iGTreeLines();
         public iGScrollBarSettings ScrollBarSettings { get; } = new iGScrollBarSettings();
-        public iGGroupBox GroupBox { get; } = new iGGroupBox();
-        public iGGroupObject GroupObject { get; } = new iGGroupObject();
+        public iGGroupBox GroupBox { get; }
+        public iGGroupObject GroupObject { get; }
         public iGLayoutObject LayoutObject { get; }
         public iGSelectedRowsCollection SelectedRows { get { return new iGSelectedRowsCollection(Rows.Where(r => r.IsSelected)); } }
 
@@ -419,9 +477,7 @@ namespace TenTec.Windows.iGridLib
 
         public event iGCurRowChangedEventHandler CurRowChanged;
         public event EventHandler SelectionChanged;
-#pragma warning disable CS0067 // raised after grouping, which this stand-in does not offer
         public event EventHandler AfterContentsGrouped;
-#pragma warning restore CS0067
         public event iGRequestEditEventHandler RequestEdit;
         public event iGBeforeCommitEditEventHandler BeforeCommitEdit;
         public event iGAfterCommitEditEventHandler AfterCommitEdit;
@@ -506,6 +562,55 @@ namespace TenTec.Windows.iGridLib
                 }
             }
             finally { EndUpdate(); }
+            if (GroupObject.Count > 0) Regroup();
+        }
+
+        /// <summary>Orders the normal rows by the grouped columns and puts a group row above each
+        /// group and subgroup, then raises AfterContentsGrouped.</summary>
+        internal void Regroup()
+        {
+            List<iGCol> groups = GroupObject.Cols;
+            IEnumerable<iGRow> rows = Rows.List.Where(r => r.Type == iGRowType.Normal);
+            if (groups.Count > 0)
+                rows = rows.OrderBy(r => r, Comparer<iGRow>.Create((a, b) =>
+                    groups.Select(c => CompareValues(a.Cells.Get(c).Value, b.Cells.Get(c).Value)).FirstOrDefault(n => n != 0)));
+            var list = new List<iGRow>();
+            iGRow prev = null;
+            foreach (iGRow r in rows.ToList())
+            {
+                // The first grouped column whose value differs from the row before starts new groups from that level down.
+                int k = 0;
+                while (prev != null && k < groups.Count && CompareValues(prev.Cells.Get(groups[k]).Value, r.Cells.Get(groups[k]).Value) == 0) k++;
+                for (; k < groups.Count; k++)
+                {
+                    var g = new iGRow(this) { RowType = iGRowType.AutoGroupRow, GroupLevel = k };
+                    g.RowTextCell.Value = r.Cells.Get(groups[k]).Text;
+                    list.Add(g);
+                }
+                list.Add(r);
+                prev = r;
+            }
+            Rows.List.Clear();
+            Rows.List.AddRange(list);
+            Rows.Renumber();
+            if (_cur != null && !list.Contains(_cur)) SetCurRow(null, false);
+            RefreshGroupBox();
+            Changed(true);
+            AfterContentsGrouped?.Invoke(this, EventArgs.Empty);
+        }
+
+        /// <summary>The group box lists the grouped columns; a click on one takes it out.</summary>
+        internal void RefreshGroupBox()
+        {
+            Box.Controls.Clear();
+            if (GroupObject.Count == 0)
+                Box.Controls.Add(new Label { Text = "Drag a column header here to group by that column", AutoSize = true, ForeColor = SystemColors.ControlLightLight, Margin = new Padding(4, 6, 4, 0) });
+            foreach (iGCol c in GroupObject.Cols)
+            {
+                var b = new Button { Text = Convert.ToString(c.Text) + "  \u00d7", AutoSize = true, FlatStyle = FlatStyle.Flat, BackColor = SystemColors.Control, Margin = new Padding(2) };
+                b.Click += (s, e) => GroupObject.Remove(c);
+                Box.Controls.Add(b);
+            }
         }
 
         void Sort(iGCol col)
@@ -513,10 +618,12 @@ namespace TenTec.Windows.iGridLib
             _sortDesc = col == _sortCol && !_sortDesc;
             _sortCol = col;
             Comparison<iGRow> cmp = (a, b) => CompareValues(a.Cells.Get(col).Value, b.Cells.Get(col).Value);
-            var sorted = Rows.List.OrderBy(r => r, Comparer<iGRow>.Create(_sortDesc ? (a, b) => cmp(b, a) : cmp)).ToList();
+            var sorted = Rows.List.Where(r => r.Type == iGRowType.Normal).OrderBy(r => r, Comparer<iGRow>.Create(_sortDesc ? (a, b) => cmp(b, a) : cmp)).ToList();
             Rows.List.Clear();
             Rows.List.AddRange(sorted);
             Rows.Renumber();
+            // Grouped rows are sorted within their groups.
+            if (GroupObject.Count > 0) Regroup();
             Changed(true);
         }
 
@@ -541,6 +648,7 @@ namespace TenTec.Windows.iGridLib
         {
             iGRow row = _shown[e.RowIndex];
             iGCol col = Cols[e.ColumnIndex];
+            if (row.Type != iGRowType.Normal) { e.Cancel = true; return; }
             var a = new iGRequestEditEventArgs(e.ColumnIndex);
             RequestEdit?.Invoke(this, a);
             if (!a.DoDefault) { e.Cancel = true; return; }
@@ -562,6 +670,12 @@ namespace TenTec.Windows.iGridLib
         {
             if (e.RowIndex < 0 || e.RowIndex >= _shown.Count || e.ColumnIndex >= Cols.Count) return;
             iGRow row = _shown[e.RowIndex];
+            if (row.Type != iGRowType.Normal)
+            {
+                e.CellStyle.BackColor = SystemColors.Control;
+                e.CellStyle.Font = _bold ?? (_bold = new Font(View.Font, FontStyle.Bold));
+                return;
+            }
             Color back = e.RowIndex % 2 == 0 ? BackColorOddRows : BackColorEvenRows;
             if (CellDynamicFormatting != null)
             {

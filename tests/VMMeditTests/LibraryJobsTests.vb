@@ -114,13 +114,6 @@ Public Class LibraryJobsTests
         Return r
     End Function
 
-    ''' <summary>Rows read as pictures (video_length 0), reloaded into the grid.</summary>
-    Private Shared Sub AsPictures(ed As Editor)
-        Editor.Sql(Editor.DB2026, "update quamenoMedia set video_length=0")
-        ed.Frm.DoCheckSetData()
-        Editor.Pump(Function() False, 300)
-    End Sub
-
     <Fact>
     Public Sub MediaScannerAddsEachPictureWithItsRule()
         Editor.OnUi(Sub()
@@ -269,7 +262,6 @@ Public Class LibraryJobsTests
         Editor.OnUi(Sub()
                         Using ed As New Editor
                             Dim sPics As String = StartWithPictures(ed)
-                            AsPictures(ed)
                             Click(ed, "mnuFileSaveRules")
 
                             Assert.Contains(ed.Shown, Function(s) s.Contains("Media Display Rules Saved"))
@@ -424,9 +416,8 @@ Public Class LibraryJobsTests
     Public Sub PicturePreviewShowsThePictureOrABlankImage()
         Editor.OnUi(Sub()
                         Using ed As New Editor
-                            Dim sPics As String = StartWithPictures(ed)
                             AppSettings("bSideBar") = True
-                            AsPictures(ed)
+                            Dim sPics As String = StartWithPictures(ed)
                             Dim picLoad As PictureBox = DirectCast(ed.Part("picLoad"), PictureBox)
                             Row(ed, "gold.jpg")
                             Assert.Equal(New Size(8, 6), picLoad.Image.Size)

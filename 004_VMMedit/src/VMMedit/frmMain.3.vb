@@ -245,7 +245,7 @@ Namespace VMMedit
                                 subCount += 1
                                 iVisibleRows += 1
                             End If
-                        Case iGRowType.Total
+                        Case iGRowType.AutoGroupRow
                             ' A deepest-level total adds its visible children to every level. Each
                             ' total then shows its count, for example "Tag  (3) ", and resets the
                             ' counter for its own level.
