@@ -14,6 +14,19 @@ namespace VMMSHOWTests
             return false;
         }
 
+        // The transmitter the launcher started stops, so its position reader doesn't take the
+        // position records of the transmitter tests.
+        private static void StopTransmitter()
+        {
+            frmTransmitMain tx = ModuleSend.fTransmitMain;
+            System.Reflection.BindingFlags any = System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic;
+            ((System.Threading.Timer)typeof(frmTransmitMain).GetField("_resendTimer", any).GetValue(tx))?.Dispose();
+            System.Threading.Thread reader = (System.Threading.Thread)typeof(frmTransmitMain).GetField("_posThread", any).GetValue(tx);
+            reader?.Abort();
+            reader?.Join(5000);
+            Ui.Run(() => tx.Dispose());
+        }
+
         [Fact]
         public void LocalStartsTheTransmitterInTheTrayAndTheSetupWindow()
         {
@@ -34,6 +47,7 @@ namespace VMMSHOWTests
             Assert.True(Module1.fStartupForm.Visible);
             Assert.Equal("2 image rules", Module1.fStartupForm.lblRulesStatus.Text);
             Ui.Run(() => { Module1.fStartupForm.Hide(); start.Dispose(); });
+            StopTransmitter();
         }
 
         [Fact]
@@ -53,6 +67,7 @@ namespace VMMSHOWTests
             Assert.True(ModuleSend.fTransmitMain.Visible);
             Assert.Null(Module1.fStartupForm);
             Ui.Run(() => { ModuleSend.fTransmitMain.Hide(); start.Dispose(); });
+            StopTransmitter();
         }
 
         [Fact]

@@ -262,7 +262,6 @@ namespace VMMSHOWTests
                 Assert.NotNull(Received(rx, e => e.GetAttribute("State") == "stop"));
                 var sw = System.Diagnostics.Stopwatch.StartNew();
                 Assert.NotNull(Received(rx, e => e.GetAttribute("State") == "stop" && sw.ElapsedMilliseconds > 800, 3000));
-                while (Received(rx, e => true, 300) != null) { } // what was already on its way
                 tx.Call("RebroadcastSong");
                 Assert.Null(Received(rx, Again, 1000));
             }
