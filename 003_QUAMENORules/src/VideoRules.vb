@@ -8,7 +8,7 @@ Public Class VideoRules
     Private dtRulesStamp As DateTime
     Dim doc As XmlDocument = Nothing
 
-    Private _vVal As New List(Of Rule)
+    Protected _vVal As New List(Of Rule)
 
     Public ReadOnly Property SkippedRows() As Integer
         Get
@@ -76,7 +76,7 @@ Public Class VideoRules
     ''' <summary>
     ''' Dropped files are hidden from GetRules only, never from GetAllRules.
     ''' </summary>
-    Private ReadOnly _dropped As New DroppedFiles
+    Protected ReadOnly _dropped As New DroppedFiles
 
     Public Sub DropFile(path As String)
         _dropped.Add(path)
