@@ -135,6 +135,8 @@ Public Class frmMain
             Try
                 ' LoadFile replaces the text and raises TextChanged, which marks the document
                 ' dirty. LockSave must run after the load to undo that.
+                ' Mono's LoadFile takes any content as text; Windows refuses a file that isn't RTF.
+                If Not IO.File.ReadAllText(sActivePath).StartsWith("{\rtf", StringComparison.Ordinal) Then Throw New ArgumentException("File format is not valid.")
                 Me.rText1.LoadFile(sActivePath)
                 bLoadClean = True
             Catch ex As Exception
@@ -318,6 +320,8 @@ Public Class frmMain
             If IO.File.Exists(sActivePath) Then
 
                 Try
+                    ' Mono's LoadFile takes any content as text; Windows refuses a file that isn't RTF.
+                    If Not IO.File.ReadAllText(sActivePath).StartsWith("{\rtf", StringComparison.Ordinal) Then Throw New ArgumentException("File format is not valid.")
                     Me.rText1.LoadFile(sActivePath)
                     Me.bLoadClean = True
                 Catch ex As Exception

@@ -6,6 +6,7 @@ Public Class frmMainTests
 
     Private Const RTF_A As String = "{\rtf1\ansi{\fonttbl{\f0 DejaVu Sans;}}\f0\fs24 Hello one\par}"
     Private Const RTF_B As String = "{\rtf1\ansi{\fonttbl{\f0 DejaVu Sans;}}\f0\fs24 Second file\par}"
+    Private Const NOT_RTF As String = "Plain lyrics, not RTF" & vbCrLf & "second line"
 
     ''' <summary>Runs the test body on its own STA thread, as a WinForms program runs.</summary>
     Private Shared Sub OnUi(body As Action)
@@ -132,13 +133,14 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub BatchSetFontDoesNotWriteAListedFileThatIsGone()
+    Public Sub BatchSetFontDoesNotWriteAListedFileThatIsGoneOrNotRtf()
         OnUi(Sub()
-                 Dim dir = MakeFolder("a.rtf", RTF_A, "b.rtf", RTF_B)
+                 Dim dir = MakeFolder("a.rtf", RTF_A, "b.rtf", RTF_B, "broken.rtf", NOT_RTF)
                  Using frm = OpenFolder(dir)
                      IO.File.Delete(IO.Path.Combine(dir, "b.rtf"))
                      BatchFont(frm, New Font("DejaVu Serif", 14))
                      Assert.False(IO.File.Exists(IO.Path.Combine(dir, "b.rtf")))
+                     Assert.Equal(NOT_RTF, IO.File.ReadAllText(IO.Path.Combine(dir, "broken.rtf")))
                  End Using
              End Sub)
     End Sub
@@ -158,7 +160,7 @@ Public Class frmMainTests
     <Fact>
     Public Sub SaveWritesNothingAfterALoadError()
         OnUi(Sub()
-                 Dim dir = MakeFolder("a.rtf", RTF_A, "b.rtf", RTF_B)
+                 Dim dir = MakeFolder("a.rtf", RTF_A, "b.rtf", RTF_B, "broken.rtf", NOT_RTF)
                  Using frm = OpenFolder(dir)
                      PickRow(frm, "a.rtf")
                      IO.File.Delete(IO.Path.Combine(dir, "b.rtf"))
@@ -166,6 +168,10 @@ Public Class frmMainTests
                      CType(Part(frm, "rText1"), RichTextBox).SelectedText = "typed"
                      PressCtrlS(frm)
                      Assert.False(IO.File.Exists(IO.Path.Combine(dir, "b.rtf")))
+                     PickRow(frm, "broken.rtf")
+                     CType(Part(frm, "rText1"), RichTextBox).SelectedText = "typed"
+                     PressCtrlS(frm)
+                     Assert.Equal(NOT_RTF, IO.File.ReadAllText(IO.Path.Combine(dir, "broken.rtf")))
                  End Using
              End Sub)
     End Sub
