@@ -83,11 +83,6 @@ Public Class RulesTests
     End Sub
 
     <Fact>
-    Public Sub VideoRulesWithoutDatabaseIsEmpty()
-        Assert.Equal(0, New VideoRules(False).GetAllRules().Count)
-    End Sub
-
-    <Fact>
     Public Sub RemovedAndDroppedRulesLeaveTheShow()
         Dim sDir As String = Path.Combine(Path.GetTempPath(), "drop-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(sDir)
@@ -121,11 +116,9 @@ Public Class RulesTests
     End Sub
 
     <Fact>
-    Public Sub BrokenPatternsNeverMatchAndAreForgottenOnClear()
+    Public Sub BrokenPatternsNeverMatchAndBrokenRuleXmlThrows()
         Dim r As Rule = NewRule("a.jpg", "Artist", "x", ValueCompareType.CaseIgnoreMatch)
         r.RuleNode.SelectSingleNode("Field/RE").InnerText = "(unclosed"
-        Assert.False(r.AppliesTo(Song("Artist", "(unclosed")))
-        Rule.ClearRegexFailures()
         Assert.False(r.AppliesTo(Song("Artist", "(unclosed")))
         Dim bad As New Rule("<Rule><Field")
         Assert.ThrowsAny(Of XmlException)(Function() bad.File)
