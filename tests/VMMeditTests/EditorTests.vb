@@ -9,7 +9,7 @@ Imports VMMedit
 ''' <summary>
 ''' Starts the editor as the program does (New frmMain, shown), in a working folder that stands
 ''' for drive C: and holds C:\AMPS\quameno\xml\MetaData.xml. Messages the program shows are
-''' answered by a timer and kept in Shown.
+''' answered by a timer and kept in Shown, or handed to the act that WhenShown gave for them.
 ''' </summary>
 Public Class Editor
     Implements IDisposable
@@ -20,10 +20,14 @@ Public Class Editor
     Public Frm As frmMain
     Private ReadOnly sOldDir As String = Environment.CurrentDirectory
     Private WithEvents tmrAnswer As Timer
+    Private ReadOnly acts As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private ReadOnly claimed As New Dictionary(Of Form, Action(Of Form))
+    Private failure As Exception
 
     Public Const DB2026 As String = "C:\AMPS\database\quameno\quameno2026.mdb"
     Public Const DB2020 As String = "C:\AMPS\database\quameno\quameno2020.mdb"
     Private Shared ReadOnly asm As Assembly = GetType(frmMain).Assembly
+    Private Const ANY_MEMBER As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
 
     Public Sub New()
         Directory.CreateDirectory(Dir)
@@ -84,14 +88,43 @@ Public Class Editor
         tmrAnswer = New Timer With {.Interval = 50}
         tmrAnswer.Start()
         Frm = New frmMain
+        ' The program's main form is its default instance (My.Forms.frmMain), which the dialogs name.
+        Dim forms As Object = asm.GetType("My.MyProject").GetProperty("Forms", ANY_MEMBER).GetValue(Nothing)
+        forms.GetType().GetField("m_frmMain", ANY_MEMBER).SetValue(forms, Frm)
         Frm.Show()
         Pump(Function() CBool(GetShared("modCommon", "bLoadingDone")))
         Pump(Function() Not CBool(Field("bWorkerBusy")), 300)
     End Sub
 
+    ''' <summary>
+    ''' Acts on the next dialog of type T that opens, in place of Answer, then closes it if still
+    ''' open. act runs from the dialog's own message loop, so the dialogs it opens are answered too.
+    ''' </summary>
+    Public Sub WhenShown(Of T As Form)(act As Action(Of T))
+        acts.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) act(DirectCast(f, T))))
+    End Sub
+
     Private Sub tmrAnswer_Tick(sender As Object, e As EventArgs) Handles tmrAnswer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f.Modal AndAlso f.Visible Then
+            If Not f.Modal OrElse Not f.Visible Then Continue For
+            Dim act As Action(Of Form) = Nothing
+            Dim i As Integer = acts.FindIndex(Function(a) a.Key.IsInstanceOfType(f))
+            If claimed.TryGetValue(f, act) Then
+                ' Acted on at the tick after the one that first found it, once it runs.
+                If act Is Nothing Then Continue For
+                claimed(f) = Nothing
+                f.BeginInvoke(New Action(Sub()
+                                             Try
+                                                 act(f)
+                                             Catch ex As Exception
+                                                 If failure Is Nothing Then failure = ex
+                                             End Try
+                                             If Not f.IsDisposed AndAlso f.Visible Then f.Close()
+                                         End Sub))
+            ElseIf i >= 0 Then
+                claimed(f) = acts(i).Value
+                acts.RemoveAt(i)
+            Else
                 Shown.Add(f.Text & ": " & String.Join(" ", AllText(f)))
                 f.DialogResult = Answer
             End If
@@ -118,9 +151,25 @@ Public Class Editor
 
     ''' <summary>A Friend part of the main form (control or field), by name.</summary>
     Public Function Part(name As String) As Object
-        Dim p As PropertyInfo = GetType(frmMain).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance)
-        If p IsNot Nothing Then Return p.GetValue(Frm)
-        Return Field(name)
+        Return Part(Frm, name)
+    End Function
+
+    ''' <summary>A control or field of a form or other object, by name (Friend and Private ones too).</summary>
+    Public Shared Function Part(owner As Object, name As String) As Object
+        Dim t As Type = owner.GetType()
+        While t IsNot Nothing
+            Dim p As PropertyInfo = t.GetProperty(name, ANY_MEMBER Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(owner)
+            Dim f As FieldInfo = t.GetField(name, ANY_MEMBER Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(owner)
+            t = t.BaseType
+        End While
+        Throw New MissingMemberException(owner.GetType().Name, name)
+    End Function
+
+    ''' <summary>Calls a method of an object by name, Protected and Private ones too (OnKeyDown, OnMouseDown...).</summary>
+    Public Shared Function Invoke(owner As Object, method As String, ParamArray args As Object()) As Object
+        Return owner.GetType().GetMethods(ANY_MEMBER).First(Function(m) m.Name = method AndAlso m.GetParameters().Length = args.Length).Invoke(owner, args)
     End Function
 
     Private Function Field(name As String) As Object
@@ -140,7 +189,15 @@ Public Class Editor
 
     ''' <summary>Clicks a menu item of the main form, as the user's click does.</summary>
     Public Sub Click(item As String)
-        GetType(ToolStripItem).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Part(item), {EventArgs.Empty})
+        Click(Frm, item)
+    End Sub
+
+    ''' <summary>Clicks a button or menu item of a form, as the user's click does, and lets the program run on.</summary>
+    Public Shared Sub Click(owner As Object, name As String)
+        Dim c As Object = Part(owner, name)
+        ' A mouse click raises OnClick also on buttons that take no focus (UltraButton.AcceptsFocus False).
+        If TypeOf c Is ToolStripItem Then DirectCast(c, ToolStripItem).PerformClick() Else Invoke(c, "OnClick", EventArgs.Empty)
+        Pump(Function() False, 50)
     End Sub
 
     ''' <summary>Types into one of the filter boxes and waits for the filter to finish.</summary>
@@ -194,6 +251,8 @@ Public Class Editor
             Directory.Delete(Dir, True)
         Catch
         End Try
+        ' What failed in a dialog's act fails the test.
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 End Class
 

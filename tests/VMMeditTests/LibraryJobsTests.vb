@@ -33,13 +33,6 @@ Public Class LibraryJobsTests
         ed.Answer = DialogResult.OK
     End Sub
 
-    ''' <summary>Starts the editor with its main form as the program's own (My.Forms.frmMain), which the dialogs name.</summary>
-    Private Shared Sub Start(ed As Editor)
-        ed.Start()
-        Dim forms As Object = GetType(frmMain).Assembly.GetType("My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Nothing)
-        forms.GetType().GetField("m_frmMain", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).SetValue(forms, ed.Frm)
-    End Sub
-
     ''' <summary>The program's My.Settings.</summary>
     Private Shared Function AppSettings() As Configuration.ApplicationSettingsBase
         Return GetType(frmMain).Assembly.GetType("My.MySettings").GetProperty("Default", BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
@@ -77,7 +70,7 @@ Public Class LibraryJobsTests
         Dim sPics As String = Path.Combine(ed.Dir, "Pics")
         Picture(Path.Combine(sPics, "Artist", "Abba", "gold.jpg"))
         Picture(Path.Combine(sPics, "live.png"), ImageFormat.Png)
-        Start(ed)
+        ed.Start()
         Scan(ed, sPics)
         Return sPics
     End Function
@@ -122,7 +115,7 @@ Public Class LibraryJobsTests
                             Picture(Path.Combine(sPics, "Artist", "Abba", "gold.jpg"))
                             Picture(Path.Combine(sPics, "live.png"), ImageFormat.Png)
                             File.WriteAllText(Path.Combine(sPics, "notes.txt"), "x")
-                            Start(ed)
+                            ed.Start()
 
                             Assert.Equal("2 new files", Scan(ed, sPics))
                             Assert.Equal({"gold.jpg", "live.png"}, ed.VisibleFileNames())
@@ -386,7 +379,7 @@ Public Class LibraryJobsTests
     Public Sub PreferencesAreSavedAndApplied()
         Editor.OnUi(Sub()
                         Using ed As New Editor
-                            Start(ed)
+                            ed.Start()
                             WithDialogs(ed, Sub(f)
                                                 Ctl(Of CheckBox)(f, "chkExitPrompt").Checked = False
                                                 Ctl(Of CheckBox)(f, "chkCustomRowColor").Checked = True
@@ -405,7 +398,7 @@ Public Class LibraryJobsTests
     Public Sub HelpAboutShowsTheAboutBox()
         Editor.OnUi(Sub()
                         Using ed As New Editor
-                            Start(ed)
+                            ed.Start()
                             Click(ed, "mnuHelpAbout")
                             Assert.Contains(ed.Shown, Function(s) s.StartsWith("About "))
                         End Using
