@@ -18,7 +18,7 @@ Module modPictures
     ' Make it 20 X 20 pixels so that it doesnt use much memory.
     Public Sub MakeEmptyImages()
         ' create an empty placeholder for the newImage. This will be overwritten when the "New" image is set
-        Dim bEmpty As New Bitmap(20, 20, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Dim bEmpty As New Bitmap(20, 20, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         Dim g As Graphics = Graphics.FromImage(bEmpty)
 
         g.Clear(Color.Black)
@@ -35,7 +35,7 @@ Module modPictures
         ' A Bitmap cannot be 0 by 0, so a missing image or a non-positive size yields a black
         ' placeholder at least 1 by 1.
         If control.Image Is Nothing OrElse width <= 0 OrElse height <= 0 Then
-            Dim emptyBmp As New Bitmap(System.Math.Max(width, 1), System.Math.Max(height, 1), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+            Dim emptyBmp As New Bitmap(System.Math.Max(width, 1), System.Math.Max(height, 1), System.Drawing.Imaging.PixelFormat.Format32bppArgb)
             Using g As Graphics = Graphics.FromImage(emptyBmp)
                 g.Clear(Color.Black)
             End Using
@@ -80,7 +80,8 @@ Module modPictures
         Dim nDestHeight As Integer = (nImageY * nScale)
 
         ' create the new bitmap - this is what the paint routine will use.
-        Dim dstImage As New Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        ' 32 bpp, as Mono's libgdiplus draws a 24 bpp bitmap black on screen.
+        Dim dstImage As New Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         ' gets the drawing canvas for the new image
         Dim dstGraphics As Graphics = Graphics.FromImage(dstImage)
         ' set the default backcolor of the new image
