@@ -428,7 +428,7 @@ Public Class VideoJobsTests
     Public Sub VideoBrowseCloseSavesTheListAndLayoutAndReloadsTheLibrary()
         Editor.OnUi(Sub()
                         Using ed As New Editor
-                            Dim sVideo As String = MakeMp4("a.mp4", 60000, 320, 240)
+                            Dim sVideo As String = MakeMp4(Path.Combine("Artist", "Abba", "a.mp4"), 60000, 320, 240)
                             StartWithSideBar(ed)
                             Dim settings As Object = GetType(frmMain).Assembly.GetType("My.MySettings").GetProperty("Default").GetValue(Nothing)
                             settings.myLayoutVideos = ""
@@ -441,6 +441,9 @@ Public Class VideoJobsTests
                             Assert.Equal(60000.0, CDbl(Scalar("select video_length from VideoList")))
                             ' The library was read again from the database, so the new row has its extension.
                             Assert.Equal(".mp4", ed.Grid.Rows(0).Cells("FileExt").Text)
+                            ' Without a companion .xml the rule comes from the path: the folder Artist names a field, the one under it its value.
+                            Dim r As New QUAMENORules.Rule(CStr(Scalar("select rule from quamenoMedia")))
+                            Assert.Equal("Abba", r.FieldValues("Artist")(0).a)
                         End Using
                     End Sub)
     End Sub

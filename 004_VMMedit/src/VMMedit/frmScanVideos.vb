@@ -220,7 +220,7 @@ Public Class frmScanVideos
     Public Function CreateRuleFromPath(ByVal path As String) As Object
         Dim myRule As New QUAMENORules.Rule
         myRule.File = path
-        Dim items() As String = path.Split(New Char() {"\"c})
+        Dim items() As String = path.Split(New Char() {"\"c, IO.Path.DirectorySeparatorChar})
 
         ' Index 0 (the drive) is skipped, and the loop stops early enough that items(i + 1) is
         ' always a folder, never the file name. Example: "C:\Genre\Rock\clip.wmv" tests only

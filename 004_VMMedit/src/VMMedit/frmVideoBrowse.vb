@@ -1572,7 +1572,7 @@ Public Class frmVideoBrowse
         Dim mRule As QUAMENORules.Rule
         mRule = New Rule
         mRule.File = path
-        Dim vals As String() = path.Split("\"c)
+        Dim vals As String() = path.Split("\"c, IO.Path.DirectorySeparatorChar)
         Dim i As Int32
         For i = 1 To vals.Length - 3
 
