@@ -346,6 +346,7 @@ namespace TenTec.Windows.iGridLib
         internal readonly DataGridView View;
         internal readonly FlowLayoutPanel Box;
         iGCol _dragCol;
+        int _hoverCol = -1;
         Font _bold;
         List<iGRow> _shown = new List<iGRow>();
         iGRow _cur;
@@ -405,13 +406,14 @@ namespace TenTec.Windows.iGridLib
             };
             View.CellBeginEdit += View_CellBeginEdit;
             View.CellValuePushed += (s, e) => Commit(_shown[e.RowIndex], Cols[e.ColumnIndex], e.Value);
-            View.CellMouseEnter += (s, e) => { if (e.RowIndex == -1 && e.ColumnIndex >= 0) ColHdrMouseEnter?.Invoke(this, new iGColHdrMouseEnterLeaveEventArgs()); };
-            View.CellMouseLeave += (s, e) => { if (e.RowIndex == -1 && e.ColumnIndex >= 0) ColHdrMouseLeave?.Invoke(this, new iGColHdrMouseEnterLeaveEventArgs()); };
-            View.CellMouseUp += (s, e) =>
+            // Mono's DataGridView raises no cell mouse events for header cells, so the header events
+            // come from the mouse's own events and a hit test.
+            View.MouseMove += (s, e) =>
             {
-                if (e.RowIndex == -1 && e.ColumnIndex >= 0)
-                    ColHdrMouseUp?.Invoke(this, new iGColHdrMouseUpEventArgs(e.ColumnIndex, e.Button, View.GetCellDisplayRectangle(e.ColumnIndex, -1, false)));
+                DataGridView.HitTestInfo h = View.HitTest(e.X, e.Y);
+                HoverHeader(h.Type == DataGridViewHitTestType.ColumnHeader ? h.ColumnIndex : -1);
             };
+            View.MouseLeave += (s, e) => HoverHeader(-1);
             View.ColumnHeaderMouseClick += (s, e) => { if (e.Button == MouseButtons.Left && Cols[e.ColumnIndex].SortType == iGSortType.ByValue) Sort(Cols[e.ColumnIndex]); };
             View.ColumnWidthChanged += (s, e) => { if (!_syncing && View.AutoSizeColumnsMode != DataGridViewAutoSizeColumnsMode.Fill) Cols[e.Column.Index].Width = e.Column.Width; };
             View.Click += (s, e) => OnClick(e);
@@ -425,10 +427,22 @@ namespace TenTec.Windows.iGridLib
             };
             View.MouseUp += (s, e) =>
             {
+                DataGridView.HitTestInfo h = View.HitTest(e.X, e.Y);
+                if (h.Type == DataGridViewHitTestType.ColumnHeader)
+                    ColHdrMouseUp?.Invoke(this, new iGColHdrMouseUpEventArgs(h.ColumnIndex, e.Button, View.GetCellDisplayRectangle(h.ColumnIndex, -1, false)));
                 iGCol col = _dragCol;
                 _dragCol = null;
                 if (col != null && Box.Visible && Box.ClientRectangle.Contains(Box.PointToClient(View.PointToScreen(e.Location)))) GroupObject.Add(col.Key);
             };
+        }
+
+        // The mouse moved onto the header of column col (-1: off the headers).
+        void HoverHeader(int col)
+        {
+            if (col == _hoverCol) return;
+            if (_hoverCol >= 0) ColHdrMouseLeave?.Invoke(this, new iGColHdrMouseEnterLeaveEventArgs());
+            _hoverCol = col;
+            if (col >= 0) ColHdrMouseEnter?.Invoke(this, new iGColHdrMouseEnterLeaveEventArgs());
         }
 
         public iGColCollection Cols { get; }

@@ -277,6 +277,19 @@ Public Class EditorJobsTests
                             Assert.Equal("C:\Pics\Abba", ed.Grid.Rows(0).Cells("FilePath").Text)
                             Assert.Equal(".jpg", ed.Grid.Rows(0).Cells("FileExt").Text)
                             Assert.Equal("c:\pics\abba" & Path.DirectorySeparatorChar & "gold.jpg", ed.Grid.Rows(0).Cells("target").Text)
+
+                            ' Over a column header the row menu stays shut; a right-click there opens the column menu, which hides a column.
+                            Dim view As DataGridView = Editor.Part(ed.Grid, "View")
+                            Dim hdr As Rectangle = view.GetCellDisplayRectangle(view.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.HeaderText = "FileName").Index, -1, False)
+                            Editor.Invoke(view, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, hdr.X + 5, hdr.Y + 5, 0))
+                            Assert.Null(ed.Grid.ContextMenuStrip)
+                            Editor.Invoke(view, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, hdr.X + 5, hdr.Y + 5, 0))
+                            Editor.Invoke(view, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, hdr.X + 5, hdr.Y + 5, 0))
+                            Assert.True(DirectCast(ed.Part("rClickLibrary"), ContextMenuStrip).Visible)
+                            ed.Click("rmnuFileExt")
+                            Assert.False(ed.Grid.Cols("FileExt").Visible)
+                            Editor.Invoke(view, "OnMouseLeave", EventArgs.Empty)
+                            Assert.Same(ed.Part("cmRClick"), ed.Grid.ContextMenuStrip)
                         End Using
                     End Sub)
     End Sub
