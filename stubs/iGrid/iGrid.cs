@@ -422,6 +422,8 @@ namespace TenTec.Windows.iGridLib
             // A column header dragged onto the group box groups the rows by that column.
             View.MouseDown += (s, e) =>
             {
+                // A click gives the grid the keyboard, as the real grid takes focus.
+                View.Focus();
                 DataGridView.HitTestInfo h = View.HitTest(e.X, e.Y);
                 _dragCol = e.Button == MouseButtons.Left && h.Type == DataGridViewHitTestType.ColumnHeader && Cols[h.ColumnIndex].AllowGrouping ? Cols[h.ColumnIndex] : null;
             };

@@ -415,8 +415,12 @@ Public Class VideoJobsTests
                                            Editor.Invoke(vid, "OnKeyDown", New KeyEventArgs(Keys.Delete))
                                            Editor.Pump(Function() False, 100)
                                            Assert.Equal(2, vid.Rows.Count)
+                                           ' After that dialog a click on the row gives the grid the keyboard again.
+                                           Dim view As DataGridView = Editor.Part(vid, "View")
+                                           Dim cell As Rectangle = view.GetCellDisplayRectangle(view.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.HeaderText = "FileName").Index, VideoRow(b, "a.mp4").Index, False)
+                                           Editor.Invoke(view, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, cell.X + 2, cell.Y + 2, 0))
                                            ed.Answer = DialogResult.Yes
-                                           Editor.Invoke(vid, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                                           Editor.Invoke(b.ActiveControl, "OnKeyDown", New KeyEventArgs(Keys.Delete))
                                            Assert.Equal({"b.mp4"}, vid.Rows.Cast(Of iGRow).Select(Function(r) r.Cells("FileName").Text).ToArray())
                                            Assert.Equal(1L, CLng(Scalar("select count(*) from VideoList")))
                                        End Sub)
