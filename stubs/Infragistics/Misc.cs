@@ -21,6 +21,10 @@ namespace Infragistics.Win.Misc
         private Appearance appearance;
         private UIElementButtonStyle buttonStyle = UIElementButtonStyle.Button3d;
 
+        // A 3D button draws its own face, not the colour of the panel it stands on; a flat
+        // borderless one (ButtonStyle) shows that colour.
+        public UltraButton() { BackColor = SystemColors.Control; }
+
         public Appearance Appearance
         {
             get { return appearance; }
@@ -52,6 +56,8 @@ namespace Infragistics.Win.Misc
                 buttonStyle = value;
                 FlatStyle = value == UIElementButtonStyle.Button3d ? FlatStyle.Standard : FlatStyle.Flat;
                 FlatAppearance.BorderSize = value == UIElementButtonStyle.Button3d ? 1 : 0;
+                if (value != UIElementButtonStyle.Button3d && (appearance == null || appearance.BackColor.IsEmpty))
+                    ResetBackColor();
             }
         }
 
