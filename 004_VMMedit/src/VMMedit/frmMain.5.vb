@@ -463,6 +463,7 @@ Partial Public Class frmMain
                                     ' The file goes to the Recycle Bin rather than being erased. A
                                     ' failure here only shows a message, and the row is already
                                     ' gone from the library.
+                                    ' FileIO's DeleteFile: Mono's My.Computer one takes the file for a folder.
                                     FileIO.FileSystem.DeleteFile(sFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
                                 Catch ex As Exception
                                     frmFancyMsgBox.ShowMsg(ex.Message, vbOKOnly, "Could not delete file")

@@ -307,8 +307,8 @@ Public Class frmScanPictures
   Private Sub CheckSourcePath()
     Dim sCheckPath As String
 
-    ' A trailing backslash is added only when the text is longer than one character. The check
-    ' below uses the amended text.
+    ' A trailing directory separator is added only when the text is longer than one character.
+    ' The check below uses the amended text.
     If txtSourcePath.Text.Length > 1 Then If Not txtSourcePath.Text.EndsWith(Path.DirectorySeparatorChar) Then txtSourcePath.Text &= Path.DirectorySeparatorChar
     sCheckPath = txtSourcePath.Text
     If sCheckPath = "" Then

@@ -274,8 +274,8 @@ Public Class frmScanVideos
     End Sub
 
     Private Sub CheckSourcePath()
-        ' Paths longer than one character get a trailing backslash, so the text compares equal to
-        ' FolderBrowser.SelectedPath set below.
+        ' Paths longer than one character get a trailing directory separator, so the text compares
+        ' equal to FolderBrowser.SelectedPath set below.
         If txtSourcePath.Text.Length > 1 AndAlso Not txtSourcePath.Text.EndsWith(Path.DirectorySeparatorChar) Then
             txtSourcePath.Text = txtSourcePath.Text & Path.DirectorySeparatorChar
         End If

@@ -110,8 +110,8 @@ Module modTasks
     End Function
 
     Public Function BuildFullPath(ByVal sPath As String, ByVal sFile As String) As String
-        ' For example, "D:\Video" and "a.avi" give "D:\Video\a.avi", and a trailing backslash is
-        ' not doubled.
+        ' For example, "D:\Video" and "a.avi" give "D:\Video\a.avi" on Windows, and a trailing
+        ' directory separator is not doubled.
         If Not sPath.EndsWith(IO.Path.DirectorySeparatorChar) Then
             sPath &= IO.Path.DirectorySeparatorChar
         End If
