@@ -58,10 +58,6 @@ Public Class VideoJobsTests
         Return Editor.Part(owner, name)
     End Function
 
-    Private Shared Function Scalar(sql As String) As Object
-        Return Editor.Sql(Editor.DB2026, sql)
-    End Function
-
     ''' <summary>Types into a box and leaves it, as Tab does (Validating, then Validated).</summary>
     Private Shared Sub TypeInto(box As TextBox, text As String)
         box.Text = text
@@ -154,7 +150,7 @@ Public Class VideoJobsTests
                             Dim iStart As Integer = CInt(Val(gLib.CurRow.Cells("video_start").Value))
                             Assert.InRange(iStart, 1000, 1500)
                             Assert.Equal(8000 - iStart, CInt(Val(gLib.CurRow.Cells("video_duration").Value)))
-                            Assert.Equal(CDbl(iStart), CDbl(Scalar("select video_start from quamenoMedia")))
+                            Assert.Equal(CDbl(iStart), CDbl(Editor.Sql(Editor.DB2026, "select video_start from quamenoMedia")))
 
                             ' Set Start replays the new clip, from the start mark.
                             Assert.True(player.Playing)
@@ -163,11 +159,11 @@ Public Class VideoJobsTests
                             ed.Click("btMarkEnd")
                             Dim iDuration As Integer = CInt(Val(gLib.CurRow.Cells("video_duration").Value))
                             Assert.InRange(iStart + iDuration, 4000, 4500)
-                            Assert.Equal(CDbl(iDuration), CDbl(Scalar("select video_duration from quamenoMedia")))
+                            Assert.Equal(CDbl(iDuration), CDbl(Editor.Sql(Editor.DB2026, "select video_duration from quamenoMedia")))
 
                             ed.Click("btClear")
-                            Assert.Equal(0.0, CDbl(Scalar("select video_start from quamenoMedia")))
-                            Assert.Equal(8000.0, CDbl(Scalar("select video_duration from quamenoMedia")))
+                            Assert.Equal(0.0, CDbl(Editor.Sql(Editor.DB2026, "select video_start from quamenoMedia")))
+                            Assert.Equal(8000.0, CDbl(Editor.Sql(Editor.DB2026, "select video_duration from quamenoMedia")))
                             Assert.Equal("8000", gLib.CurRow.Cells("video_duration").Value.ToString)
                         End Using
                     End Sub)
@@ -220,8 +216,8 @@ Public Class VideoJobsTests
                                     Editor.Click(f, "cmdOK")
                                 End Sub)
                             ed.Click("btEdit")
-                            Assert.Equal(0.0, CDbl(Scalar("select video_start from quamenoMedia")))
-                            Assert.Equal(12250.0, CDbl(Scalar("select video_duration from quamenoMedia")))
+                            Assert.Equal(0.0, CDbl(Editor.Sql(Editor.DB2026, "select video_start from quamenoMedia")))
+                            Assert.Equal(12250.0, CDbl(Editor.Sql(Editor.DB2026, "select video_duration from quamenoMedia")))
                             Assert.Equal(12250.0, CDbl(gLib.CurRow.Cells("video_duration").Value))
                         End Using
                     End Sub)
@@ -245,7 +241,7 @@ Public Class VideoJobsTests
                                            Scan(ed, b, dir)
                                            Assert.Equal({"a.mp4", "b.avi", "c.wmv"}, Grid(b, "iGridVid").Rows.Cast(Of iGRow).Select(Function(r) r.Cells("FileName").Text).OrderBy(Function(s) s).ToArray())
                                        End Sub)
-                            Assert.Equal(3L, CLng(Scalar("select count(*) from VideoList")))
+                            Assert.Equal(3L, CLng(Editor.Sql(Editor.DB2026, "select count(*) from VideoList")))
                         End Using
                     End Sub)
     End Sub
@@ -294,8 +290,8 @@ Public Class VideoJobsTests
                                            Assert.Equal("a.mp4 [0:06]", DirectCast(Editor.Part(b, "lblFileName"), Label).Text)
                                        End Sub)
                             ' Close saved what the analysis found.
-                            Assert.Equal(6000.0, CDbl(Scalar("select video_length from VideoList")))
-                            Assert.Equal("320x240", Scalar("select video_resolution from VideoList").ToString().Trim())
+                            Assert.Equal(6000.0, CDbl(Editor.Sql(Editor.DB2026, "select video_length from VideoList")))
+                            Assert.Equal("320x240", Editor.Sql(Editor.DB2026, "select video_resolution from VideoList").ToString().Trim())
                         End Using
                     End Sub)
     End Sub
@@ -317,7 +313,7 @@ Public Class VideoJobsTests
                                            Grid(b, "iGridVid").CurRow = VideoRow(b, "a.mp4")
                                            Assert.Equal(9000.0, CDbl(VideoRow(b, "a.mp4").Cells("video_full_length").Value))
                                        End Sub)
-                            Assert.Equal(9000.0, CDbl(Scalar("select video_length from VideoList")))
+                            Assert.Equal(9000.0, CDbl(Editor.Sql(Editor.DB2026, "select video_length from VideoList")))
                         End Using
                     End Sub)
     End Sub
@@ -370,8 +366,8 @@ Public Class VideoJobsTests
                                            Editor.Invoke(Editor.Part(b, "lblStartTime"), "OnClick", EventArgs.Empty)
                                            Assert.Equal("0:20.500", DirectCast(Editor.Part(b, "lblEndTime"), Label).Text)
                                        End Sub)
-                            Assert.Equal("10000", Scalar("select clip_start from VideoList").ToString().Trim())
-                            Assert.Equal("20500", Scalar("select clip_end from VideoList").ToString().Trim())
+                            Assert.Equal("10000", Editor.Sql(Editor.DB2026, "select clip_start from VideoList").ToString().Trim())
+                            Assert.Equal("20500", Editor.Sql(Editor.DB2026, "select clip_end from VideoList").ToString().Trim())
                         End Using
                     End Sub)
     End Sub
@@ -390,9 +386,9 @@ Public Class VideoJobsTests
                                            Grid(b, "iGridVid").CurRow = VideoRow(b, "a.mp4")
                                            DirectCast(Editor.Part(b, "optionClip"), RadioButton).Checked = True
                                            Editor.Click(b, "btAdd")
-                                           Assert.Equal(2L, CLng(Scalar("select count(*) from quamenoMedia where video_start=30000 and video_duration=15000 and video_length=60000")))
+                                           Assert.Equal(2L, CLng(Editor.Sql(Editor.DB2026, "select count(*) from quamenoMedia where video_start=30000 and video_duration=15000 and video_length=60000")))
                                            Dim added = ed.Grid.Rows.Cast(Of iGRow).Single()
-                                           Assert.Equal(CLng(Scalar("select max(ID) from quamenoMedia")), CLng(added.Cells("ID").Value))
+                                           Assert.Equal(CLng(Editor.Sql(Editor.DB2026, "select max(ID) from quamenoMedia")), CLng(added.Cells("ID").Value))
                                            Assert.Equal("Yes", VideoRow(b, "a.mp4").Cells("Clip").Text)
                                            Assert.Equal(1, Grid(b, "iGridClips").Rows.Count)
                                        End Sub)
@@ -422,7 +418,7 @@ Public Class VideoJobsTests
                                            ed.Answer = DialogResult.Yes
                                            Editor.Invoke(b.ActiveControl, "OnKeyDown", New KeyEventArgs(Keys.Delete))
                                            Assert.Equal({"b.mp4"}, vid.Rows.Cast(Of iGRow).Select(Function(r) r.Cells("FileName").Text).ToArray())
-                                           Assert.Equal(1L, CLng(Scalar("select count(*) from VideoList")))
+                                           Assert.Equal(1L, CLng(Editor.Sql(Editor.DB2026, "select count(*) from VideoList")))
                                        End Sub)
                         End Using
                     End Sub)
@@ -442,11 +438,11 @@ Public Class VideoJobsTests
                                            Editor.Click(b, "btAdd")
                                        End Sub)
                             Assert.StartsWith("ID|0|", CStr(settings.myLayoutVideos))
-                            Assert.Equal(60000.0, CDbl(Scalar("select video_length from VideoList")))
+                            Assert.Equal(60000.0, CDbl(Editor.Sql(Editor.DB2026, "select video_length from VideoList")))
                             ' The library was read again from the database, so the new row has its extension.
                             Assert.Equal(".mp4", ed.Grid.Rows(0).Cells("FileExt").Text)
                             ' Without a companion .xml the rule comes from the path: the folder Artist names a field, the one under it its value.
-                            Dim r As New QUAMENORules.Rule(CStr(Scalar("select rule from quamenoMedia")))
+                            Dim r As New QUAMENORules.Rule(CStr(Editor.Sql(Editor.DB2026, "select rule from quamenoMedia")))
                             Assert.Equal("Abba", r.FieldValues("Artist")(0).a)
                         End Using
                     End Sub)
@@ -481,7 +477,7 @@ Public Class VideoJobsTests
                             Dim gLib = ed.Grid
                             gLib.CurRow = gLib.Rows(0)
                             Editor.Invoke(ed.Frm, "TimeMark", "start", 5000.0)
-                            Assert.Equal(3000.0, CDbl(Scalar("select video_duration from quamenoMedia")))
+                            Assert.Equal(3000.0, CDbl(Editor.Sql(Editor.DB2026, "select video_duration from quamenoMedia")))
                         End Using
                     End Sub)
     End Sub
@@ -495,12 +491,12 @@ Public Class VideoJobsTests
                             Browse(ed, Sub(b)
                                            Scan(ed, b, Path.GetDirectoryName(sVideo))
                                        End Sub)
-                            Scalar("UPDATE VideoList SET clip_start='2000', clip_end='9000'")
+                            Editor.Sql(Editor.DB2026, "UPDATE VideoList SET clip_start='2000', clip_end='9000'")
                             Browse(ed, Sub(b)
                                            Grid(b, "iGridVid").CurRow = VideoRow(b, "a.mp4")
                                            Assert.Equal("", VideoRow(b, "a.mp4").Cells("clip_end").Text)
                                        End Sub)
-                            Assert.Equal("", Scalar("select clip_end from VideoList").ToString().Trim())
+                            Assert.Equal("", Editor.Sql(Editor.DB2026, "select clip_end from VideoList").ToString().Trim())
                         End Using
                     End Sub)
     End Sub
