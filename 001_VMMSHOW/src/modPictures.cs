@@ -65,7 +65,7 @@ namespace VMMSHOW
             int destWidth = (int)Math.Round(source_width * nPercent);
             int destHeight = (int)Math.Round(source_height * nPercent);
 
-            Bitmap NewBitmap = new System.Drawing.Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
+            Bitmap NewBitmap = new System.Drawing.Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
             Graphics NewGraphics = System.Drawing.Graphics.FromImage(NewBitmap);
             NewGraphics.Clear(System.Drawing.Color.Black);
             NewGraphics.InterpolationMode = InterpolationMode.HighQualityBicubic;

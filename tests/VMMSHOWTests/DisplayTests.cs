@@ -38,7 +38,7 @@ namespace VMMSHOWTests
             File.WriteAllBytes(Path.Combine(Media, "v2.mp4"), Mp4(60000));
             File.WriteAllText(Module1.PATH_XML + "display.ini", "[English]\r\nv4e1=Artist\r\nv4e2=Year\r\n[Options]\r\nAnnounce=0\r\nSlideDuration=2\r\n"
                 + "[System]\r\nSID=AMPS\r\nPort=" + Port + "\r\nStationID=1\r\n");
-            WriteRules(Rule("red.png", "abba") + Rule("blue.png", "abba") + Rule("missing.png", "abba"));
+            WriteRules(Rule("red.png", "abba") + Rule("blue.png", "abba") + Rule("missing.png", "abba") + Rule("red.png", "solo"));
             // The video rules go in through the rules library's own Jet OLE DB, as the editor writes them.
             File.WriteAllBytes(QUAMENORules.QuamenoDatabase.DatabasePath, new byte[0]);
             var c = (System.Data.IDbConnection)Activator.CreateInstance(typeof(QUAMENORules.VideoRules).Assembly.GetType("System.Data.OleDb.OleDbConnection"),
@@ -171,6 +171,16 @@ namespace VMMSHOWTests
         {
             return On(() => { var b = Form.picBoxD.Image as Bitmap; return b == null ? Color.Empty : b.GetPixel(b.Width / 2, b.Height / 2); });
         }
+
+        // What the screen shows at the middle of a control (on the display's thread)
+        public static Color ScreenColour(Control c)
+        {
+            using (var b = new Bitmap(1, 1))
+            {
+                using (var g = Graphics.FromImage(b)) g.CopyFromScreen(c.PointToScreen(new Point(c.Width / 2, c.Height / 2)), Point.Empty, new Size(1, 1));
+                return b.GetPixel(0, 0);
+            }
+        }
     }
 
     [CollectionDefinition("VMMSHOW display")]
@@ -205,6 +215,12 @@ namespace VMMSHOWTests
             d.Until(() => d.SlideColour().ToArgb() == Color.Blue.ToArgb());
             d.Until(() => d.SlideColour().ToArgb() == Color.Red.ToArgb());
             d.Until(() => Module1._RuleList.Count == 2);
+            // A song with one picture shows it on the screen, from a hidden box too.
+            d.Send(DisplayFixture.Op("clr"));
+            d.Until(() => !d.Form.picBoxD.Visible);
+            ShowSong(DisplayFixture.Song("Alone", 112, "solo"), "Alone");
+            d.On(() => d.Form.BringToFront());
+            d.Until(() => DisplayFixture.ScreenColour(d.Form.picBoxD).ToArgb() == Color.Red.ToArgb());
         }
 
         [Fact]
@@ -304,7 +320,7 @@ namespace VMMSHOWTests
             string sPattern = Path.GetFullPath(Module1.PATH_LOG + "quamenoShow-rules-*.txt");
             string sDump = Directory.GetFiles(Path.GetDirectoryName(sPattern), Path.GetFileName(sPattern)).OrderBy(s => s).Last();
             Assert.Contains("blue.png", File.ReadAllText(sDump));
-            d.WriteRules(DisplayFixture.Rule("red.png", "abba") + DisplayFixture.Rule("blue.png", "abba") + DisplayFixture.Rule("missing.png", "abba"));
+            d.WriteRules(DisplayFixture.Rule("red.png", "abba") + DisplayFixture.Rule("blue.png", "abba") + DisplayFixture.Rule("missing.png", "abba") + DisplayFixture.Rule("red.png", "solo"));
             Module1.rulesImages = new QUAMENORules.Rules(Module1.PATH_XML + "Rules.xml");
         }
 
