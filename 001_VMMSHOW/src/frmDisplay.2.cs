@@ -31,7 +31,7 @@ namespace VMMSHOW
 
             Module1.ShowDebug("Load banner (" + sBannerFileName + ")");
 
-            string path = Module1.sBannerPath + sBannerFileName;
+            string path = Path.Combine(Module1.sBannerPath, sBannerFileName);
             if (FileReady(path))
             {
                 try

@@ -687,9 +687,9 @@ namespace VMMSHOW
             // Load banner image if exists
             try
             {
-                // The path is built by plain concatenation, so sBannerPath must end with a path
-                // separator. Any load failure leaves the preview empty.
-                picBox.Load(sBannerPath + sBannerFile);
+                // The file inside the banners folder, combined as frmBanner combines it. Any load
+                // failure leaves the preview empty.
+                picBox.Load(Path.Combine(sBannerPath, sBannerFile));
                 picBanner.Image = picBox.Image;
                 txtBanner.Text = sBannerFile;
             }

@@ -293,7 +293,7 @@ namespace VMMSHOWTests
         [Fact]
         public void ModeZoomTickerAndBannerMessagesApply()
         {
-            File.Copy(Path.Combine(d.Media, "blue.png"), Module1.PATH_BANNERS + "blue.png", true);
+            File.Copy(Path.Combine(d.Media, "blue.png"), Path.Combine(Module1.PATH_BANNERS, "blue.png"), true);
             object before = d.On(() => d.Form.picBanner.Image);
             d.Send(DisplayFixture.Op("mode", "DisplayID=\"1\"", "12"));
             d.Send(DisplayFixture.Op("zoom", "DisplayID=\"0\"", "110"));

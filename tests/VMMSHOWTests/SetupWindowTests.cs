@@ -91,7 +91,15 @@ namespace VMMSHOWTests
             });
             Assert.Equal("banner1.bmp", Module1.sBannerFile);
             Assert.NotNull(setup.picBanner.Image);
+            Ui.Run(() => Ui.Call(setup, "SaveConfigurationOptions"));
             Done(setup);
+            // after a restart the saved pick is found in the banners folder again
+            frmStartup again = null;
+            Ui.Run(() => { again = new frmStartup(); again.Show(); Ui.Pump(200); },
+                f => { if (f is frmFancyMsgBox box) box.btnOK.PerformClick(); return f is frmFancyMsgBox; });
+            Assert.Equal("banner1.bmp", again.txtBanner.Text);
+            Assert.NotNull(again.picBanner.Image);
+            Done(again);
         }
 
         [Fact]
