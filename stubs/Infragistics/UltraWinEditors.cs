@@ -1,6 +1,6 @@
 // Stand-in for the Infragistics.Win.UltraWinEditors controls that the show (001) uses:
 // UltraColorPicker, a colour box that opens a colour dialog when clicked, and UltraPictureBox,
-// a box that draws its image at its own size.
+// a box that draws its image, scaled down to fit when larger unless ScaleImage is Never.
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -108,7 +108,8 @@ namespace Infragistics.Win.UltraWinEditors
         }
     }
 
-    /// <summary>Draws Image (an Image) unscaled, placed as Appearance's ImageHAlign/ImageVAlign say.</summary>
+    /// <summary>Draws Image (an Image), placed as Appearance's ImageHAlign/ImageVAlign say; one larger
+    /// than the box is scaled down to fit, keeping its shape, unless ScaleImage is Never.</summary>
     public class UltraPictureBox : Control
     {
         private object image;
@@ -131,7 +132,7 @@ namespace Infragistics.Win.UltraWinEditors
         public Appearance Appearance { get; set; } = new Appearance();
         public Color BorderShadowColor { get; set; }
         public UIElementBorderStyle BorderStyle { get; set; }
-        public ScaleImage ScaleImage { get; set; }
+        public ScaleImage? ScaleImage { get; set; }
 
         public Color BackColorInternal
         {
@@ -145,9 +146,11 @@ namespace Infragistics.Win.UltraWinEditors
             Image img = image as Image;
             if (img == null)
                 return;
-            int x = (Width - img.Width) / 2;
-            int y = Appearance != null && Appearance.ImageVAlign == VAlign.Middle ? (Height - img.Height) / 2 : 0;
-            e.Graphics.DrawImage(img, x, y, img.Width, img.Height);
+            double f = ScaleImage == Infragistics.Win.ScaleImage.Never ? 1 : Math.Min(1, Math.Min((double)Width / img.Width, (double)Height / img.Height));
+            int w = (int)(img.Width * f), h = (int)(img.Height * f);
+            int x = (Width - w) / 2;
+            int y = Appearance != null && Appearance.ImageVAlign == VAlign.Middle ? (Height - h) / 2 : 0;
+            e.Graphics.DrawImage(img, x, y, w, h);
         }
     }
 }
