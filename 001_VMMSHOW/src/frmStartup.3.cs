@@ -508,18 +508,16 @@ namespace VMMSHOW
 
                     frmAnnounce announceForm = new frmAnnounce();
 
-                    // When the announce form finishes fading in (or closes), drop the backdrop
+                    // When the announce form closes, drop the backdrop (it owns the announce form,
+                    // so it stays up for the form's length)
                     EventHandler cleanup = (s, ev) =>
                     {
-                        // Cleanup is hooked to both fade-in completion and disposal. The
-                        // IsDisposed check makes the second call a no-op.
                         if (backdrop != null && !backdrop.IsDisposed)
                         {
                             ((Form)s).Owner = null;
                             backdrop.Dispose();
                         }
                     };
-                    announceForm.FadeInComplete += cleanup;
                     announceForm.Disposed += cleanup;
 
                     announceForm.bIsPreview = true;

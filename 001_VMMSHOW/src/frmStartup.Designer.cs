@@ -119,8 +119,8 @@ namespace VMMSHOW
 					
 					activePreviewCurtain.Timer1.Interval = 50; 
 
-					// Dispose the backdrop once the preview has faded in or is closed
-					activePreviewCurtain.FadeInComplete += PreviewCurtain_Disposed;
+					// Dispose the backdrop once the preview is closed (it owns the preview, so it stays
+					// up for the preview's length)
 					activePreviewCurtain.Disposed += PreviewCurtain_Disposed;
 
 					activePreviewCurtain.Show(activePreviewBackdrop);
