@@ -58,6 +58,8 @@ namespace Microsoft.Web.WebView2.WinForms
                 if (value <= 0) throw new ArgumentOutOfRangeException("value");
                 _zoom = value;
                 _text.Font = new Font(_text.Font.FontFamily, (float)(_fontSize * value));
+                // Mono sizes the text box to one line of the new font; docking fills it again.
+                PerformLayout();
             }
         }
 
