@@ -84,6 +84,8 @@ namespace VMMSHOW
             }
             DoStopMedia();
             if (myPlayer != null) { myPlayer.Dispose(); }
+            // The tray icon goes down while the display connection is still open.
+            Module1.RemoveTrayIcons();
             ModuleSend.fTransmitMain.Dispose();
             // The form is disposed before the process exits. Environment.Exit does not return.
             Dispose();

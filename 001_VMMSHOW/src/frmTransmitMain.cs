@@ -1196,7 +1196,10 @@ namespace VMMSHOW
         private void mnuFileExit_Click(object sender, EventArgs e)
         {
             if (ConfirmShutdown())
+            {
+                RemoveTrayIcon();
                 Application.Exit();
+            }
         }
 
         private bool ConfirmShutdown()
@@ -1454,6 +1457,7 @@ namespace VMMSHOW
             if (!ConfirmShutdown()) return;
 
             DoHideQUAMENO();
+            RemoveTrayIcon();
             Application.Exit();
         }
 
