@@ -35,6 +35,10 @@ namespace VMMSHOW
         private static readonly string SIGNAL_FOLDER = bPathsAsNames ? "." : PATH_VMMPLAY;
         private static readonly string SIGNAL_PREFIX = bPathsAsNames ? PATH_VMMPLAY : "";
 
+        // Mono makes a new window for a ShowInTaskbar change: it maps it again, hidden or not, and
+        // runs Load a second time. There the window keeps its setting.
+        private static readonly bool bTaskbarSwitch = Type.GetType("Mono.Runtime") == null;
+
         #endregion
 
 
@@ -192,7 +196,7 @@ namespace VMMSHOW
         public void DoHideQUAMENO()
         {
             this.Hide();
-            this.ShowInTaskbar = false;
+            if (bTaskbarSwitch) this.ShowInTaskbar = false;
         }
 
         private void frmMain_Layout(object sender, LayoutEventArgs e)
@@ -1172,7 +1176,7 @@ namespace VMMSHOW
 
             try
             {
-                this.ShowInTaskbar = true;
+                if (bTaskbarSwitch) this.ShowInTaskbar = true;
                 // TopMost is set and then cleared after Show, so the form comes to the front
                 // without staying above other windows.
                 this.TopMost = true;

@@ -168,6 +168,18 @@ namespace VMMSHOWTests
             Assert.Contains("Msg2=Doors &lt;close&gt; &amp; open", sIni);
             Assert.Contains("Msg2SD=1", sIni);
             Assert.False(tx.On(() => tx.Form.Visible));
+            // the tray's Show brings it back, and the next song is sent once, then repeated
+            tx.Call("DoShowQUAMENO");
+            Assert.True(tx.On(() => tx.Form.Visible));
+            using (var rx = Receiver())
+            {
+                Play(Song("Once"));
+                var sent = new System.Collections.Generic.List<XmlElement>();
+                for (XmlElement e; (e = Received(rx, x => x.Name == "Song" && x["Title"].InnerText == "Once", 3000)) != null;) sent.Add(e);
+                Assert.Single(sent, e => e.GetAttribute("Resend") == "");
+                Assert.Contains(sent, e => e.GetAttribute("Resend") == "1");
+            }
+            tx.On(() => tx.Form.btnOK.PerformClick());
         }
 
         [Fact]
