@@ -39,24 +39,8 @@ Public Class LibraryJobsTests
     End Function
 
     Private Shared Function Ctl(Of T)(owner As Object, name As String) As T
-        Dim p As PropertyInfo = owner.GetType().GetProperty(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance)
-        Return DirectCast(p.GetValue(owner), T)
+        Return DirectCast(Editor.Part(owner, name), T)
     End Function
-
-    ''' <summary>Clicks a menu item, tool button or button of a form, as the user does.</summary>
-    Private Shared Sub Press(owner As Object, name As String)
-        Dim o As Object = Ctl(Of Object)(owner, name)
-        If TypeOf o Is ToolStripItem Then
-            DirectCast(o, ToolStripItem).PerformClick()
-        Else
-            o.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, {EventArgs.Empty})
-        End If
-    End Sub
-
-    Private Shared Sub Click(ed As Editor, item As String)
-        Press(ed.Frm, item)
-        Editor.Pump(Function() False, 100)
-    End Sub
 
     Private Shared Sub Picture(file As String, Optional format As ImageFormat = Nothing)
         Directory.CreateDirectory(Path.GetDirectoryName(file))
@@ -81,13 +65,13 @@ Public Class LibraryJobsTests
         WithDialogs(ed, Sub(f)
                             If TypeOf f Is frmScanPictures Then
                                 Ctl(Of TextBox)(f, "txtSourcePath").Text = folder
-                                Press(f, "cmdOK")
+                                Editor.Click(f, "cmdOK")
                                 sNew = Ctl(Of Label)(f, "lblNewFiles").Text
                                 f.Close()
                             Else
                                 f.DialogResult = DialogResult.OK
                             End If
-                        End Sub, Sub() Click(ed, "mnuToolsScan"))
+                        End Sub, Sub() ed.Click("mnuToolsScan"))
         Editor.Pump(Function() Not CBool(ed.Part("bWorkerBusy")) AndAlso Not CBool(ed.Part("bRequestPending")))
         Return sNew
     End Function
@@ -140,17 +124,17 @@ Public Class LibraryJobsTests
                             Dim act As Action(Of Form) = Sub(f)
                                                              If TypeOf f Is frmValidateFiles Then
                                                                  Ctl(Of CheckBox)(f, "chkAutoDel").Checked = bRemove
-                                                                 Press(f, "cmdOK")
+                                                                 Editor.Click(f, "cmdOK")
                                                              Else
                                                                  f.DialogResult = DialogResult.Yes
                                                              End If
                                                          End Sub
-                            WithDialogs(ed, act, Sub() Click(ed, "mnuToolsValidate"))
+                            WithDialogs(ed, act, Sub() ed.Click("mnuToolsValidate"))
                             Assert.Equal(1, CInt(Editor.Sql(Editor.DB2026, "select Valid from quamenoMedia where FileName='live.png'")))
                             Assert.Equal(0, CInt(Editor.Sql(Editor.DB2026, "select Valid from quamenoMedia where FileName='gold.jpg'")))
 
                             bRemove = True
-                            WithDialogs(ed, act, Sub() Click(ed, "mnuToolsValidate"))
+                            WithDialogs(ed, act, Sub() ed.Click("mnuToolsValidate"))
                             Assert.Equal({"gold.jpg"}, ed.VisibleFileNames())
                             Assert.Equal(1, CInt(Editor.Sql(Editor.DB2026, "select count(*) from quamenoMedia")))
                         End Using
@@ -168,7 +152,7 @@ Public Class LibraryJobsTests
                                                 sAsked = f.Text
                                                 Ctl(Of CheckBox)(f, "chkHideDialog").Checked = True
                                                 f.DialogResult = DialogResult.OK
-                                            End Sub, Sub() Click(ed, "mnuEditRemove"))
+                                            End Sub, Sub() ed.Click("mnuEditRemove"))
 
                             Assert.Equal("Remove Media File", sAsked)
                             Assert.Equal({"gold.jpg"}, ed.VisibleFileNames())
@@ -185,7 +169,7 @@ Public Class LibraryJobsTests
                         Using ed As New Editor
                             Dim sPics As String = StartWithPictures(ed)
                             Row(ed, "live.png")
-                            Click(ed, "mnuEditRemoveDelete")
+                            ed.Click("mnuEditRemoveDelete")
 
                             Assert.Contains(ed.Shown, Function(s) s.StartsWith("Remove and Delete Media File"))
                             Assert.False(File.Exists(Path.Combine(sPics, "live.png")))
@@ -201,7 +185,7 @@ Public Class LibraryJobsTests
                         Using ed As New Editor
                             StartWithPictures(ed)
                             ed.Answer = DialogResult.Yes
-                            Click(ed, "mnuToolsDataClear")
+                            ed.Click("mnuToolsDataClear")
 
                             Assert.Empty(ed.VisibleFileNames())
                             Assert.Equal(0, CInt(Editor.Sql(Editor.DB2026, "select count(*) from quamenoMedia")))
@@ -219,7 +203,7 @@ Public Class LibraryJobsTests
                                                 sPath = Ctl(Of TextBox)(f, "txtPath").Text
                                                 sInfo = Ctl(Of Label)(f, "lblInfo").Text
                                                 f.DialogResult = DialogResult.OK
-                                            End Sub, Sub() Click(ed, "mnuToolsDataSelect"))
+                                            End Sub, Sub() ed.Click("mnuToolsDataSelect"))
 
                             Assert.Equal(Editor.DB2026, sPath)
                             Assert.Contains("2 media items", sInfo)
@@ -238,9 +222,9 @@ Public Class LibraryJobsTests
                             Dim sShown As String = ""
                             WithDialogs(ed, Sub(f)
                                                 sShown = Ctl(Of Label)(f, "lblRulePreview").Text
-                                                Press(f, "btClear")
-                                                Press(f, "cmdOK")
-                                            End Sub, Sub() Click(ed, "btnRules"))
+                                                Editor.Click(f, "btClear")
+                                                Editor.Click(f, "cmdOK")
+                                            End Sub, Sub() ed.Click("btnRules"))
 
                             Assert.Equal("[Artist] is ""Abba""", sShown)
                             Assert.Empty(New Rule(RuleOf(gold.Cells("ID").Value)).Fields)
@@ -255,7 +239,7 @@ Public Class LibraryJobsTests
         Editor.OnUi(Sub()
                         Using ed As New Editor
                             Dim sPics As String = StartWithPictures(ed)
-                            Click(ed, "mnuFileSaveRules")
+                            ed.Click("mnuFileSaveRules")
 
                             Assert.Contains(ed.Shown, Function(s) s.Contains("Media Display Rules Saved"))
                             Dim all As RuleList = New Rules("C:\AMPS\quameno\xml\Rules.xml").GetAllRules()
@@ -274,7 +258,7 @@ Public Class LibraryJobsTests
                         Using ed As New Editor
                             Dim sPics As String = StartWithPictures(ed)
                             Dim gold As String = Path.Combine(sPics, "Artist", "Abba", "gold.jpg")
-                            Click(ed, "CompanionXMLToolStripMenuItem")
+                            ed.Click("CompanionXMLToolStripMenuItem")
                             Assert.True(File.Exists(gold & ".xml"))
 
                             ' Moved elsewhere, the picture keeps its rule through the companion file.
@@ -303,7 +287,7 @@ Public Class LibraryJobsTests
                                                 Dim box As Control = AllControls(f).First(Function(c) TypeOf c Is ComboBox AndAlso c.Text = "live.png")
                                                 box.Text = sNew
                                                 AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
-                                            End Sub, Sub() Click(ed, "cmdRename"))
+                                            End Sub, Sub() ed.Click("cmdRename"))
 
                             Assert.True(File.Exists(sNew))
                             Assert.True(File.Exists(sNew & ".xml"))
@@ -336,7 +320,7 @@ Public Class LibraryJobsTests
                                                     items.Add(it.Text & "=" & it.SubItems(1).Text)
                                                 Next
                                                 f.DialogResult = DialogResult.OK
-                                            End Sub, Sub() Click(ed, "btnDetails"))
+                                            End Sub, Sub() ed.Click("btnDetails"))
 
                             Assert.Contains("File Name=gold.jpg", items)
                             Assert.Contains("Dimensions=8 x 6", items)
@@ -352,7 +336,7 @@ Public Class LibraryJobsTests
                             Editor.CallModule("modReg", "fnSaveRegKey", Nothing, "SOFTWARE\SYMEDOR\AMPS4\Programs", "SoundEditor", "1")
                             Editor.CallModule("modReg", "fnSaveRegKey", Nothing, "SOFTWARE\SYMEDOR\AMPS4\Programs", "Target", "cp %file% " & Path.Combine(ed.Dir, "edited.png"))
                             Row(ed, "live.png")
-                            Click(ed, "EditToolStripMenuItem")
+                            ed.Click("EditToolStripMenuItem")
 
                             Editor.Pump(Function() File.Exists(Path.Combine(ed.Dir, "edited.png")), 5000)
                             Assert.True(File.Exists(Path.Combine(ed.Dir, "edited.png")))
@@ -366,7 +350,7 @@ Public Class LibraryJobsTests
                         Using ed As New Editor
                             Dim sPics As String = StartWithPictures(ed)
                             Row(ed, "live.png")
-                            Click(ed, "PlayToolStripMenuItem")
+                            ed.Click("PlayToolStripMenuItem")
 
                             Assert.Equal(Path.Combine(sPics, "live.png"), CStr(DirectCast(ed.Part("LiveTrack"), MediaTrack).FullPath))
                             ' The player reads no length from a picture and says so.
@@ -384,8 +368,8 @@ Public Class LibraryJobsTests
                                                 Ctl(Of CheckBox)(f, "chkExitPrompt").Checked = False
                                                 Ctl(Of CheckBox)(f, "chkCustomRowColor").Checked = True
                                                 Ctl(Of Button)(f, "btnRowColor1").BackColor = Color.Moccasin
-                                                Press(f, "cmdOK")
-                                            End Sub, Sub() Click(ed, "OptionsToolStripMenuItem"))
+                                                Editor.Click(f, "cmdOK")
+                                            End Sub, Sub() ed.Click("OptionsToolStripMenuItem"))
 
                             Assert.Equal("0", Editor.CallModule("modReg", "fnGetRegKey", Nothing, "SOFTWARE\SYMEDOR\AMPS4\Options", "ExitPrompt", "1"))
                             Assert.Equal(Color.Moccasin.ToArgb(), ed.Grid.BackColorOddRows.ToArgb())
@@ -399,7 +383,7 @@ Public Class LibraryJobsTests
         Editor.OnUi(Sub()
                         Using ed As New Editor
                             ed.Start()
-                            Click(ed, "mnuHelpAbout")
+                            ed.Click("mnuHelpAbout")
                             Assert.Contains(ed.Shown, Function(s) s.StartsWith("About "))
                         End Using
                     End Sub)
