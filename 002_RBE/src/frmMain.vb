@@ -135,9 +135,7 @@ Public Class frmMain
             Try
                 ' LoadFile replaces the text and raises TextChanged, which marks the document
                 ' dirty. LockSave must run after the load to undo that.
-                ' Mono's LoadFile takes any content as text; Windows refuses a file that isn't RTF.
-                If Not IO.File.ReadAllText(sActivePath).StartsWith("{\rtf", StringComparison.Ordinal) Then Throw New ArgumentException("File format is not valid.")
-                Me.rText1.LoadFile(sActivePath)
+                LoadRtf(sActivePath)
                 bLoadClean = True
             Catch ex As Exception
                 ' Writing the message also raises TextChanged, so LockSave below is still needed.
@@ -170,6 +168,13 @@ Public Class frmMain
         bDirty = True
         UnlockSave()
 
+    End Sub
+
+    ''' <summary>Loads an RTF file into the editor; throws for a file that isn't RTF.</summary>
+    Private Sub LoadRtf(sPath As String)
+        ' Mono's LoadFile takes any content as text; Windows refuses a file that isn't RTF.
+        If Not IO.File.ReadAllText(sPath).StartsWith("{\rtf", StringComparison.Ordinal) Then Throw New ArgumentException("File format is not valid.")
+        Me.rText1.LoadFile(sPath)
     End Sub
 
     Private Sub LockSave()
@@ -320,9 +325,7 @@ Public Class frmMain
             If IO.File.Exists(sActivePath) Then
 
                 Try
-                    ' Mono's LoadFile takes any content as text; Windows refuses a file that isn't RTF.
-                    If Not IO.File.ReadAllText(sActivePath).StartsWith("{\rtf", StringComparison.Ordinal) Then Throw New ArgumentException("File format is not valid.")
-                    Me.rText1.LoadFile(sActivePath)
+                    LoadRtf(sActivePath)
                     Me.bLoadClean = True
                 Catch ex As Exception
                     Debug.Print("Load Error on file " & sActivePath & vbTab & ex.Message)
