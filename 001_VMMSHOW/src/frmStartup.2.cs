@@ -345,13 +345,15 @@ namespace VMMSHOW
                 {
                     frmFancyMsgBox.ShowMsg("Rules.xml not found.\r\n\r\nYou must export rules from quamenoEdit before you can use this program.\r\n\r\nThe program will now close", MsgBoxStyle.OkOnly, "AMPSvmm: Fatal Error");
                     // Environment.Exit ends the process at once. Code after this point and the
-                    // form's normal close path do not run.
+                    // form's normal close path do not run, so the tray icon is taken down first.
+                    Module1.RemoveTrayIcons();
                     Environment.Exit(0);
                 }
                 else
                 {
                     frmFancyMsgBox.ShowMsg(ex.Message, MsgBoxStyle.OkOnly, "AMPSvmm: Fatal Error");
                     frmFancyMsgBox.ShowMsg("Unable to open Rules.xml\r\n\r\nYou must export rules from quamenoEdit before you can use this program.\r\n\r\nThe program will now close", MsgBoxStyle.OkOnly, "AMPSvmm: Error");
+                    Module1.RemoveTrayIcons();
                     Environment.Exit(0);
                 }
             }
@@ -753,8 +755,10 @@ namespace VMMSHOW
         private void btnQuit_Click(object sender, EventArgs e)
         {
             DoQuitPreview();
-            // The preview is stopped before the settings are saved and the application exits.
+            // The preview is stopped before the settings are saved and the application exits. The
+            // tray icon goes down while the display connection is still open.
             SaveConfigurationOptions();
+            Module1.RemoveTrayIcons();
             Application.Exit();
         }
 
