@@ -387,7 +387,7 @@ namespace TenTec.Windows.iGridLib
                 iGRow row = _shown[e.RowIndex];
                 // A group row shows its text, indented by its level, in the first column shown.
                 if (row.Type == iGRowType.Normal) e.Value = row.Cells[e.ColumnIndex].Text;
-                else if (e.ColumnIndex == View.Columns.Cast<DataGridViewColumn>().Where(c => c.Visible).OrderBy(c => c.DisplayIndex).FirstOrDefault()?.Index) e.Value = new string(' ', 4 * row.Level) + row.RowTextCell.Text;
+                else if (e.ColumnIndex == FirstShownColumn()?.Index) e.Value = new string(' ', 4 * row.Level) + row.RowTextCell.Text;
             };
             View.CellFormatting += View_CellFormatting;
             View.CurrentCellChanged += (s, e) =>
@@ -723,7 +723,14 @@ namespace TenTec.Windows.iGridLib
 
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); _rebuild = true; Sync(); }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); View.Focus(); }
+        // Mono's Select only makes the grid the form's active control and leaves the keyboard where it
+        // was, so the code's Select (004 frmMain's FocusGrid) hands it to the view as Focus does.
+        protected override void Select(bool directed, bool forward) { base.Select(directed, forward); View.Focus(); }
         protected override void OnContextMenuStripChanged(EventArgs e) { base.OnContextMenuStripChanged(e); View.ContextMenuStrip = ContextMenuStrip; }
+
+        // The first column shown, by display order. Mono's Columns.GetFirstColumn(Visible) gives none,
+        // which left the view's current cell unset when the code chose the current row.
+        DataGridViewColumn FirstShownColumn() { return View.Columns.Cast<DataGridViewColumn>().Where(c => c.Visible).OrderBy(c => c.DisplayIndex).FirstOrDefault(); }
 
         void Sync()
         {
@@ -760,7 +767,7 @@ namespace TenTec.Windows.iGridLib
                     if (first >= 0 && first < View.RowCount) View.FirstDisplayedScrollingRowIndex = first;
                 }
                 int cur = _cur == null ? -1 : _shown.IndexOf(_cur);
-                DataGridViewColumn vis = View.Columns.GetFirstColumn(DataGridViewElementStates.Visible);
+                DataGridViewColumn vis = FirstShownColumn();
                 if (cur >= 0 && cur < View.RowCount && vis != null) View.CurrentCell = View[vis.Index, cur];
                 else if (View.CurrentCell != null) View.CurrentCell = null;
                 View.ClearSelection();

@@ -230,6 +230,15 @@ Public Class LibraryJobsTests
                             Assert.Empty(New Rule(RuleOf(gold.Cells("ID").Value)).Fields)
                             Assert.Empty(New Rule(RuleOf(live.Cells("ID").Value)).Fields)
                             Assert.EndsWith("live.png", New Rule(RuleOf(live.Cells("ID").Value)).File)
+
+                            ' With no click the grid holds the keyboard again: Down, sent to the control that has the
+                            ' focus, moves the current row, and Shift+Delete there asks to remove the row.
+                            Dim kb As Control = AllControls(ed.Frm).Single(Function(c) c.Focused)
+                            Editor.Invoke(kb, "OnKeyDown", New KeyEventArgs(Keys.Down))
+                            Assert.Same(live, ed.Grid.CurRow)
+                            Editor.Invoke(kb, "ProcessCmdKey", Message.Create(kb.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero), Keys.Shift Or Keys.Delete)
+                            Editor.Pump(Function() False, 100)
+                            Assert.Contains(ed.Shown, Function(s) s.StartsWith("Remove Media File"))
                         End Using
                     End Sub)
     End Sub
