@@ -162,11 +162,12 @@ namespace VMMSHOW
                     uClient_2.Send(body, body.Length, ipend_1);
                 }
 
-                // The first success after a failure streak clears the remembered error and logs
-                // the recovery once.
+                // The first success after a failure streak clears the remembered error, hides
+                // its label and logs the recovery once.
                 if (!String.IsNullOrEmpty(sLastSendError))
                 {
                     sLastSendError = "";
+                    DisplayError("");
                     Module1.LogQuietly("Network sends work again", Module1.LogLevels.Information);
                 }
                 return true;
