@@ -542,7 +542,7 @@ namespace VMMSHOW
             if (toDisposeBg != null) toDisposeBg.Dispose();
             // Images handed to DissolveToImage become owned by the control. A target committed by
             // an earlier dissolve sits in Image and is disposed here once replaced.
-            if (toDisposeFg != null) toDisposeFg.Dispose();
+            if (toDisposeFg != null && toDisposeFg != newImage) toDisposeFg.Dispose();
 
             // Starting at zero means the first paint after the swap shows only the background, so
             // the old picture stays on screen with no jump.
@@ -652,7 +652,7 @@ namespace VMMSHOW
 
             // Whole control is drawn by us (UserPaint + AllPaintingInWmPaint): backdrop first, then image(s).
             // Any area not covered by the background image is filled with BackColor.
-            if ((this.BackgroundImage == null || !FitRect(this.BackgroundImage).Equals(this.ClientRectangle)) && !_isDissolving)
+            if (this.BackgroundImage == null || !FitRect(this.BackgroundImage).Equals(this.ClientRectangle))
             {
                 using (SolidBrush bg = new SolidBrush(this.BackColor))
                     g.FillRectangle(bg, this.ClientRectangle);
