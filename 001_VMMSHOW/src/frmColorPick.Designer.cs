@@ -146,7 +146,7 @@ public partial class frmColorPick : global::System.Windows.Forms.Form
         // 
         // cmdEditFont
         // 
-        cmdEditFont.DialogResult = global::System.Windows.Forms.DialogResult.Cancel;
+        cmdEditFont.DialogResult = global::System.Windows.Forms.DialogResult.None;
         cmdEditFont.FlatStyle = global::System.Windows.Forms.FlatStyle.Flat;
         cmdEditFont.Location = new global::System.Drawing.Point(441, 262);
         cmdEditFont.Name = "cmdEditFont";

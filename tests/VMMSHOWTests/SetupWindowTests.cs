@@ -1,3 +1,4 @@
+using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -178,6 +179,31 @@ namespace VMMSHOWTests
             Assert.True(setup.mnuMode3.Checked);
             Assert.False(setup.mnuMode0.Checked);
             Assert.False(bBannerBox);
+            Done(setup);
+        }
+
+        [Fact]
+        public void FontsTitleColorIsPickedAroundAChangeOfFont()
+        {
+            frmStartup setup = Open();
+            bool bPickerOpen = false;
+            Ui.Run(() => Ui.Call(setup, "FontsToolStripMenuItem_Click", null, System.EventArgs.Empty), f =>
+            {
+                if (f is frmFonts fonts)
+                    fonts.BeginInvoke((System.Action)(() => { fonts.cmdEditTitle.PerformClick(); fonts.cmdOK.PerformClick(); }));
+                else if (f is frmColorPick pick)
+                    pick.BeginInvoke((System.Action)(() =>
+                    {
+                        pick.colorF.Color = Color.Red;
+                        // The font dialog that Change opens is closed unanswered, and the picker stays open.
+                        pick.cmdEditFont.PerformClick();
+                        bPickerOpen = pick.DialogResult == DialogResult.None;
+                        pick.cmdOK.PerformClick();
+                    }));
+                return f is frmFonts || f is frmColorPick;
+            });
+            Assert.True(bPickerOpen);
+            Assert.Equal(Color.Red.ToArgb(), Module1._MyFontProperties.TitleForecolor.ToArgb());
             Done(setup);
         }
 
