@@ -187,9 +187,8 @@ namespace VMMSHOW
                 iconBox.Visible = true;
             }
 
-            // This runs after the switch, so it replaces every caption, including the Retry, Abort
-            // and Ignore texts set above.
-            if (Module1.sDisplayLanguage == "HEB")
+            // This runs after the switch; the Retry, Abort and Ignore texts set above are kept.
+            if (Module1.sDisplayLanguage == "HEB" && buttonLayoutStyle != MsgBoxStyle.RetryCancel && buttonLayoutStyle != MsgBoxStyle.AbortRetryIgnore)
             {
                 fancyMsg.btnOK.Text = "אישור";
                 fancyMsg.btnCancel.Text = "בטל";
