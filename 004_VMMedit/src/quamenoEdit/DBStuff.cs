@@ -233,9 +233,14 @@ namespace quamenoEdit
                 cmd.Parameters.Add("@p7", OleDbType.VarChar).Value = v.clip_start;
                 cmd.Parameters.Add("@p8", OleDbType.VarChar).Value = v.clip_end;
                 cmd.Parameters.Add("@p9", OleDbType.Integer).Value = v.ID;
-                // This method never reads the new ID back, so an inserted video keeps its ID of
-                // zero or less and is inserted again the next time it is flushed while dirty.
+                // After an insert the new ID is read back on the same connection, so a later flush
+                // updates that row instead of inserting it again.
                 Conversions.ToInteger(cmd.ExecuteScalar());
+                if (v.ID <= 0)
+                {
+                    var idCmd = new OleDbCommand("select @@IDENTITY", cmd.Connection, cmd.Transaction);
+                    v.ID = Conversions.ToInteger(idCmd.ExecuteScalar());
+                }
             }
             finally
             {
