@@ -272,6 +272,9 @@ namespace quamenoEdit
         /// </summary>
         public void Release()
         {
+            mutex.WaitOne();
+            try
+            {
             // remove from the outstanding collection
             Outstanding.Remove(ID.ToString());
 
@@ -287,6 +290,11 @@ namespace quamenoEdit
             command.CommandText = "";
             // add it back to the Pool
             Pool.Add(this);
+            }
+            finally
+            {
+                mutex.ReleaseMutex();
+            }
         }
     }
 }
