@@ -181,7 +181,7 @@ namespace quamenoEdit
 		public clsVideo Add(string varPath, string fileName, string created, string modified, string varSize, string ext)
 		{
 			var item = new clsVideo();
-			item.FullPath = varPath;
+			item.FullPath = System.IO.Path.Combine(varPath, fileName ?? "");
 			item.dtCreated = Conversions.ToDate(created);
 			item.dtModified = Conversions.ToDate(modified);
 			item.Size = varSize;
