@@ -300,14 +300,15 @@ public partial class frmRules
                 }
 
             // Choosing a field gives the Value cell that field's value list. The rule is only
-            // rewritten once the row is complete, so half-built rows are not dropped by WriteGrid.
+            // rewritten once the row is complete or its field is cleared, so half-built rows are
+            // not dropped by WriteGrid.
             case "Data":
                 {
                     {
                         // add the proper value dropdown:
                         grid.Cells[e.RowIndex, "Value"].DropDownControl = _fields.FieldValues(Conversions.ToString(grid.Cells[e.RowIndex, e.ColIndex].Value));
                         grid.Cells[e.RowIndex, "Value"].Style.TypeFlags = TenTec.Windows.iGridLib.iGCellTypeFlags.EditControl;
-                        if (RowIsComplete(e.RowIndex))
+                        if (RowIsComplete(e.RowIndex) || string.IsNullOrEmpty(Conversions.ToString(grid.Cells[e.RowIndex, e.ColIndex].Value)))
                         {
                             WriteGrid();
                             DoBuildPreview(true);
