@@ -69,7 +69,7 @@ namespace quamenoEdit
         {
             modCommon.fMain.sbText.Text = "Scanning folders for media...";
             RunScan();
-            sbText.Text = "";
+            if (iErrorCount == 0) sbText.Text = "";
             cmdCancel.Text = "Close";
             bWizardDone = true;
         }
