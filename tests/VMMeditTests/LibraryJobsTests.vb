@@ -220,13 +220,19 @@ Public Class LibraryJobsTests
                             Dim live As iGRow = ed.Grid.Rows.Cast(Of iGRow).First(Function(x) x.Cells("FileName").Text = "live.png")
                             live.Selected = True
                             Dim sShown As String = ""
+                            Dim sCleared As String = ""
                             WithDialogs(ed, Sub(f)
                                                 sShown = Ctl(Of Label)(f, "lblRulePreview").Text
+                                                ' A condition whose field is cleared leaves the rule.
+                                                Dim g As iGrid = Ctl(Of iGrid)(f, "iGridRules")
+                                                Editor.Invoke(g, "Commit", g.Rows(0), g.Cols("Data"), "")
+                                                sCleared = Ctl(Of Label)(f, "lblRulePreview").Text
                                                 Editor.Click(f, "btClear")
                                                 Editor.Click(f, "cmdOK")
                                             End Sub, Sub() ed.Click("btnRules"))
 
                             Assert.Equal("[Artist] is ""Abba""", sShown)
+                            Assert.DoesNotContain("Abba", sCleared)
                             Assert.Empty(New Rule(RuleOf(gold.Cells("ID").Value)).Fields)
                             Assert.Empty(New Rule(RuleOf(live.Cells("ID").Value)).Fields)
                             Assert.EndsWith("live.png", New Rule(RuleOf(live.Cells("ID").Value)).File)

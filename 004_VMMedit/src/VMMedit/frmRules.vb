@@ -294,9 +294,10 @@ Public Class frmRules
                     .Cells(e.RowIndex, "Value").DropDownControl = _fields(.Cells(e.RowIndex, e.ColIndex).Value)
 
                     .Cells(e.RowIndex, "Value").Style.TypeFlags = iGCellTypeFlags.DropDownList
-                    ' Changes to Data or EQ are written only when the row is complete. Value and
-                    ' RegEx always write, and WriteGrid skips incomplete rows anyway.
-                    If RowIsComplete(e.RowIndex) Then
+                    ' Changes to Data or EQ are written only when the row is complete; clearing the
+                    ' field also writes, so its condition leaves the rule. Value and RegEx always
+                    ' write, and WriteGrid skips incomplete rows anyway.
+                    If RowIsComplete(e.RowIndex) OrElse CStr(.Cells(e.RowIndex, e.ColIndex).Value) = "" Then
                         WriteGrid()
                         DoBuildPreview(True)
                     End If
