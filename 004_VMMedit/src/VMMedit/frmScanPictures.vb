@@ -50,7 +50,7 @@ Public Class frmScanPictures
     '**** Fire wizard to work...
     frmMain.sbText.Text = "Scanning folders for media..."
     RunScan()
-    sbText.Text = ""
+    If iErrorCount = 0 Then sbText.Text = ""
     '**** Change Cancel button to Close text
     cmdCancel.Text = "Close"
     bWizardDone = True
