@@ -171,7 +171,7 @@ Public Class clsVideos
         Dim FilePath As New clsVideo
         ' FullPath reads the dates from disk first; the dates passed in then replace them. Text
         ' that does not convert to a date throws InvalidCastException.
-        FilePath.FullPath = varPath
+        FilePath.FullPath = System.IO.Path.Combine(varPath, If(fileName, ""))
         FilePath.dtCreated = created
         FilePath.dtModified = modified
         FilePath.Size = varSize
