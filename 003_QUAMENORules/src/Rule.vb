@@ -34,8 +34,8 @@ Public Class Rule
     End Sub
 
 
-    Public Sub New(ByVal __RuleNode As XmlElement)
-        _RuleNode = __RuleNode
+    Public Sub New(ByVal ruleElement As XmlElement)
+        _RuleNode = ruleElement
         _doc = _RuleNode.OwnerDocument
     End Sub
 
@@ -43,16 +43,16 @@ Public Class Rule
     ''' Nothing is parsed yet. Malformed XML throws later, from the first read of doc or
     ''' RuleNode.
     ''' </summary>
-    Public Sub New(ByVal _xml As String)
-        sXML = _xml
+    Public Sub New(ByVal ruleXml As String)
+        sXML = ruleXml
     End Sub
 
     ''' <summary>
     ''' LoadXml replaces whatever the supplied document already held.
     ''' </summary>
-    Public Sub New(ByVal _xml As String, ByVal __doc As XmlDocument)
-        sXML = _xml
-        _doc = __doc
+    Public Sub New(ByVal ruleXml As String, ByVal document As XmlDocument)
+        sXML = ruleXml
+        _doc = document
         _doc.LoadXml(sXML)
         _RuleNode = _doc.DocumentElement
     End Sub
@@ -209,8 +209,7 @@ Public Class Rule
             ' by another document.
             QUAMENORules.Value.doc = Me.doc
             For Each v As QUAMENORules.Value In Value
-                Dim q As XmlElement = v.toElement
-                eParent.AppendChild(q)
+                eParent.AppendChild(v.toElement)
             Next
 
 
@@ -367,7 +366,7 @@ Public Class Rule
             If rex Is Nothing Then Return False
             Try
                 If Not rex.IsMatch(songField.InnerText) Then Return False
-            Catch m As RegexMatchTimeoutException
+            Catch ex As RegexMatchTimeoutException
                 Return False
             End Try
 
@@ -411,9 +410,9 @@ Public Class Rule
         Get
             ' Reading goes through GetField, so asking about an unknown field adds an empty
             ' Field to the rule.
-            Dim eName As XmlElement = GetField(FieldName).SelectSingleNode("RE")
-            If eName Is Nothing Then Return ""
-            Return eName.InnerText
+            Dim eRE As XmlElement = GetField(FieldName).SelectSingleNode("RE")
+            If eRE Is Nothing Then Return ""
+            Return eRE.InnerText
         End Get
         Set(ByVal value As String)
             Try
@@ -425,12 +424,12 @@ Public Class Rule
                 Return
             End Try
 
-            Dim eName As XmlElement = GetField(FieldName)
-            Dim eVal As XmlElement = eName.SelectSingleNode("RE")
-            If Not eVal Is Nothing Then eName.RemoveChild(eVal)
-            eVal = Me.doc.CreateElement("RE")
-            eVal.AppendChild(doc.CreateTextNode(value))
-            eName.AppendChild(eVal)
+            Dim eField As XmlElement = GetField(FieldName)
+            Dim eRE As XmlElement = eField.SelectSingleNode("RE")
+            If Not eRE Is Nothing Then eField.RemoveChild(eRE)
+            eRE = Me.doc.CreateElement("RE")
+            eRE.AppendChild(doc.CreateTextNode(value))
+            eField.AppendChild(eRE)
 
         End Set
     End Property
@@ -442,23 +441,21 @@ Public Class Rule
     ''' </summary>
     Private Function CalcRegularExpression(ByVal FieldName As String) As String
         Dim vRet As String = ""
-        Dim FirstField As Boolean = True
-        Dim eName As XmlElement = GetField(FieldName)
-        For Each VElement As XmlElement In eName.SelectNodes("Value")
+        Dim FirstValue As Boolean = True
+        Dim eField As XmlElement = GetField(FieldName)
+        For Each VElement As XmlElement In eField.SelectNodes("Value")
             Dim v As New Value(VElement)
-            If FirstField Then
-                FirstField = False
+            If FirstValue Then
+                FirstValue = False
             Else
                 vRet &= "|"
             End If
-            Dim s As String = Regex.Escape((v.a))
+            Dim s As String = Regex.Escape(v.a)
             Select Case v.Compare
                 Case ValueCompareType.CaseIgnoreMatch
                     vRet &= "(^" & s & "$)"
-                    Exit Select
                 Case ValueCompareType.CaseIgnoreContains
                     vRet &= "(" & s & ")"
-                    Exit Select
             End Select
         Next
         Me.FieldRegularExpression(FieldName) = vRet
