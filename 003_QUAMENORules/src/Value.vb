@@ -19,9 +19,9 @@ Public Class Value
         If sCompare <> "" Then Compare = [Enum].Parse(GetType(ValueCompareType), sCompare)
     End Sub
 
-    Public Sub New(ByVal _a As String, Optional ByVal _Compare As ValueCompareType = ValueCompareType.CaseIgnoreMatch)
-        a = _a
-        Compare = _Compare
+    Public Sub New(ByVal text As String, Optional ByVal compareType As ValueCompareType = ValueCompareType.CaseIgnoreMatch)
+        a = text
+        Compare = compareType
     End Sub
 
     Public Function toElement() As XmlElement
