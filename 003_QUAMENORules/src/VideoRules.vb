@@ -31,31 +31,30 @@ Public Class VideoRules
 
         _vVal.Clear()
         If loadFromDatabase Then
-            Dim DatabasePath As String = QuamenoDatabase.DatabasePathForReading()
+            Dim sReadPath As String = QuamenoDatabase.DatabasePathForReading()
             ' With no database file, the list stays empty and no error is raised.
-            If System.IO.File.Exists(DatabasePath) Then
-                Dim sConnect As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DatabasePath
+            If System.IO.File.Exists(sReadPath) Then
+                Dim sConnect As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sReadPath
                 Dim dt As New Data.DataTable
                 Dim ds As New Data.DataSet
-                Dim dbAdapter As New System.Data.OleDb.OleDbDataAdapter
                 ' Only rows with a positive video_length are loaded.
                 Dim sql As String = "Select rule, video_start, video_duration from quamenoMedia where video_length > 0"
-                dbAdapter = New System.Data.OleDb.OleDbDataAdapter(sql, sConnect)
+                Dim dbAdapter As New System.Data.OleDb.OleDbDataAdapter(sql, sConnect)
                 ds.Tables.Add(dt)
                 dbAdapter.Fill(dt)
                 For Each r As DataRow In dt.Rows
                     Try
-                        Dim sXML As String = r.ItemArray(0).ToString
+                        Dim sXML As String = r(0).ToString
                         Dim vR As New Rule(sXML)
                         ' A null gives 0, and Val reads the leading number. Example: start 30,
                         ' duration 15 gives PlayAt "30" and PlayEnd "45".
-                        Dim VS As Integer = If(IsDBNull(r(1)), 0, Val(r(1)))
-                        Dim VL As Integer = If(IsDBNull(r(2)), 0, Val(r(2)))
-                        Dim VE As Integer = VS + VL
+                        Dim iStart As Integer = If(IsDBNull(r(1)), 0, Val(r(1)))
+                        Dim iDuration As Integer = If(IsDBNull(r(2)), 0, Val(r(2)))
+                        Dim iEnd As Integer = iStart + iDuration
                         ' Setting PlayAt forces the XML parse, so a malformed rule throws here
                         ' and is counted in SkippedRows.
-                        vR.PlayAt = VS.ToString
-                        vR.PlayEnd = VE.ToString
+                        vR.PlayAt = iStart.ToString
+                        vR.PlayEnd = iEnd.ToString
                         _vVal.Add(vR)
                     Catch ex As Exception
                         _SkippedRows += 1
@@ -83,14 +82,14 @@ Public Class VideoRules
     End Sub
 
     Public Function GetRules(ByVal Song As XmlElement) As RuleList
-        Dim _return = New RuleList
+        Dim result = New RuleList
 
         For Each r As Rule In _vVal
             ' A rule that throws while matching is skipped, not reported.
             Try
                 If r.AppliesTo(Song) Then
                     If Not _dropped.Contains(r.File) Then
-                        _return.Add(r)
+                        result.Add(r)
                     End If
                 End If
             Catch ex As Exception
@@ -99,16 +98,16 @@ Public Class VideoRules
         Next
 
 
-        Return _return
+        Return result
     End Function
 
     Public Function GetAllRules() As RuleList
-        Dim _return = New RuleList
+        Dim result = New RuleList
 
         For Each r As Rule In _vVal
-            _return.Add(r)
+            result.Add(r)
         Next
-        Return _return
+        Return result
     End Function
 
 #End Region
