@@ -13,9 +13,9 @@ Public Class frmMain
 
 #Region "Folders"
     Private Sub btBrowse_Click(sender As System.Object, e As System.EventArgs) Handles btBrowse.Click
-        Dim s As String = txtSourcePath.Text
-        If IO.Directory.Exists(s) Then
-            Me.FolderBrowserDialog1.SelectedPath = s
+        Dim sFolder As String = txtSourcePath.Text
+        If IO.Directory.Exists(sFolder) Then
+            Me.FolderBrowserDialog1.SelectedPath = sFolder
         Else
             ' If the folder dialog is cancelled, SelectedPath keeps this preset value, and the
             ' list below is reloaded from it.
@@ -23,9 +23,9 @@ Public Class frmMain
         End If
 
         Me.FolderBrowserDialog1.ShowDialog()
-        s = Me.FolderBrowserDialog1.SelectedPath
-        Me.txtSourcePath.Text = s
-        PopulateFileList(s)
+        sFolder = Me.FolderBrowserDialog1.SelectedPath
+        Me.txtSourcePath.Text = sFolder
+        PopulateFileList(sFolder)
     End Sub
 
     Private Sub PopulateFileList(ByVal path As String)
@@ -35,14 +35,11 @@ Public Class frmMain
         ' The list is cleared before the existence check, so a missing folder leaves the grid
         ' empty.
         Me.iGridFiles.Rows.Clear()
-        Dim fi As IO.FileInfo
         If dir.Exists Then
-            For Each fsi As IO.FileInfo In dir.GetFileSystemInfos("*.rtf")
-                fi = fsi
+            For Each fi As IO.FileInfo In dir.GetFileSystemInfos("*.rtf")
                 Dim xRow As TenTec.Windows.iGridLib.iGRow = Me.iGridFiles.Rows.Add()
                 xRow.Cells("fullpath").Value = fi.FullName
                 xRow.Cells("file").Value = fi.Name
-                xRow = Nothing
             Next
         End If
         Me.iGridFiles.PerformAction(TenTec.Windows.iGridLib.iGActions.ColBestFit)
