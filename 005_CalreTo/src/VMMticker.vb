@@ -113,8 +113,6 @@ Public Class VMMticker
         g.DrawLine(p, New Point(Me.ClientRectangle.Left, Me.ClientRectangle.Top), New Point(ClientRectangle.Width - border, Me.ClientRectangle.Top))
 
         ' Draw a line on the Left
-        p = System.Drawing.Pens.DarkGray
-
         g.DrawLine(p, New Point(Me.ClientRectangle.Left, Me.ClientRectangle.Top), New Point(Me.ClientRectangle.Left, ClientRectangle.Height - border))
 
         ' Draw a line on the Bottom
@@ -123,11 +121,9 @@ Public Class VMMticker
         g.DrawLine(p, New Point(Me.ClientRectangle.Left, ClientRectangle.Height - border), New Point(ClientRectangle.Width - border, ClientRectangle.Height - border))
 
         ' Draw a line on the Right
-        p = System.Drawing.Pens.White
-
         g.DrawLine(p, New Point(ClientRectangle.Width - border, Me.ClientRectangle.Top), New Point(ClientRectangle.Width - border, ClientRectangle.Height - border))
 
-    End Sub 'Draw3DBorder
+    End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
 
@@ -144,16 +140,13 @@ Public Class VMMticker
             ' This bitmap only supplies a Graphics for measuring; its size does not limit the
             ' measured text.
             bmpSizeCalc = New Bitmap(2048, 150)
-            Dim f As Font
-            f = myDrawFont
             Dim g As Graphics
             g = Graphics.FromImage(bmpSizeCalc)
-            Dim Size1 As SizeF
-            Size1 = g.MeasureString(msgHot, f)
+            Dim textSize As SizeF
+            textSize = g.MeasureString(msgHot, myDrawFont)
             ' The Single width is rounded to a whole pixel when stored in the Integer.
-            iMsgW = Size1.Width
-            Size1 = g.MeasureString(msgHot, f)
-            iMsgH = Size1.Height
+            iMsgW = textSize.Width
+            iMsgH = textSize.Height
             g.Dispose()
 
 
@@ -179,7 +172,6 @@ Public Class VMMticker
         ' Draw the Blackground
         Dim Bg_brush As New SolidBrush(barColor)
         Dim crFill As Rectangle = Me.ClientRectangle
-        crFill.Width = crFill.Width
         bg.FillRectangle(Bg_brush, crFill)
         Bg_brush.Dispose()
 
