@@ -92,7 +92,7 @@ Public Class VideoJobsTests
 
 #End Region
 
-#Region "sidebar preview, marks and clip editor (jobs 25-27)"
+#Region "sidebar preview, marks and clip editor"
 
     <Fact>
     Public Sub SidebarPreviewPlaysTheClipOrTheWholeFileStopMuteAndSliderSeek()
@@ -225,7 +225,7 @@ Public Class VideoJobsTests
 
 #End Region
 
-#Region "video source files (job 28)"
+#Region "video source files"
 
     <Fact>
     Public Sub VideoBrowseScanPutsWmvAviAndMp4FilesIntoTheVideoList()
