@@ -114,7 +114,7 @@ Partial Public Class frmMain
     ''' panel gives a 320 px wide preview that is 180 px high. The video panel sits on the same spot
     ''' and is 60 px taller.
     ''' </summary>
-    Private Sub ugPanel_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles ugFilePanel.Layout
+    Private Sub ugFilePanel_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles ugFilePanel.Layout
         Dim width As Integer = ugFilePanel.Width
         If width < 40 Then width = 40
         If width > 20 Then
@@ -646,7 +646,7 @@ Partial Public Class frmMain
         DoGetDetails()
     End Sub
 
-    Private Sub ugFilePanel_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles ugRulesPanel.Layout
+    Private Sub ugRulesPanel_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles ugRulesPanel.Layout
     End Sub
 
     Private Sub EditToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditToolStripMenuItem.Click
