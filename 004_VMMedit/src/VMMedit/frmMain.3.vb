@@ -226,8 +226,8 @@ Namespace VMMedit
             If bUseGrouping Then
                 ' The level of the last row, minus one, is taken as the deepest group level.
                 ' rowCounts holds one slot for each level from 0 to that value.
-                Dim gridRowCount As Integer = iGridLibrary.Rows(iGridLibrary.Rows.Count - 1).Level - 1
-                Dim rowCounts As Integer() = New Integer(gridRowCount) {} ' level -> number of child rows of this level
+                Dim deepestLevel As Integer = iGridLibrary.Rows(iGridLibrary.Rows.Count - 1).Level - 1
+                Dim rowCounts As Integer() = New Integer(deepestLevel) {} ' level -> number of child rows of this level
                 Dim subCount As Integer = 0 ' number of child rows of current level
                 ' The rows are walked from the bottom, so the children of a group are counted
                 ' before the group's total row is reached.
@@ -249,8 +249,8 @@ Namespace VMMedit
                             ' A deepest-level total adds its visible children to every level. Each
                             ' total then shows its count, for example "Tag  (3) ", and resets the
                             ' counter for its own level.
-                            If gridRow.Level = gridRowCount Then
-                                For level = 0 To gridRowCount
+                            If gridRow.Level = deepestLevel Then
+                                For level = 0 To deepestLevel
                                     rowCounts(level) += subCount
                                 Next
                             End If
