@@ -79,10 +79,10 @@ Partial Public Class frmMain
         If iGridLibrary.CurRow.Type = iGRowType.Normal Then
             Dim ThisRow As iGRow = iGridLibrary.CurRow
             Dim sfd As New SaveFileDialog()
-            Dim targfile As String = ThisRow.Cells("FileName").Text
-            Dim ext As String = Path.GetExtension(targfile)
+            Dim oldFileName As String = ThisRow.Cells("FileName").Text
+            Dim ext As String = Path.GetExtension(oldFileName)
             sfd.InitialDirectory = ThisRow.Cells("Filepath").Text
-            sfd.FileName = targfile
+            sfd.FileName = oldFileName
             sfd.OverwritePrompt = False
             If ext <> "" Then
                 ' JIC there's a leading dot
@@ -94,18 +94,18 @@ Partial Public Class frmMain
             End If
             If sfd.ShowDialog() <> DialogResult.OK Then Return
 
-            Dim targetLC As String = BuildFullPath(ThisRow.Cells("FilePath").Text, ThisRow.Cells("FileName").Text)
-            Dim dialogLC As String = sfd.FileName
+            Dim oldFullPath As String = BuildFullPath(ThisRow.Cells("FilePath").Text, ThisRow.Cells("FileName").Text)
+            Dim newFullPath As String = sfd.FileName
             ' Windows paths ignore case, so picking the same path in any casing is treated as no
             ' change.
-            If String.Equals(targetLC, dialogLC, StringComparison.OrdinalIgnoreCase) Then
+            If String.Equals(oldFullPath, newFullPath, StringComparison.OrdinalIgnoreCase) Then
                 Return
             End If
             ' The dialog's overwrite prompt is off; an existing target is refused here instead of
             ' replaced.
-            If File.Exists(dialogLC) Then
+            If File.Exists(newFullPath) Then
                 frmFancyMsgBox.ShowMsg("A file with that name already exists." & vbCrLf &
-                        dialogLC, MsgBoxStyle.OkOnly, "Rename", Nothing)
+                        newFullPath, MsgBoxStyle.OkOnly, "Rename", Nothing)
                 Return
             End If
 
@@ -118,7 +118,7 @@ Partial Public Class frmMain
             Try
                 ' If the media move fails nothing else has changed yet, so leaving here keeps the
                 ' grid, the database and the disk in step.
-                File.Move(targetLC, dialogLC)
+                File.Move(oldFullPath, newFullPath)
             Catch ex As Exception
                 LogError(ex, "frmMain: Rename File")
                 frmFancyMsgBox.ShowMsg("Could not rename the file." & vbCrLf &
@@ -129,9 +129,9 @@ Partial Public Class frmMain
             ' The companion file is the full media name plus ".xml", e.g. clip.mp4 becomes
             ' clip.mp4.xml. If it cannot be moved, the rename still goes on and the XML stays
             ' under the old name.
-            If File.Exists(targetLC & ".xml") Then
+            If File.Exists(oldFullPath & ".xml") Then
                 Try
-                    File.Move(targetLC & ".xml", dialogLC & ".xml")
+                    File.Move(oldFullPath & ".xml", newFullPath & ".xml")
                 Catch ex As Exception
                     LogError(ex, "frmMain: Rename companion XML")
                     frmFancyMsgBox.ShowMsg("The file was renamed, but its companion .xml could not be." & vbCrLf &
@@ -140,7 +140,7 @@ Partial Public Class frmMain
             End If
 
             targetFile = New clsFile()
-            targetFile.GetFSO(New FileInfo(dialogLC))
+            targetFile.GetFSO(New FileInfo(newFullPath))
 
             ' The extension is stored in lower case, as is the full path in the target column.
             targetFile.ext = LCase(targetFile.ext)
@@ -163,7 +163,7 @@ Partial Public Class frmMain
             Else
                 targetrule = New Rule()
             End If
-            targetrule.File = dialogLC
+            targetrule.File = newFullPath
             ThisRow.Cells("Rule").Value = targetrule
 
             Try
@@ -740,17 +740,17 @@ Partial Public Class frmMain
         Dim f As frmClipEdit
         Dim irw As iGRow
         Dim iStart As Integer
-        Dim iDuration As Integer
+        Dim iMediaLengthMs As Integer
 
         Dim iEnd As Integer
 
         If Not IsNothing(iGridLibrary.CurRow) Then
-            iDuration = CellMs("video_length")
+            iMediaLengthMs = CellMs("video_length")
             iStart = CellMs("video_start")
-            Dim iLen As Integer = CellMs("video_duration")
+            Dim iClipLengthMs As Integer = CellMs("video_duration")
             ' The grid stores a start and a length in milliseconds; the dialog works on start and
             ' end TimeSpans.
-            iEnd = iStart + iLen
+            iEnd = iStart + iClipLengthMs
 
             f = New frmClipEdit
 
@@ -758,7 +758,7 @@ Partial Public Class frmMain
             f.MediaPath = BuildFullPath(irw.Cells("FilePath").Text, irw.Cells("FileName").Text)
             irw = Nothing
             f.Muted = bMutePlayer
-            f._MaxLengthMs = iDuration
+            f._MaxLengthMs = iMediaLengthMs
 
             f.tsStartTime = New TimeSpan(0, 0, 0, 0, iStart)
             f.tsEndTime = New TimeSpan(0, 0, 0, 0, iEnd)
@@ -769,16 +769,16 @@ Partial Public Class frmMain
 
                 ' The current row is checked again before any cell is written.
                 If Not IsNothing(iGridLibrary.CurRow) Then
-                    iDuration = f._MaxLengthMs
+                    iMediaLengthMs = f._MaxLengthMs
 
-                    iGridLibrary.CurRow.Cells("video_length").Value = iDuration
+                    iGridLibrary.CurRow.Cells("video_length").Value = iMediaLengthMs
 
                     ' Written back as milliseconds, e.g. marks at 2.5 s and 9 s store start 2500
                     ' and duration 6500.
                     iGridLibrary.CurRow.Cells("video_start").Value = tsClipStartTime.TotalMilliseconds
                     iGridLibrary.CurRow.Cells("video_duration").Value = tsClipEndTime.TotalMilliseconds - tsClipStartTime.TotalMilliseconds
 
-                    LiveTrack.DurationAnalyze = iDuration
+                    LiveTrack.DurationAnalyze = iMediaLengthMs
                     LiveTrack.ClipStart = tsClipStartTime
                     LiveTrack.ClipEnd = tsClipEndTime
 
