@@ -492,9 +492,9 @@ Partial Public Class frmMain
         ShowPreviewControls(False)
     End Sub
 
-    Private Sub ShowPreviewControls(bShown As Boolean)
-        trackPreviewPlayer.Visible = bShown
-        pnlEditVideoButtons.Visible = bShown
+    Private Sub ShowPreviewControls(bVisible As Boolean)
+        trackPreviewPlayer.Visible = bVisible
+        pnlEditVideoButtons.Visible = bVisible
     End Sub
 
     Private Sub btPreview_Click(sender As Object, e As EventArgs) Handles btPreview.Click, PlayToolStripMenuItem.Click

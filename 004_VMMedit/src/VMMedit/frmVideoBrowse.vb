@@ -1087,9 +1087,9 @@ Public Class frmVideoBrowse
 
 
     End Sub
-    Private Sub ShowPreviewControls(bShown As Boolean)
-        pbProgress.Visible = bShown
-        btnStop.Visible = bShown
+    Private Sub ShowPreviewControls(bVisible As Boolean)
+        pbProgress.Visible = bVisible
+        btnStop.Visible = bVisible
 
     End Sub
 
