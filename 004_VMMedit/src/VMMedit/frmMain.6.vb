@@ -453,8 +453,8 @@ Partial Public Class frmMain
         ' Compute clip length.
         If LiveTrack.IsClip = True Then
             ' A clip marked from 5 s to 12 s gives a Duration of 7 s.
-            Dim iClipLength As TimeSpan = LiveTrack.ClipEnd - LiveTrack.ClipStart
-            LiveTrack.Duration = iClipLength.TotalSeconds
+            Dim tsClipLength As TimeSpan = LiveTrack.ClipEnd - LiveTrack.ClipStart
+            LiveTrack.Duration = tsClipLength.TotalSeconds
         Else
             LiveTrack.Duration = myPreviewPlayer.Media.Length.TotalSeconds
         End If
@@ -614,8 +614,8 @@ Partial Public Class frmMain
             LiveTrack.CurPositionMs = 0.0
 
             If LiveTrack.IsClip = True Then
-                Dim iClipLength As TimeSpan = LiveTrack.ClipEnd - LiveTrack.ClipStart
-                LiveTrack.Duration = iClipLength.TotalSeconds
+                Dim tsClipLength As TimeSpan = LiveTrack.ClipEnd - LiveTrack.ClipStart
+                LiveTrack.Duration = tsClipLength.TotalSeconds
             Else
                 LiveTrack.Duration = myPreviewPlayer.Media.Duration.TotalSeconds
 
@@ -648,8 +648,8 @@ Partial Public Class frmMain
 
     Private Sub DoTickUpdate()
         If LiveTrack.IsClip = True Then
-            Dim iClipLength As TimeSpan = LiveTrack.ClipEnd - LiveTrack.ClipStart
-            LiveTrack.Duration = iClipLength.TotalMilliseconds / 1000
+            Dim tsClipLength As TimeSpan = LiveTrack.ClipEnd - LiveTrack.ClipStart
+            LiveTrack.Duration = tsClipLength.TotalMilliseconds / 1000
         Else
             LiveTrack.Duration = myPreviewPlayer.Media.Length.TotalSeconds
         End If
