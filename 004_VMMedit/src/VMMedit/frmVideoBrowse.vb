@@ -1355,10 +1355,10 @@ Public Class frmVideoBrowse
 
         End If
         Dim maxFileLengthMs As Int32 = CellMs(Me.lblFile.Tag)
-        Dim iCellMs As Int32 = CellMs(iGridVid.CurRow.Cells("Valid").Value)
+        Dim iValid As Int32 = CellMs(iGridVid.CurRow.Cells("Valid").Value)
         ' Editing is refused for a missing file (Valid not 0) or an unknown length, since the
         ' dialog needs a positive maximum.
-        If iCellMs <> 0 OrElse maxFileLengthMs <= 0 Then
+        If iValid <> 0 OrElse maxFileLengthMs <= 0 Then
             frmFancyMsgBox.ShowMsg("The clip times can't be set: the video is missing or its length is unknown.", _
                                   MsgBoxStyle.OkOnly, _
                                   "Clip Times", Nothing)
