@@ -201,20 +201,20 @@ Public Class frmVideoBrowse
         End With
     End Sub
     Private Sub DoBuildDictionary()
-        Dim val As String
+        Dim sKey As String
         For Each g As iGRow In frmMain.iGridLibrary.Rows
             If g.Cells("Video_length").Text = "Yes" Then
-                val = BuildFullPath(g.Cells("Filepath").Text, g.Cells("FileName").Text)
-                val = val.ToLower()
+                sKey = BuildFullPath(g.Cells("Filepath").Text, g.Cells("FileName").Text)
+                sKey = sKey.ToLower()
                 ' Keys are lower-cased full paths, because PrescanRules, PopulateClips and
                 ' DoDeleteRow look them up that way and SortedDictionary compares
                 ' case-sensitively. The value is how many library rows point at the file.
-                If myOldVideoClips.ContainsKey(val) Then
-                    Dim ii As Int32 = myOldVideoClips(val)
+                If myOldVideoClips.ContainsKey(sKey) Then
+                    Dim ii As Int32 = myOldVideoClips(sKey)
                     ii += 1
-                    myOldVideoClips(val) = ii
+                    myOldVideoClips(sKey) = ii
                 Else
-                    myOldVideoClips.Add(val.ToLower(), 1)
+                    myOldVideoClips.Add(sKey.ToLower(), 1)
                 End If
             End If
         Next
