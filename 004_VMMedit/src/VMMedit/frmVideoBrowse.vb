@@ -1736,20 +1736,20 @@ Public Class frmVideoBrowse
         Dim result As FilterRow() = New FilterRow(iGridVid.Rows.Count - 1) {}
 
         For i As Integer = 0 To result.Length - 1
-            Dim v As iGRow = iGridVid.Rows(i)
-            Dim f As New FilterRow
+            Dim gridRow As iGRow = iGridVid.Rows(i)
+            Dim fr As New FilterRow
 
-            f.Normal = (v.Type = iGRowType.Normal)
+            fr.Normal = (gridRow.Type = iGRowType.Normal)
 
-            If f.Normal Then
+            If fr.Normal Then
 
-                f.FilePath = v.Cells("FilePath").Text
+                fr.FilePath = gridRow.Cells("FilePath").Text
 
 
-                f.FileName = v.Cells("FileName").Text
+                fr.FileName = gridRow.Cells("FileName").Text
 
             End If
-            result(i) = f
+            result(i) = fr
 
         Next
         Return result
