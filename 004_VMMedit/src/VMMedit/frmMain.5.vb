@@ -57,19 +57,19 @@ Partial Public Class frmMain
     Private Sub DoSetHighlight()
         bUseAMPSHighlight = fnGetRegKey(enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\SYMEDOR\AMPS4\Options", "HighLight", "1")
 
-        Dim backColor As System.Drawing.Color = Drawing.SystemColors.Highlight
-        Dim foreColor As System.Drawing.Color = Drawing.SystemColors.HighlightText
+        Dim selBackColor As System.Drawing.Color = Drawing.SystemColors.Highlight
+        Dim selForeColor As System.Drawing.Color = Drawing.SystemColors.HighlightText
 
         If bUseAMPSHighlight Then
             ' An alpha of 100 makes the selected-row colour partly see-through over the row
             ' colours. The registry string converts to Boolean, so "0" is False and other numbers
             ' are True.
-            backColor = System.Drawing.Color.FromArgb(100, backColor.R, backColor.G, backColor.B)
+            selBackColor = System.Drawing.Color.FromArgb(100, selBackColor.R, selBackColor.G, selBackColor.B)
         End If
 
         With iGridLibrary
-            .SelRowsBackColor = backColor
-            .SelRowsForeColor = foreColor
+            .SelRowsBackColor = selBackColor
+            .SelRowsForeColor = selForeColor
         End With
     End Sub
     Private Sub mnuToolsValidate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsValidate.Click
