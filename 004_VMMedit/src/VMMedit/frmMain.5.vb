@@ -570,7 +570,7 @@ Partial Public Class frmMain
     End Sub
     Private Sub DoEditMusicFile()
         'get audio editor from registry
-        Dim chPath As String = ""
+        Dim sCmdTemplate As String = ""
         Dim tPath As String = ""
 
         ' The SoundEditor value is a Boolean flag. When it is missing it reads as "0", which
@@ -590,10 +590,10 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        chPath = fnGetRegKey(enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\SYMEDOR\AMPS4\Programs", "Target", "%file%")
+        sCmdTemplate = fnGetRegKey(enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\SYMEDOR\AMPS4\Programs", "Target", "%file%")
         ' The path replaces %file% as plain text, so any quotes needed around paths with spaces
         ' must come from the stored template.
-        Dim Cmd As String = chPath.Replace("%file%", txtFileInfo.Text)
+        Dim Cmd As String = sCmdTemplate.Replace("%file%", txtFileInfo.Text)
 
         Try
             ' Starts the editor without waiting for it to exit. A launch failure only shows a
