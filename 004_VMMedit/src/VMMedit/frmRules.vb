@@ -432,15 +432,15 @@ Public Class frmRules
                 NewRow.Cells("Data").Value = item
                 NewRow.Cells("RegEx").Value = _rule.FieldRegularExpression(item)
             Else
-                For Each val As QUAMENORules.Value In _rule.FieldValues(item)
+                For Each fieldValue As QUAMENORules.Value In _rule.FieldValues(item)
                     Dim NewRow As iGRow = iGridRules.Rows.Add()
                     NewRow.Cells("Data").Value = item
-                    If val.Compare = QUAMENORules.ValueCompareType.CaseIgnoreMatch Then
+                    If fieldValue.Compare = QUAMENORules.ValueCompareType.CaseIgnoreMatch Then
                         NewRow.Cells("EQ").Value = "equals"
                     Else
                         NewRow.Cells("EQ").Value = "contains"
                     End If
-                    NewRow.Cells("Value").Value = val.a
+                    NewRow.Cells("Value").Value = fieldValue.a
 
                     NewRow.Cells("Value").DropDownControl = _fields(item)
                     NewRow.Cells("Value").Style.TypeFlags = iGCellTypeFlags.DropDownList
