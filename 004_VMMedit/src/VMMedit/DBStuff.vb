@@ -428,10 +428,10 @@ Module DBStuff
         End Try
     End Sub
 
-    Public Sub dbSaveFileValid(ByVal index As Integer, ByVal Val As Integer)
-        dbSaveFileValidAccess(index, Val)
+    Public Sub dbSaveFileValid(ByVal index As Integer, ByVal iValid As Integer)
+        dbSaveFileValidAccess(index, iValid)
     End Sub
-    Private Sub dbSaveFileValidAccess(ByVal index As Integer, ByVal val As Integer)
+    Private Sub dbSaveFileValidAccess(ByVal index As Integer, ByVal iValid As Integer)
         Dim myCon As PooledConnection = PooledConnection.MakeNew
         Try
             ' Failures are only logged, so a missing ID or a failed update looks the same to the
@@ -441,7 +441,7 @@ Module DBStuff
             Dim myCmd As Object = myCon.GetCommand
             Dim otInt As OleDb.OleDbType = OleDb.OleDbType.Integer
             myCmd.CommandText = strSQL
-            myCmd.Parameters.Add("@p1", otInt).Value = val
+            myCmd.Parameters.Add("@p1", otInt).Value = iValid
             myCmd.ExecuteNonQuery()
         Catch ex As Exception
             LogError(ex, "dbSaveFileValidAccess")
