@@ -849,7 +849,7 @@ Partial Public Class frmMain
 
 #Region " Rand testing "
 
-    Private Sub btnFileDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDetails.Click
+    Private Sub btnDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDetails.Click
         DoGetDetails()
     End Sub
 
