@@ -28,7 +28,7 @@ Public Class frmValidateFiles
         End If
     End Sub
 
-    Private Sub frmTagScan_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub frmValidateFiles_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         iMaxCount = 0
         lblProgressInfo.Visible = False
 

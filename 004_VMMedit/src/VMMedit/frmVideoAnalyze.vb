@@ -11,13 +11,13 @@ Public Class frmVideoAnalyze
     Private bAnalyzeLength As Boolean = True
     Private bRunning As Boolean = False
 
-    Private Sub frmTagScan_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub frmVideoAnalyze_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         If (bAutoFireWizard = True) Then
             DoKickOff()
         End If
     End Sub
 
-    Private Sub frmTagScan_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmVideoAnalyze_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         iMaxCount = 0
         lblProgressInfo.Visible = False
