@@ -39,25 +39,25 @@ Public Class clsClips
     ''' </summary>
     Public Function Add(ByVal varPath As String, ByVal fileName As String, ByVal created As String, ByVal modified As String, ByVal varSize As String, ByVal ext As String) As clsFile
 
-        Dim FilePath As New clsClip
+        Dim newClip As New clsClip
 
-        FilePath.Path = varPath
+        newClip.Path = varPath
 
-        FilePath.Name = fileName
+        newClip.Name = fileName
 
-        FilePath.Created = created
+        newClip.Created = created
 
-        FilePath.Modified = modified
+        newClip.Modified = modified
 
-        FilePath.Size = varSize
+        newClip.Size = varSize
 
-        FilePath.ext = ext
+        newClip.ext = ext
 
-        FilePath.Found = False
+        newClip.Found = False
 
-        InnerList.Add(FilePath)
+        InnerList.Add(newClip)
 
-        Return FilePath
+        Return newClip
 
     End Function
 
@@ -97,13 +97,13 @@ Public Class clsClips
     ''' </summary>
     Public Sub Remove(ByVal Index As Integer)
 
-        Dim fileName As clsClip
+        Dim entry As clsClip
 
-        fileName = CType(InnerList(Index), clsClip)
+        entry = CType(InnerList(Index), clsClip)
 
-        If Not fileName Is Nothing Then
+        If Not entry Is Nothing Then
 
-            InnerList.Remove(fileName)
+            InnerList.Remove(entry)
 
         End If
 

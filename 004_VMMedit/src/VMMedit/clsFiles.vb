@@ -189,25 +189,25 @@ Public Class clsFiles
     ''' </summary>
     Public Function Add(ByVal varPath As String, ByVal fileName As String, ByVal created As String, ByVal modified As String, ByVal varSize As String, ByVal ext As String) As clsFile
 
-        Dim FilePath As New clsFile
+        Dim newFile As New clsFile
 
-        FilePath.Path = varPath
+        newFile.Path = varPath
 
-        FilePath.Name = fileName
+        newFile.Name = fileName
 
-        FilePath.Created = created
+        newFile.Created = created
 
-        FilePath.Modified = modified
+        newFile.Modified = modified
 
-        FilePath.Size = varSize
+        newFile.Size = varSize
 
-        FilePath.ext = ext
+        newFile.ext = ext
 
-        FilePath.Found = False
+        newFile.Found = False
 
-        InnerList.Add(FilePath)
+        InnerList.Add(newFile)
 
-        Return FilePath
+        Return newFile
 
     End Function
 
@@ -247,13 +247,13 @@ Public Class clsFiles
     ''' </summary>
     Public Sub Remove(ByVal Index As Integer)
 
-        Dim fileName As clsFile
+        Dim entry As clsFile
 
-        fileName = CType(InnerList(Index), clsFile)
+        entry = CType(InnerList(Index), clsFile)
 
-        If Not fileName Is Nothing Then
+        If Not entry Is Nothing Then
 
-            InnerList.Remove(fileName)
+            InnerList.Remove(entry)
 
         End If
 

@@ -168,16 +168,16 @@ Public Class clsVideos
 
     Public Function Add(ByVal varPath As String, ByVal fileName As String, ByVal created As String, ByVal modified As String, ByVal varSize As String, ByVal ext As String) As clsVideo
 
-        Dim FilePath As New clsVideo
+        Dim newVideo As New clsVideo
         ' FullPath reads the dates from disk first; the dates passed in then replace them. Text
         ' that does not convert to a date throws InvalidCastException.
-        FilePath.FullPath = System.IO.Path.Combine(varPath, If(fileName, ""))
-        FilePath.dtCreated = created
-        FilePath.dtModified = modified
-        FilePath.Size = varSize
-        InnerList.Add(FilePath)
+        newVideo.FullPath = System.IO.Path.Combine(varPath, If(fileName, ""))
+        newVideo.dtCreated = created
+        newVideo.dtModified = modified
+        newVideo.Size = varSize
+        InnerList.Add(newVideo)
 
-        Return FilePath
+        Return newVideo
 
     End Function
 
@@ -203,10 +203,10 @@ Public Class clsVideos
     ''' before Index.
     ''' </summary>
     Public Sub Remove(ByVal Index As Integer)
-        Dim fileName As clsVideo
-        fileName = CType(InnerList(Index), clsVideo)
-        If Not fileName Is Nothing Then
-            InnerList.Remove(fileName)
+        Dim entry As clsVideo
+        entry = CType(InnerList(Index), clsVideo)
+        If Not entry Is Nothing Then
+            InnerList.Remove(entry)
         End If
     End Sub
 
