@@ -183,7 +183,7 @@ Public Class frmScanVideos
         Dim count As Integer = 0
 
         If folder <> "" Then
-            Dim bMatch As Integer
+            Dim iAdded As Integer
             Dim filters() As String = {"*.wmv", "*.avi", "*.mp4"}
             For Each filter As String In filters
                 ' Each pattern is a separate listing. A three-letter extension pattern also
@@ -203,9 +203,9 @@ Public Class frmScanVideos
                     count += 1
                     iFileCount += 1
                     ' Only a positive result from Integrate is added to the new-file count.
-                    bMatch = myVideos.Integrate(myVideo)
-                    If bMatch > 0 Then
-                        iNewFileCount += bMatch
+                    iAdded = myVideos.Integrate(myVideo)
+                    If iAdded > 0 Then
+                        iNewFileCount += iAdded
                     End If
                 Next childVideo
             Next filter
