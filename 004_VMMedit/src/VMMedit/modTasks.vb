@@ -77,8 +77,8 @@ Module modTasks
         Try
             myGrid.DefaultRow.Height = myGrid.GetPreferredRowHeight(True, True)
             myGrid.DefaultAutoGroupRow.Height = myGrid.DefaultRow.Height
-            For Each myFile In myGrid.Rows
-                myFile.Height = myGrid.DefaultRow.Height
+            For Each row In myGrid.Rows
+                row.Height = myGrid.DefaultRow.Height
             Next
         Finally
             myGrid.ResumeLayout()
