@@ -158,9 +158,9 @@ Public Class XMLINI
         If Not Index.Contains("/") Then Return ""
 
         ' Only the first two parts are used, so "a/b/c" reads key "b" in section "a".
-        Dim parse As Object = Index.Split("/"c)
-        Dim Section As String = parse(0)
-        Dim Key As String = parse(1)
+        Dim parts As String() = Index.Split("/"c)
+        Dim Section As String = parts(0)
+        Dim Key As String = parts(1)
 
         SyncLock docLock
             Try
