@@ -473,13 +473,13 @@ Partial Public Class frmMain
     Private Sub SetUltraColors()
         Try
             ' COLOR_GRADIENTACTIVECAPTION
-            Dim bread As Int32 = GetSysColor(27)
+            Dim colorRef As Int32 = GetSysColor(27)
             ' GetSysColor returns a COLORREF with red in the low byte, then green, then blue. For
             ' example 0x00C08040 gives R=64, G=128, B=192.
-            Dim r As Color = Color.FromArgb(255, bread And 255, (bread \ 256) And 255, (bread \ 65536) And 255)
+            Dim gradientColor As Color = Color.FromArgb(255, colorRef And 255, (colorRef \ 256) And 255, (colorRef \ 65536) And 255)
 
-            Me.ugFileTag.HeaderAppearance.BackColor2 = r
-            Me.ugMedia.HeaderAppearance.BackColor2 = r
+            Me.ugFileTag.HeaderAppearance.BackColor2 = gradientColor
+            Me.ugMedia.HeaderAppearance.BackColor2 = gradientColor
             Me.ugFileTag.HeaderAppearance.BackColor = SystemColors.ActiveCaption
             Me.ugMedia.HeaderAppearance.BackColor = SystemColors.ActiveCaption
             Me.ugFileTag.HeaderAppearance.ForeColor = SystemColors.ActiveCaptionText
