@@ -42,13 +42,13 @@ Partial Public Class frmMain
                 LogError(e.Error, "bgwData")
             Else
                 ' check the collection against total number of grid rows
-                Dim btemp As Boolean() = DirectCast(e.Result, Boolean())
+                Dim bResult As Boolean() = DirectCast(e.Result, Boolean())
                 ' The worker's result must have one entry per grid row. A different length means
                 ' rows were added, cleared or regrouped while it ran, so the result is dropped and
                 ' bRequestPending makes tmrRequests start a fresh filter run.
-                If btemp.Length = iGridLibrary.Rows.Count Then
+                If bResult.Length = iGridLibrary.Rows.Count Then
                     ' lucky, valid result, show the results
-                    bShown = btemp
+                    bShown = bResult
                     Cursor.Current = Cursors.WaitCursor
                     Try
                         DoShowVisible()
@@ -123,10 +123,10 @@ Partial Public Class frmMain
         ' ExitPrompt is read from the AMPS4 key, not AMPSvmm. Its default of "1" means the prompt
         ' is shown when the value is not set.
         If fnGetRegKey(enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\SYMEDOR\AMPS4\Options", "ExitPrompt", "1") Then
-            Dim Temp1 As MsgBoxResult = frmFancyMsgBox.ShowMsg("Quit program?", MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.YesNo, "Exit AMPSvmm editor", Nothing)
+            Dim answer As MsgBoxResult = frmFancyMsgBox.ShowMsg("Quit program?", MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.YesNo, "Exit AMPSvmm editor", Nothing)
             ' Only Yes goes on to shut down. No or Cancel keeps the program open and returns focus
             ' to the grid.
-            If Temp1 = MsgBoxResult.Cancel Or Temp1 = MsgBoxResult.No Then
+            If answer = MsgBoxResult.Cancel Or answer = MsgBoxResult.No Then
                 FocusGrid()
                 Exit Sub
             End If
@@ -434,11 +434,11 @@ Partial Public Class frmMain
         btnSideShow.Image = ImageList1.Images(3)
         btnSideHide.Image = ImageList1.Images(2)
         ' check to see if the sidebar should be visible
-        Dim bTemp As Boolean = False
-        bTemp = My.Settings.bSideBar
+        Dim bShowSideBar As Boolean = False
+        bShowSideBar = My.Settings.bSideBar
         ' scan the menu FIRST, as event MnuViewSideBarClick(Nothing,Nothing) will fire
-        mnuViewSideBar.Checked = bTemp
-        If bTemp Then
+        mnuViewSideBar.Checked = bShowSideBar
+        If bShowSideBar Then
             ' show the side bar
             SplitContainer1.Panel2Collapsed = False
             btnSideShow.Visible = False
@@ -649,9 +649,9 @@ Partial Public Class frmMain
 
     Private Sub DoGetLayout()
         ' should be called after pictures are placed into grid
-        Dim sTemp As String
-        sTemp = My.Settings.Item("myLayout")
-        If sTemp <> "" Then
+        Dim sLayout As String
+        sLayout = My.Settings.Item("myLayout")
+        If sLayout <> "" Then
 
             ' SHIFT key at startup resets the column layout
             If System.Windows.Forms.Control.ModifierKeys = Keys.Shift Then
@@ -660,7 +660,7 @@ Partial Public Class frmMain
             End If
             Try
                 ' A layout string the grid rejects is logged, and the columns stay as built above.
-                iGridLibrary.LayoutObject.Text = sTemp
+                iGridLibrary.LayoutObject.Text = sLayout
             Catch ex As Exception
                 LogError(ex, "frmMain: Grid Layout Load")
             End Try
@@ -883,18 +883,18 @@ Partial Public Class frmMain
     Private Sub PrepareVisuals()
         ' sets up default display option for grid
         ' to enable column group boxes
-        Dim bTemp As Boolean = My.Settings.Item("ShowColGroups")
+        Dim bShowColGroups As Boolean = My.Settings.Item("ShowColGroups")
 
         ' shift modifier OVERRIDES layout and shows col group turn off
         If System.Windows.Forms.Control.ModifierKeys = Keys.Shift Then
-            bTemp = False
+            bShowColGroups = False
         End If
 
 
-        Me.mnuViewColGroups.Checked = bTemp
-        iGridLibrary.GroupBox.Visible = bTemp
+        Me.mnuViewColGroups.Checked = bShowColGroups
+        iGridLibrary.GroupBox.Visible = bShowColGroups
 
-        bUseGrouping = bTemp
+        bUseGrouping = bShowColGroups
         ' clean up side panel
         DoFixSidePanel()
 
