@@ -374,17 +374,17 @@ Partial Public Class frmMain
             Dim iSelectedIndex As Integer = iGridLibrary.SelectedRows(0).Index
 
             Dim myAnswer As DialogResult
-            Dim bDlg As Boolean = True
+            Dim bConfirm As Boolean = True
 
             'See if we're showing the confirm dialog this time
             Select Case PurgeFile
                 Case True
-                    bDlg = fnGetRegKey(enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\SYMEDOR\AMPS4\Options", "DeletePrompt", "1")
+                    bConfirm = fnGetRegKey(enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\SYMEDOR\AMPS4\Options", "DeletePrompt", "1")
                 Case False
-                    bDlg = fnGetRegKey(enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\SYMEDOR\AMPS4\Options", "RemovePrompt", "1")
+                    bConfirm = fnGetRegKey(enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\SYMEDOR\AMPS4\Options", "RemovePrompt", "1")
             End Select
 
-            If bDlg = True Then
+            If bConfirm = True Then
                 'UI confirm dialog
                 Dim dlg As New frmConfirm1
                 Select Case PurgeFile
@@ -763,11 +763,11 @@ Partial Public Class frmMain
                     If row Is primaryRow Then
                         childRule = r
                     Else
-                        Dim rr As Object = row.Cells("Rule").Value
-                        If TypeOf rr Is String AndAlso Not String.IsNullOrEmpty(DirectCast(rr, String)) Then
-                            childRule = New QUAMENORules.Rule(DirectCast(rr, String))
-                        ElseIf TypeOf rr Is QUAMENORules.Rule Then
-                            childRule = New QUAMENORules.Rule(DirectCast(rr, QUAMENORules.Rule).toXML)
+                        Dim storedRule As Object = row.Cells("Rule").Value
+                        If TypeOf storedRule Is String AndAlso Not String.IsNullOrEmpty(DirectCast(storedRule, String)) Then
+                            childRule = New QUAMENORules.Rule(DirectCast(storedRule, String))
+                        ElseIf TypeOf storedRule Is QUAMENORules.Rule Then
+                            childRule = New QUAMENORules.Rule(DirectCast(storedRule, QUAMENORules.Rule).toXML)
                         Else
                             childRule = New QUAMENORules.Rule
                         End If
