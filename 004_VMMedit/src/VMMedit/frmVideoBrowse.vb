@@ -532,16 +532,16 @@ Public Class frmVideoBrowse
             r.Cells("fileext").Value = v.FileExt
 
 
-            Dim compare_dtModified As Boolean = False
+            Dim bModifiedChanged As Boolean = False
             ' Times are compared as text, so differences finer than the default DateTime format do
             ' not count as a change.
             If v.dtModified.ToString <> fInfo.LastWriteTime.ToString Then
-                compare_dtModified = True
+                bModifiedChanged = True
             End If
             If bRescan Then
                 If fInfo.Exists Then
 
-                    If compare_dtModified Then
+                    If bModifiedChanged Then
 
                         ' A zeroed length makes DoCheckVidRow analyse the file when the row is
                         ' next selected. Without bRescan, a changed file is only noticed at that
@@ -1136,7 +1136,7 @@ Public Class frmVideoBrowse
         End With
     End Sub
     Private Sub DoCheckVidRow()
-        Dim idTest As Boolean = False
+        Dim bFound As Boolean = False
         Dim bCheckDur As Boolean = False
 
         Dim iID As Int32 = CInt(iGridVid.CurRow.Cells("ID").Value)
@@ -1147,14 +1147,14 @@ Public Class frmVideoBrowse
 
         For Each xv As clsVideo In myVideos
             If xv.ID = iID Then
-                idTest = True
+                bFound = True
                 v = xv
 
                 Exit For
             End If
         Next
 
-        If idTest Then
+        If bFound Then
             ' A row marked missing is rebuilt first to see whether the file has come back. If it
             ' is still missing, nothing else is done.
             If iGridVid.CurRow.Cells("Valid").Value = 1 Then
@@ -1175,12 +1175,12 @@ Public Class frmVideoBrowse
                 Exit Sub
             End If
 
-            Dim compare_dtModified As Boolean = False
+            Dim bModifiedChanged As Boolean = False
             If v.dtModified.ToString <> fInfo.LastWriteTime.ToString Then
-                compare_dtModified = True
+                bModifiedChanged = True
             End If
 
-            If fInfo.Exists AndAlso compare_dtModified Then
+            If fInfo.Exists AndAlso bModifiedChanged Then
 
                 v.video_length = 0
                 v.Dirty = True
@@ -1482,13 +1482,13 @@ Public Class frmVideoBrowse
 
 
             If File.Exists(fInfo.FullName & ".xml") Then
-                Dim xmlDoc25 As New XmlDocument
+                Dim companionDoc As New XmlDocument
                 ' With no resolver, DTDs and external entities referenced by the companion file
                 ' are not fetched.
-                xmlDoc25.XmlResolver = Nothing
-                xmlDoc25.Load(fInfo.FullName & ".xml")
+                companionDoc.XmlResolver = Nothing
+                companionDoc.Load(fInfo.FullName & ".xml")
 
-                For Each xChild As XmlElement In xmlDoc25.SelectNodes("/QUAMENO/Rule")
+                For Each xChild As XmlElement In companionDoc.SelectNodes("/QUAMENO/Rule")
 
                     Dim mrRule As New QUAMENORules.Rule(xChild)
 
@@ -1843,12 +1843,12 @@ Public Class frmVideoBrowse
         iTrackCount = 0
         iVisibleRows = 0
 
-        Dim tl As iGRow
+        Dim gridRow As iGRow
 
-        For Each tl In iGridVid.Rows
-            If tl.Type = iGRowType.Normal Then
+        For Each gridRow In iGridVid.Rows
+            If gridRow.Type = iGRowType.Normal Then
                 iTrackCount += 1
-                If tl.Visible Then
+                If gridRow.Visible Then
                     iVisibleRows += 1
                 End If
             End If
@@ -2098,15 +2098,15 @@ Public Class frmVideoBrowse
             Exit Sub
         End If
 
-        Dim rabu As iGRow = iGridClips.CurRow
+        Dim clipRow As iGRow = iGridClips.CurRow
 
-        Dim i As Integer = CellMs(rabu.Cells("clip_start").Value)
-        Dim c As Integer = CellMs(rabu.Cells("clip_length").Value)
-        Dim v As Integer = CellMs(rabu.Cells("video_full_length").Value)
+        Dim iStartMs As Integer = CellMs(clipRow.Cells("clip_start").Value)
+        Dim iLengthMs As Integer = CellMs(clipRow.Cells("clip_length").Value)
+        Dim iFullLengthMs As Integer = CellMs(clipRow.Cells("video_full_length").Value)
 
         ' A clip that starts at 0 and runs the whole file is shown as whole-file: start 0, length
         ' 60000 and full length 60000.
-        If i = 0 AndAlso c = v Then
+        If iStartMs = 0 AndAlso iLengthMs = iFullLengthMs Then
             optionFile.Checked = True
         Else
             optionClip.Checked = True
