@@ -263,115 +263,115 @@ Public Class frmVideoBrowse
 
         End With
 
-        Dim c1 As iGCol
-        c1 = iGridVid.Cols.Add()
-        c1.Key = "ID"
-        c1.Text = "ID"
-        c1.Visible = False
+        Dim colID As iGCol
+        colID = iGridVid.Cols.Add()
+        colID.Key = "ID"
+        colID.Text = "ID"
+        colID.Visible = False
 
-        Dim c2 As iGCol
-        c2 = iGridVid.Cols.Add()
-        c2.Key = "Valid"
-        c2.Text = "Valid"
-        c2.Visible = False
+        Dim colValid As iGCol
+        colValid = iGridVid.Cols.Add()
+        colValid.Key = "Valid"
+        colValid.Text = "Valid"
+        colValid.Visible = False
 
-        Dim c3 As iGCol
-        c3 = iGridVid.Cols.Add()
-        c3.Key = "Clip"
-        c3.Text = "Clip"
-        c3.Visible = True
-        c3.Width = 40
+        Dim colClip As iGCol
+        colClip = iGridVid.Cols.Add()
+        colClip.Key = "Clip"
+        colClip.Text = "Clip"
+        colClip.Visible = True
+        colClip.Width = 40
 
-        Dim c33 As iGCol
-        c33 = iGridVid.Cols.Add()
-        c33.Key = "FullPath"
-        c33.Text = "FullPath"
-        c33.Visible = False
+        Dim colFullPath As iGCol
+        colFullPath = iGridVid.Cols.Add()
+        colFullPath.Key = "FullPath"
+        colFullPath.Text = "FullPath"
+        colFullPath.Visible = False
 
-        Dim c34 As iGCol
-        c34 = iGridVid.Cols.Add()
-        c34.Key = "FilePath"
-        c34.Text = "FilePath"
+        Dim colFilePath As iGCol
+        colFilePath = iGridVid.Cols.Add()
+        colFilePath.Key = "FilePath"
+        colFilePath.Text = "FilePath"
 
-        Dim c35 As iGCol
-        c35 = iGridVid.Cols.Add()
-        c35.Key = "FileName"
-        c35.Text = "FileName"
-        c35.AllowGrouping = False
+        Dim colFileName As iGCol
+        colFileName = iGridVid.Cols.Add()
+        colFileName.Key = "FileName"
+        colFileName.Text = "FileName"
+        colFileName.AllowGrouping = False
 
-        Dim c36 As iGCol
+        Dim colFileExt As iGCol
 
-        c36 = iGridVid.Cols.Add()
-        c36.Key = "FileExt"
-        c36.Text = "FileExt"
+        colFileExt = iGridVid.Cols.Add()
+        colFileExt.Key = "FileExt"
+        colFileExt.Text = "FileExt"
 
-        Dim c37 As iGCol
-        c37 = iGridVid.Cols.Add()
-        c37.Key = "FileSize"
-        c37.Text = "FileSize"
-        c37.AllowGrouping = False
-        c37.CellStyle.FormatString = "{0}"
-        c37.CellStyle.FormatProvider = New MsgSizeFormatProvider
+        Dim colFileSize As iGCol
+        colFileSize = iGridVid.Cols.Add()
+        colFileSize.Key = "FileSize"
+        colFileSize.Text = "FileSize"
+        colFileSize.AllowGrouping = False
+        colFileSize.CellStyle.FormatString = "{0}"
+        colFileSize.CellStyle.FormatProvider = New MsgSizeFormatProvider
 
-        Dim c38 As iGCol
-        c38 = iGridVid.Cols.Add()
-        c38.Key = "Resolution"
-        c38.Text = "Resolution"
-        c38.AllowGrouping = False
+        Dim colResolution As iGCol
+        colResolution = iGridVid.Cols.Add()
+        colResolution.Key = "Resolution"
+        colResolution.Text = "Resolution"
+        colResolution.AllowGrouping = False
 
 
-        Dim c39 As iGCol
-        c39 = iGridVid.Cols.Add()
-        c39.Key = "video_full_length"
-        c39.Text = "Video Full"
-        c39.AllowGrouping = False
-        c39.CellStyle.TextAlign = iGContentAlignment.MiddleRight
+        Dim colVideoFullLength As iGCol
+        colVideoFullLength = iGridVid.Cols.Add()
+        colVideoFullLength.Key = "video_full_length"
+        colVideoFullLength.Text = "Video Full"
+        colVideoFullLength.AllowGrouping = False
+        colVideoFullLength.CellStyle.TextAlign = iGContentAlignment.MiddleRight
         ' Sorting by value keeps the milliseconds numeric, while the provider formats the text.
-        c39.SortType = iGSortType.ByValue
-        c39.CellStyle.FormatString = "{0}"
-        c39.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
+        colVideoFullLength.SortType = iGSortType.ByValue
+        colVideoFullLength.CellStyle.FormatString = "{0}"
+        colVideoFullLength.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
 
-        Dim c40 As iGCol
-        c40 = iGridVid.Cols.Add()
-        c40.Key = "clip_length"
-        c40.Text = "Preview Length"
-        c40.Visible = True
-        c40.CellStyle.TextAlign = iGContentAlignment.MiddleRight
-        c40.CellStyle.FormatString = "{0}"
-        c40.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
+        Dim colClipLength As iGCol
+        colClipLength = iGridVid.Cols.Add()
+        colClipLength.Key = "clip_length"
+        colClipLength.Text = "Preview Length"
+        colClipLength.Visible = True
+        colClipLength.CellStyle.TextAlign = iGContentAlignment.MiddleRight
+        colClipLength.CellStyle.FormatString = "{0}"
+        colClipLength.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
 
-        Dim c41 As iGCol
-        c41 = iGridVid.Cols.Add()
-        c41.Key = "clip_start"
-        c41.Text = "Preview Start"
-        c41.Visible = True
+        Dim colClipStart As iGCol
+        colClipStart = iGridVid.Cols.Add()
+        colClipStart.Key = "clip_start"
+        colClipStart.Text = "Preview Start"
+        colClipStart.Visible = True
 
-        c41.CellStyle.TextAlign = iGContentAlignment.MiddleRight
-        c41.CellStyle.FormatString = "{0}"
-        c41.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
+        colClipStart.CellStyle.TextAlign = iGContentAlignment.MiddleRight
+        colClipStart.CellStyle.FormatString = "{0}"
+        colClipStart.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
 
-        Dim c42 As iGCol
-        c42 = iGridVid.Cols.Add()
-        c42.Key = "clip_end"
-        c42.Text = "Preview End"
-        c42.Visible = True
-        c42.CellStyle.TextAlign = iGContentAlignment.MiddleRight
-        c42.CellStyle.FormatString = "{0}"
-        c42.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
+        Dim colClipEnd As iGCol
+        colClipEnd = iGridVid.Cols.Add()
+        colClipEnd.Key = "clip_end"
+        colClipEnd.Text = "Preview End"
+        colClipEnd.Visible = True
+        colClipEnd.CellStyle.TextAlign = iGContentAlignment.MiddleRight
+        colClipEnd.CellStyle.FormatString = "{0}"
+        colClipEnd.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
 
         '-------------------
 
-        Dim c43 As iGCol
-        c43 = iGridVid.Cols.Add()
-        c43.Key = "Created"
-        c43.Text = "Created"
-        c43.AllowGrouping = False
+        Dim colCreated As iGCol
+        colCreated = iGridVid.Cols.Add()
+        colCreated.Key = "Created"
+        colCreated.Text = "Created"
+        colCreated.AllowGrouping = False
 
-        Dim c44 As iGCol
-        c44 = iGridVid.Cols.Add()
-        c44.Key = "Modified"
-        c44.Text = "Modified"
-        c44.AllowGrouping = False
+        Dim colModified As iGCol
+        colModified = iGridVid.Cols.Add()
+        colModified.Key = "Modified"
+        colModified.Text = "Modified"
+        colModified.AllowGrouping = False
 
 
         If My.Settings.myLayoutVideos <> "" Then
@@ -398,67 +398,67 @@ Public Class frmVideoBrowse
 
         End With
 
-        Dim c1 As iGCol
-        c1 = iGridClips.Cols.Add()
-        c1.Key = "ID"
-        c1.Text = "ID"
-        c1.Visible = False
+        Dim colID As iGCol
+        colID = iGridClips.Cols.Add()
+        colID.Key = "ID"
+        colID.Text = "ID"
+        colID.Visible = False
 
-        Dim c2 As iGCol
-        c2 = iGridClips.Cols.Add()
-        c2.Key = "rowindex"
-        c2.Text = "rowindex"
-        c2.Visible = False
+        Dim colRowIndex As iGCol
+        colRowIndex = iGridClips.Cols.Add()
+        colRowIndex.Key = "rowindex"
+        colRowIndex.Text = "rowindex"
+        colRowIndex.Visible = False
 
-        Dim c33 As iGCol
-        c33 = iGridClips.Cols.Add()
-        c33.Key = "FullPath"
-        c33.Text = "FullPath"
-        c33.Visible = False
+        Dim colFullPath As iGCol
+        colFullPath = iGridClips.Cols.Add()
+        colFullPath.Key = "FullPath"
+        colFullPath.Text = "FullPath"
+        colFullPath.Visible = False
 
-        Dim c35 As iGCol
-        c35 = iGridClips.Cols.Add()
-        c35.Key = "FileName"
-        c35.Text = "FileName"
-        c35.AllowGrouping = False
+        Dim colFileName As iGCol
+        colFileName = iGridClips.Cols.Add()
+        colFileName.Key = "FileName"
+        colFileName.Text = "FileName"
+        colFileName.AllowGrouping = False
 
-        Dim c39 As iGCol
-        c39 = iGridClips.Cols.Add()
-        c39.Key = "video_full_length"
-        c39.Text = "Video Full"
-        c39.AllowGrouping = False
-        c39.CellStyle.TextAlign = iGContentAlignment.MiddleRight
-        c39.SortType = iGSortType.ByValue
-        c39.CellStyle.FormatString = "{0}"
-        c39.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
+        Dim colVideoFullLength As iGCol
+        colVideoFullLength = iGridClips.Cols.Add()
+        colVideoFullLength.Key = "video_full_length"
+        colVideoFullLength.Text = "Video Full"
+        colVideoFullLength.AllowGrouping = False
+        colVideoFullLength.CellStyle.TextAlign = iGContentAlignment.MiddleRight
+        colVideoFullLength.SortType = iGSortType.ByValue
+        colVideoFullLength.CellStyle.FormatString = "{0}"
+        colVideoFullLength.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
 
-        Dim c40 As iGCol
-        c40 = iGridClips.Cols.Add()
-        c40.Key = "clip_length"
-        c40.Text = "Clip Length"
-        c40.Visible = True
-        c40.CellStyle.TextAlign = iGContentAlignment.MiddleRight
-        c40.CellStyle.FormatString = "{0}"
-        c40.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
+        Dim colClipLength As iGCol
+        colClipLength = iGridClips.Cols.Add()
+        colClipLength.Key = "clip_length"
+        colClipLength.Text = "Clip Length"
+        colClipLength.Visible = True
+        colClipLength.CellStyle.TextAlign = iGContentAlignment.MiddleRight
+        colClipLength.CellStyle.FormatString = "{0}"
+        colClipLength.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
 
-        Dim c41 As iGCol
-        c41 = iGridClips.Cols.Add()
-        c41.Key = "clip_start"
-        c41.Text = "Clip Start"
-        c41.Visible = True
+        Dim colClipStart As iGCol
+        colClipStart = iGridClips.Cols.Add()
+        colClipStart.Key = "clip_start"
+        colClipStart.Text = "Clip Start"
+        colClipStart.Visible = True
 
-        c41.CellStyle.TextAlign = iGContentAlignment.MiddleRight
-        c41.CellStyle.FormatString = "{0}"
-        c41.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
+        colClipStart.CellStyle.TextAlign = iGContentAlignment.MiddleRight
+        colClipStart.CellStyle.FormatString = "{0}"
+        colClipStart.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
 
-        Dim c42 As iGCol
-        c42 = iGridClips.Cols.Add()
-        c42.Key = "clip_end"
-        c42.Text = "Clip End"
-        c42.Visible = True
-        c42.CellStyle.TextAlign = iGContentAlignment.MiddleRight
-        c42.CellStyle.FormatString = "{0}"
-        c42.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
+        Dim colClipEnd As iGCol
+        colClipEnd = iGridClips.Cols.Add()
+        colClipEnd.Key = "clip_end"
+        colClipEnd.Text = "Clip End"
+        colClipEnd.Visible = True
+        colClipEnd.CellStyle.TextAlign = iGContentAlignment.MiddleRight
+        colClipEnd.CellStyle.FormatString = "{0}"
+        colClipEnd.CellStyle.FormatProvider = New PlayLengthFormatProviderMs
 
         '-------------------
 
