@@ -101,7 +101,7 @@ Public Class frmScanPictures
   Public Sub Recurse(ByVal folder As String, ByRef varFiles As clsFiles)
     Dim iFolderIndex As Integer = 0
     Dim asFolders() As String
-    Dim iResume As Integer = 0
+    Dim iFoldersDone As Integer = 0
 
     myFolders.Clear()
     '**** Add top-level folder
@@ -163,20 +163,20 @@ Public Class frmScanPictures
       End If
 
       '**** Update file progress
-      percent = CInt(((iResume * 1.0) / (iFolderIndex * 1.0)) * 100)
+      percent = CInt(((iFoldersDone * 1.0) / (iFolderIndex * 1.0)) * 100)
       sbProgress.Value = percent
-      iResume += 1
+      iFoldersDone += 1
       ' Refreshes at multiples of 10 below 100, and at every multiple of 25 (10, 20, 25, 30 … 75,
       ' 80, 90, 100, 125).
-      If iResume < 100 AndAlso iResume Mod 10 = 0 Then
+      If iFoldersDone < 100 AndAlso iFoldersDone Mod 10 = 0 Then
         bWizardRefresh = True
-      ElseIf iResume > 9 AndAlso iResume Mod 25 = 0 Then
+      ElseIf iFoldersDone > 9 AndAlso iFoldersDone Mod 25 = 0 Then
         bWizardRefresh = True
       End If
       '**** Update UI
       If bWizardRefresh Then
         bWizardRefresh = False
-        lblFolders.Text = "Scanning folder " & CStr(iResume) & " of " & CStr(iFolderIndex)
+        lblFolders.Text = "Scanning folder " & CStr(iFoldersDone) & " of " & CStr(iFolderIndex)
         lblFiles.Text = CStr(iFileCount)
         lblNewFiles.Text = FormatCount(iNewFileCount)
         Application.DoEvents()

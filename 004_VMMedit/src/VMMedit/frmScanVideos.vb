@@ -93,9 +93,9 @@ Public Class frmScanVideos
 #Region "File Processing"
     Sub Recurse(ByVal folder As String, ByRef varFiles As clsFiles)
 
-        Dim count As Integer = 0
-        Dim array() As String
-        Dim counter As Integer = 0
+        Dim iFolderIndex As Integer = 0
+        Dim asSubFolders() As String
+        Dim iFoldersDone As Integer = 0
 
         myFolders.Clear()
         myFolders.Add(folder)
@@ -105,33 +105,33 @@ Public Class frmScanVideos
         sbText.Text = "Analyzing folder structure..."
         Application.DoEvents()
         ' Breadth-first walk: subfolders are appended to myFolders while it is being read, and
-        ' count indexes the next folder to expand. The loop ends when no folder is left
-        ' unexpanded, so count then equals the total folder count used for the progress
+        ' iFolderIndex indexes the next folder to expand. The loop ends when no folder is left
+        ' unexpanded, so iFolderIndex then equals the total folder count used for the progress
         ' percentage.
-        Do Until count = myFolders.Count
+        Do Until iFolderIndex = myFolders.Count
             If bWizardCancel = True Then Exit Sub
 
             Try
-                array = Directory.GetDirectories(CStr(myFolders.Item(count)))
-                myFolders.AddRange(array)
+                asSubFolders = Directory.GetDirectories(CStr(myFolders.Item(iFolderIndex)))
+                myFolders.AddRange(asSubFolders)
             Catch ex As Exception
             Finally
                 ' This runs even when a folder cannot be listed, so an unreadable folder is still
                 ' counted and the loop cannot stall on it.
-                count += 1
+                iFolderIndex += 1
             End Try
 
             ' The label is refreshed every 10 folders below 100 and every 25 from there on, which
             ' limits DoEvents calls on large trees.
-            If count < 100 AndAlso count Mod 10 = 0 Then
+            If iFolderIndex < 100 AndAlso iFolderIndex Mod 10 = 0 Then
                 bWizardRefresh = True
-            ElseIf count > 99 AndAlso count Mod 25 = 0 Then
+            ElseIf iFolderIndex > 99 AndAlso iFolderIndex Mod 25 = 0 Then
                 bWizardRefresh = True
             End If
 
             If bWizardRefresh = True Then
                 bWizardRefresh = False
-                lblFolders.Text = "Reading folders..." & count
+                lblFolders.Text = "Reading folders..." & iFolderIndex
                 Application.DoEvents()
             End If
         Loop
@@ -154,21 +154,21 @@ Public Class frmScanVideos
                 FillFilesList(myFolder, varFiles)
             End If
 
-            ' Worked before counter is incremented, so the bar stays below 100 until RunScan sets
-            ' it. Example: with 40 folders, the tenth folder gives 9 / 40 * 100 = 22.5, which CInt
-            ' rounds to 22.
-            Dim pct As Integer = CInt(counter / count * 100)
+            ' Worked before iFoldersDone is incremented, so the bar stays below 100 until RunScan
+            ' sets it. Example: with 40 folders, the tenth folder gives 9 / 40 * 100 = 22.5, which
+            ' CInt rounds to 22.
+            Dim pct As Integer = CInt(iFoldersDone / iFolderIndex * 100)
             sbProgress.Value = pct
-            counter += 1
-            If counter < 100 AndAlso counter Mod 10 = 0 Then
+            iFoldersDone += 1
+            If iFoldersDone < 100 AndAlso iFoldersDone Mod 10 = 0 Then
                 bWizardRefresh = True
-            ElseIf counter > 9 AndAlso counter Mod 25 = 0 Then
+            ElseIf iFoldersDone > 9 AndAlso iFoldersDone Mod 25 = 0 Then
                 bWizardRefresh = True
             End If
 
             If bWizardRefresh = True Then
                 bWizardRefresh = False
-                lblFolders.Text = "Scanning folder " & counter & " of " & count
+                lblFolders.Text = "Scanning folder " & iFoldersDone & " of " & iFolderIndex
                 lblFiles.Text = CStr(iFileCount)
                 lblNewFiles.Text = FormatCount(iNewFileCount)
 
