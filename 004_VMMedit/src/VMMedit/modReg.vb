@@ -15,40 +15,40 @@ Module modReg
     End Enum
 
     Public Function fnGetRegKey(ByVal enRoot As enRegRoot, ByVal sKey As String, ByVal sItem As String, ByVal sDef As String) As String
-        Dim RetVal As String = ""
-        Dim sKey2 As String = ""
+        Dim sValue As String = ""
+        Dim sSection As String = ""
 
 
         ' Only the last key segment names the ini section, so "SOFTWARE\ABCS\AMPS4\Options" and
         ' "SOFTWARE\ABCS\AMPSvmm\Options" both read and write the section "Options".
         If sKey.Contains("\") = True Then
-            sKey2 = sKey.Substring(sKey.LastIndexOf("\") + 1)
+            sSection = sKey.Substring(sKey.LastIndexOf("\") + 1)
         Else
-            sKey2 = sKey
+            sSection = sKey
         End If
 
         ' read the value using the ini class
-        RetVal = iniQUAMENO.GetSetting(sKey2, sItem, sDef)
+        sValue = iniQUAMENO.GetSetting(sSection, sItem, sDef)
 
         ' A stored empty string reads back as sDef.
-        If RetVal = "" Then RetVal = sDef
+        If sValue = "" Then sValue = sDef
 
-        fnGetRegKey = RetVal
+        fnGetRegKey = sValue
 
 
     End Function ' fnGetRegKey
 
     Public Sub fnSaveRegKey(ByVal enRoot As enRegRoot, ByVal sKey As String, ByVal sItem As String, ByVal sVal As String)
-        Dim sKey2 As String = ""
+        Dim sSection As String = ""
 
         If sKey.Contains("\") = True Then
-            sKey2 = sKey.Substring(sKey.LastIndexOf("\") + 1)
+            sSection = sKey.Substring(sKey.LastIndexOf("\") + 1)
         Else
-            sKey2 = sKey
+            sSection = sKey
         End If
 
         ' save the value using the ini class
-        iniQUAMENO.SaveSetting(sKey2, sItem, sVal)
+        iniQUAMENO.SaveSetting(sSection, sItem, sVal)
         ' Commit runs after every save, so each value is written at once.
         iniQUAMENO.Commit()
 
