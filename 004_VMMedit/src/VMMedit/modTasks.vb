@@ -98,15 +98,15 @@ Module modTasks
     Public Function GetScrollAlpha() As Integer
 
 
-        Dim tempstr As String = fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\ABCS\AMPS4\Options", "ScrollAlpha", "0")
+        Dim sAlpha As String = fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\ABCS\AMPS4\Options", "ScrollAlpha", "0")
         ' Val reads the leading number and gives 0 for text such as "solmeren".
-        Dim nTempVal As Integer = CInt(Val(tempstr))
+        Dim iAlpha As Integer = CInt(Val(sAlpha))
 
         ' Out-of-range values reset to 0, fully opaque, rather than clamping, so 150 gives 0.
-        If nTempVal > 100 Then nTempVal = 0
-        If nTempVal < 0 Then nTempVal = 0
+        If iAlpha > 100 Then iAlpha = 0
+        If iAlpha < 0 Then iAlpha = 0
 
-        Return nTempVal
+        Return iAlpha
     End Function
 
     Public Function BuildFullPath(ByVal sPath As String, ByVal sFile As String) As String
