@@ -59,8 +59,8 @@ Module modTraverse
             End Try
 
 
-            Dim dirs2 As DirectoryInfo() = dir.GetDirectories
-            For Each sd As DirectoryInfo In dirs2
+            Dim subDirs As DirectoryInfo() = dir.GetDirectories
+            For Each sd As DirectoryInfo In subDirs
                 d_count = d_count + 1
                 ' Recursion depth follows the folder depth.
                 Traverse(sd.FullName)
