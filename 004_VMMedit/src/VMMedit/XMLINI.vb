@@ -55,8 +55,8 @@ Public Class XMLINI
         End If
 
         If fExist Then
-            Dim nodeB As System.Xml.XmlNode = doc.SelectSingleNode("/sections")
-            If nodeB Is Nothing Then
+            Dim sectionsNode As System.Xml.XmlNode = doc.SelectSingleNode("/sections")
+            If sectionsNode Is Nothing Then
                 'Wrong XML file format
                 BuildXML()
             End If
@@ -78,8 +78,8 @@ Public Class XMLINI
         doc.AppendChild(xmlDeclaration)
 
         'Build root node
-        Dim nodeR As XmlElement = doc.CreateElement("sections")
-        doc.AppendChild(nodeR)
+        Dim rootNode As XmlElement = doc.CreateElement("sections")
+        doc.AppendChild(rootNode)
     End Sub
 
     ''' <summary>
