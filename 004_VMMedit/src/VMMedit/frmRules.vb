@@ -385,13 +385,13 @@ Public Class frmRules
         ' If we're in advanced mode, convert collected rules to one 
         ' regular expression
         For Each key As String In dataitems
-            Dim l As Generic.List(Of String) = dataregexes(key)
+            Dim patterns As Generic.List(Of String) = dataregexes(key)
             ' A single expression is stored unchanged, so it reads back exactly as typed.
-            If l.Count = 1 Then
-                _rule.FieldRegularExpression(key) = l.Item(0)
+            If patterns.Count = 1 Then
+                _rule.FieldRegularExpression(key) = patterns.Item(0)
             Else
                 Dim bracketed As New Generic.List(Of String)
-                For Each regex As String In l
+                For Each regex As String In patterns
                     bracketed.Add("(" & regex & ")")
                 Next
                 ' Each expression is wrapped in its own group before joining, so each stays a
