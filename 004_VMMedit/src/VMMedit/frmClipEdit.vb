@@ -251,13 +251,13 @@ Public Class frmClipEdit
     Private Sub btSetEnd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btSetEnd.Click
         If Not IsOpen() Then Return
 
-        Dim tsTest As TimeSpan = CurrentPosition()
+        Dim tsNewEnd As TimeSpan = CurrentPosition()
         ' The end mark must be strictly after the start mark. Equal positions are refused.
-        If tsTest <= tsStartTime Then
+        If tsNewEnd <= tsStartTime Then
             frmFancyMsgBox.ShowMsg("The end mark must be after the start mark.", MsgBoxStyle.OkOnly, "Set End", Nothing)
             Return
         End If
-        tsEndTime = tsTest
+        tsEndTime = tsNewEnd
         ShowTimeMarkers()
         RefreshStatus()
     End Sub
