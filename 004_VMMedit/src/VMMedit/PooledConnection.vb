@@ -185,19 +185,19 @@ Public Class PooledConnection
     ' duty on behalf of the caller
     Public Shared Function ExecuteScaler(ByVal sql As String) As Object
 
-        Dim thing As Object
+        Dim result As Object
         Dim conn As PooledConnection = Nothing
 
         Try
             conn = PooledConnection.MakeNew()
             With CObj(conn.GetCommand)
                 .CommandText = sql
-                Dim o As Object = .ExecuteScalar
+                Dim scalar As Object = .ExecuteScalar
                 ' No row (Nothing) and SQL NULL (DBNull) are both returned as Nothing.
-                If o Is Nothing OrElse o.GetType.Name.Equals("DBNull") = True Then
-                    thing = Nothing
+                If scalar Is Nothing OrElse scalar.GetType.Name.Equals("DBNull") = True Then
+                    result = Nothing
                 Else
-                    thing = o
+                    result = scalar
                 End If
             End With
         Finally
@@ -206,7 +206,7 @@ Public Class PooledConnection
             End If
         End Try
 
-        Return thing ' Integer
+        Return result ' Integer
 
     End Function
 
@@ -231,7 +231,7 @@ Public Class PooledConnection
     ' duty on behalf of the caller
     Public Shared Function ExecuteScaler(ByVal sql As String, ByVal Value As Object, ByVal type As OleDbType) As Object
 
-        Dim thing As Object
+        Dim result As Object
         Dim conn As PooledConnection = Nothing
 
         Try
@@ -241,11 +241,11 @@ Public Class PooledConnection
                 .CommandText = sql
                 Dim prm = .Parameters.Add("@p1", type)
                 prm.Value = Value
-                Dim o As Object = .ExecuteScalar
-                If o Is Nothing OrElse o.GetType.Name.Equals("DBNull") = True Then
-                    thing = Nothing
+                Dim scalar As Object = .ExecuteScalar
+                If scalar Is Nothing OrElse scalar.GetType.Name.Equals("DBNull") = True Then
+                    result = Nothing
                 Else
-                    thing = o
+                    result = scalar
                 End If
             End With
         Finally
@@ -254,7 +254,7 @@ Public Class PooledConnection
             End If
         End Try
 
-        Return thing ' Integer
+        Return result ' Integer
 
     End Function
 
