@@ -9,7 +9,6 @@ Partial Public Class frmMain
     ''' the rules editor.
     ''' </summary>
     Private Sub iGridLibrary_RequestEdit(ByVal sender As Object, ByVal e As TenTec.Windows.iGridLib.iGRequestEditEventArgs) Handles iGridLibrary.RequestEdit
-        Dim myColumn As Integer = e.ColIndex
         e.DoDefault = False
     End Sub
     Private Sub cmdClearAnywhere_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClearAnywhere.Click
@@ -519,8 +518,6 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub DoGetDetails()
-        Dim TreeMenu As Boolean = False
-
         FocusGrid()
         ' txtFileInfo holds the current row's full path, and is empty when no row is current.
         If txtFileInfo.Text <> "" Then
@@ -556,7 +553,7 @@ Partial Public Class frmMain
         DoStopMedia()
         ' Media is stopped before the database dialog opens.
         Using dlg As New frmDBAccess
-            dlg.ShowDialog(CType(Me, IWin32Window))
+            dlg.ShowDialog(Me)
         End Using
     End Sub
     Private Sub DoPreview()
@@ -630,7 +627,6 @@ Partial Public Class frmMain
     Private Sub iGridLibrary_CellDynamicFormatting(ByVal sender As Object, ByVal e As TenTec.Windows.iGridLib.iGCellDynamicFormattingEventArgs) Handles iGridLibrary.CellDynamicFormatting
         ' RowIndex of -1 is excluded, so only real rows are checked against their Valid cell.
         If e.ColIndex = 3 AndAlso e.RowIndex > -1 Then
-            Dim vString As String = iGridLibrary.Cells(e.RowIndex, "Valid").Text
             If iGridLibrary.Cells(e.RowIndex, "Valid").Text = "1" Then
                 e.BackColor = Color.Red
             End If
@@ -717,8 +713,7 @@ Partial Public Class frmMain
             dlgRule.ToolStrip1.RightToLeft = Windows.Forms.RightToLeft.Yes
         End If
 
-        Dim iEditCount As Integer = rows.Count
-        dlgRule.iEditCount = iEditCount
+        dlgRule.iEditCount = rows.Count
 
         ' The current row is the one whose rule fills the dialog, as long as it is part of the
         ' edit. Otherwise the first collected row is used.
