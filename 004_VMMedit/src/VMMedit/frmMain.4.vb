@@ -734,9 +734,8 @@ Partial Public Class frmMain
     Private Sub DoFileScan()
         Dim mf As New frmScanPictures
         If bRTL Then mf.RightToLeft = Windows.Forms.RightToLeft.Yes
-        Dim sTemp As String = sSourcePath
-        If sTemp <> "" Then
-            mf.txtSourcePath.Text = sTemp
+        If sSourcePath <> "" Then
+            mf.txtSourcePath.Text = sSourcePath
         Else
             mf.txtSourcePath.Text = "C:\AMPS\quameno\"
         End If
