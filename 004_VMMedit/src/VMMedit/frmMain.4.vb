@@ -763,8 +763,8 @@ Partial Public Class frmMain
     End Sub
     Private Sub DoClearAllData()
         DoStopMedia()
-        ' Style 3 is YesNoCancel. Data is purged only when both questions are answered Yes.
-        If frmFancyMsgBox.ShowMsg("Do you REALLY want to clear all your track data?", 3, "Clear Track Database", Nothing) = MsgBoxResult.Yes Then
+        ' Data is purged only when both questions are answered Yes.
+        If frmFancyMsgBox.ShowMsg("Do you REALLY want to clear all your track data?", MsgBoxStyle.YesNoCancel, "Clear Track Database", Nothing) = MsgBoxResult.Yes Then
             ' check twice, first time this should be NO
             If frmFancyMsgBox.ShowMsg("Are you sure?", MsgBoxStyle.YesNo, "Confirm Clear Track Database", Nothing) = MsgBoxResult.Yes Then
                 Me.Cursor = Cursors.WaitCursor

@@ -490,7 +490,7 @@ Partial Public Class frmMain
             End If
             If iGridLibrary.CurRow Is Nothing Then
                 Try
-                    iGridLibrary.PerformAction(CType(6, iGActions))
+                    iGridLibrary.PerformAction(iGActions.GoFirstRow)
                     iGridLibrary.CurRow.Selected = True
                 Catch ex As Exception
                     LogError(ex, "frmMain: Select CurRow")
