@@ -548,7 +548,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub DoPaintZero()
-        lblCurPosition.Text = CStr(0)
+        lblCurPosition.Text = "0"
     End Sub
 
     Public Sub DoMediaPlay(path As String)
@@ -578,7 +578,6 @@ Partial Public Class frmMain
         ' A missing file leaves IsPlaying False and nothing is played.
         If File.Exists(CStr(LiveTrack.FullPath)) Then
             If LiveTrack.IsClip Then
-                LiveTrack.IsClip = True
                 LiveTrack.ClipStart = tsClipStartTime
                 LiveTrack.ClipEnd = tsClipEndTime
                 myPreviewPlayer.Play(CStr(LiveTrack.FullPath), LiveTrack.ClipStart, LiveTrack.ClipEnd)
