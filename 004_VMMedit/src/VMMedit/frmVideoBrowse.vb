@@ -1141,8 +1141,6 @@ Public Class frmVideoBrowse
 
         Dim iID As Int32 = CInt(iGridVid.CurRow.Cells("ID").Value)
 
-        Dim sFullPath As String = iGridVid.CurRow.Cells("FullPath").Text
-
         Dim v As New clsVideo
 
         For Each xv As clsVideo In myVideos
@@ -1594,7 +1592,6 @@ Public Class frmVideoBrowse
 
 
         If e.ColIndex = 5 AndAlso e.RowIndex > -1 Then
-            Dim test As String = iGridVid.Cells(e.RowIndex, "Valid").Text
             If Me.iGridVid.Cells(e.RowIndex, "resolution").Text = "error" Then
                 e.BackColor = Color.Yellow
 
@@ -1987,7 +1984,6 @@ Public Class frmVideoBrowse
         ' Column index 5 is FileName in the order PrepareGrid adds columns. Changing that order
         ' moves the red highlight for missing files.
         If e.ColIndex = 5 AndAlso e.RowIndex > -1 Then
-            Dim test As String = iGridVid.Cells(e.RowIndex, "Valid").Text
             If iGridVid.Cells(e.RowIndex, "Valid").Text = "1" Then
                 e.BackColor = Color.Red
 
