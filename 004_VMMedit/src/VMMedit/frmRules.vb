@@ -367,8 +367,7 @@ Public Class frmRules
             Else
                 ' Otherwise, collect all values in rules
                 If row.Cells("Data").Value <> "" AndAlso row.Cells("Value").Value <> "" Then
-                    Dim PV As New Generic.List(Of QUAMENORules.Value)
-                    ' store value from row in our temporary list's element
+                    ' build the value from the row
                     Dim ComparisonOperator As QUAMENORules.ValueCompareType = QUAMENORules.ValueCompareType.CaseIgnoreMatch
                     ' Anything other than "contains", including an empty cell, is treated as
                     ' equality.
