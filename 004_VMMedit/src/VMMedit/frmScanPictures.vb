@@ -348,7 +348,6 @@ Public Class frmScanPictures
     If Directory.Exists(sPath) Then
       sScanPath = sPath
       sSourcePath = sPath
-      sScanPath = sPath
       txtSourcePath.Enabled = False
       cmdBrowse.Visible = False
       cmdOK.Visible = False

@@ -325,7 +325,6 @@ Public Class frmScanVideos
         If Directory.Exists(sTemp) Then
             sScanPath = sTemp
             sSourcePath2 = sTemp
-            sScanPath = sTemp
             txtSourcePath.Enabled = False
             cmdBrowse.Visible = False
             ' Hiding Scan and Browse stops a second scan from starting while this one pumps
