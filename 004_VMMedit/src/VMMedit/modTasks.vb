@@ -138,10 +138,9 @@ Module modTasks
 
 
     Public Sub CheckMakePath(ByVal sPath As String)
-        Dim path As String = sPath
-        If Not My.Computer.FileSystem.DirectoryExists(path) Then
+        If Not My.Computer.FileSystem.DirectoryExists(sPath) Then
             ' dir not found - need to create it
-            MkDir(path) ' create the path
+            MkDir(sPath) ' create the path
         End If
     End Sub ' CheckMakePath
 
