@@ -3,7 +3,6 @@ Namespace VMMedit
 ''' <summary>
 ''' File validation: reload every visible track and detect broken picture files / video.
 ''' Rows are checked one by one on the UI thread; the library grid is hidden while scanning.
-''' (Written in VB from the C# copy's quamenoEdit/frmValidateFiles.cs.)
 ''' </summary>
 Public Class frmValidateFiles
 

@@ -1,7 +1,6 @@
 Namespace VMMedit
 ''' <summary>
-''' Autocomplete lists (written in VB from the C# copy's quamenoEdit/modCCD.cs, with only the
-''' members the VB files use).
+''' Autocomplete lists.
 ''' </summary>
 Module modCCD
 

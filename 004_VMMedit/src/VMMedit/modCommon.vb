@@ -3,8 +3,7 @@ Imports System.Runtime.InteropServices
 Imports System.Threading
 Namespace VMMedit
 ''' <summary>
-''' Globals and helpers shared by the editor's forms (written in VB from the C# copy's
-''' quamenoEdit/modCommon.cs, with only the members the VB files use).
+''' Globals and helpers shared by the editor's forms.
 ''' </summary>
 Module modCommon
 
