@@ -19,7 +19,7 @@ using System.Windows.Forms;
 
 namespace TenTec.Windows.iGridLib
 {
-    // GoFirstRow is 6: 004 frmMain.5.vb passes CType(6, iGActions) to get a current row.
+    // GoFirstRow is 6: 004 frmMain.Commands.vb once passed CType(6, iGActions) for it, to get a current row.
     public enum iGActions { RowUp, RowDown, PgUp, PgDn, GoNextRow, CurRowFirst, GoFirstRow = 6, DeselectAllRows, UnselectAllRows, EndEdit, ColBestFit }
     public enum iGRowType { Normal, AutoGroupRow }
     [Flags] public enum iGCellTypeFlags { DropDownList = 1 }
