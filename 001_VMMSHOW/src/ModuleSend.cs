@@ -30,20 +30,18 @@ namespace VMMSHOW
                 if (fTransmitMain == null || fTransmitMain.IsDisposed || !fTransmitMain.IsHandleCreated) return;
                 // BeginInvoke marshals the label update onto the UI thread without blocking the
                 // sending thread.
-                fTransmitMain.BeginInvoke(new _DisplayError(__DisplayError), new object[] { serrmsg });
+                fTransmitMain.BeginInvoke(new Action<string>(ShowError), new object[] { serrmsg });
             }
             catch { }
         }
         /// <summary>
         /// Runs on the UI thread; an empty message hides the label again.
         /// </summary>
-        private static void __DisplayError(string sErrMsg)
+        private static void ShowError(string sErrMsg)
         {
             fTransmitMain.lblError.Text = sErrMsg;
             fTransmitMain.lblError.Visible = !String.IsNullOrEmpty(sErrMsg);
         }
-
-        private delegate void _DisplayError(string sErrMsg);
 
         // Last failure summary; the error shows once per streak instead of every flip.
         static string sLastSendError = "";
@@ -125,11 +123,11 @@ namespace VMMSHOW
             // Broadcast from every local IPv4 address; each send uses its own
             // short-lived socket.
             string sDestinationAddress = sUDPSendAddress;
-            UdpClient uClient_2 = null;
+            UdpClient uClient = null;
 
             try
             {
-                IPEndPoint ipend_1 = new IPEndPoint(IPAddress.Parse(sDestinationAddress), Port);
+                IPEndPoint ipEnd = new IPEndPoint(IPAddress.Parse(sDestinationAddress), Port);
                 byte[] body = Encoding.UTF8.GetBytes(smessage);
                 IPAddress[] locals = LocalAddresses();
                 if (locals.Length > 0)
@@ -144,7 +142,7 @@ namespace VMMSHOW
                             using (UdpClient probe = new UdpClient(new IPEndPoint(local, 0)))
                             {
                                 probe.EnableBroadcast = true;
-                                probe.Send(body, body.Length, ipend_1);
+                                probe.Send(body, body.Length, ipEnd);
                             }
                             anySent = true;
                         }
@@ -158,8 +156,8 @@ namespace VMMSHOW
                 {
                     // With no usable interface found, a single send goes out through the default
                     // route.
-                    uClient_2 = new UdpClient();
-                    uClient_2.Send(body, body.Length, ipend_1);
+                    uClient = new UdpClient();
+                    uClient.Send(body, body.Length, ipEnd);
                 }
 
                 // The first success after a failure streak clears the remembered error, hides
@@ -188,9 +186,9 @@ namespace VMMSHOW
             }
             finally
             {
-                if (uClient_2 != null)
+                if (uClient != null)
                 {
-                    uClient_2.Close();
+                    uClient.Close();
                 }
             }
         }
