@@ -668,7 +668,7 @@ namespace VMMSHOW
             this.grpPresentMode.ResumeLayout(false);
             this.grpTransition.ResumeLayout(false);
             this.FormClosing += this.frmTransmitMain_FormClosing;
-            this.Layout += this.frmMain_Layout;
+            this.Layout += this.frmTransmitMain_Layout;
             this.Load += this.frmTransmitMain_Load;
             this.ResumeLayout(false);
             this.PerformLayout();

@@ -44,7 +44,7 @@ namespace VMMSHOW
 
         #region "Variables - Scope throughout the project"
 
-        private int iCount;
+        private int iProgress;
 
         // theater watcher - file system util event driver
         private System.IO.FileSystemWatcher myWatcher;
@@ -199,7 +199,7 @@ namespace VMMSHOW
             if (bTaskbarSwitch) this.ShowInTaskbar = false;
         }
 
-        private void frmMain_Layout(object sender, LayoutEventArgs e)
+        private void frmTransmitMain_Layout(object sender, LayoutEventArgs e)
         {
         }
 
@@ -361,8 +361,8 @@ namespace VMMSHOW
                     xmlDocument.Load(objXmlFile);
                 }
 
-                System.Xml.XmlNode objStateNode = xmlDocument.SelectSingleNode("/Song/Field[@Key='" + Convert.ToInt32(StateSongKeys.ID).ToString() + "']");
-                if (objStateNode != null && long.TryParse(objStateNode.InnerText, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, out var lSongId))
+                System.Xml.XmlNode objSongIdNode = xmlDocument.SelectSingleNode("/Song/Field[@Key='" + ((int)StateSongKeys.ID).ToString() + "']");
+                if (objSongIdNode != null && long.TryParse(objSongIdNode.InnerText, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, out var lSongId))
                     return lSongId;
             }
             catch (Exception ex)
@@ -423,10 +423,9 @@ namespace VMMSHOW
 
         private void ShowSend()
         {
-            iCount = 0;
-            var progressBar = ProgressBar1;
-            progressBar.Value = 0;
-            progressBar.Visible = true;
+            iProgress = 0;
+            ProgressBar1.Value = 0;
+            ProgressBar1.Visible = true;
             Timer1.Enabled = true;
         }
 
@@ -532,7 +531,6 @@ namespace VMMSHOW
             return node.InnerText;
         }
 
-        private delegate void _SetTitle(string title);
         private void SetTitle(string title)
         {
             try
@@ -541,12 +539,12 @@ namespace VMMSHOW
                 // exists the title is dropped.
                 if (fTransmitMain == null || fTransmitMain.IsDisposed || !fTransmitMain.IsHandleCreated)
                     return;
-                fTransmitMain.BeginInvoke(new _SetTitle(__SetTitle), new object[] { title });
+                fTransmitMain.BeginInvoke(new Action<string>(ShowTitle), new object[] { title });
             }
             catch { }
         }
 
-        private void __SetTitle(string title)
+        private void ShowTitle(string title)
         {
             lblKey.Text = title;
             ShowSend();
@@ -1276,19 +1274,18 @@ namespace VMMSHOW
         }
 
         // Show a reload report sent back from one of the network's display machines
-        private delegate void _ShowReloadResult(string sResult, bool bOk);
         public void ShowReloadResult(string sResult, bool bOk)
         {
             try
             {
                 // Called from other threads, so the label is updated through BeginInvoke.
                 if (this.IsDisposed || !this.IsHandleCreated) return;
-                this.BeginInvoke(new _ShowReloadResult(__ShowReloadResult), new object[] { sResult, bOk });
+                this.BeginInvoke(new Action<string, bool>(ApplyReloadResult), new object[] { sResult, bOk });
             }
             catch { }
         }
 
-        private void __ShowReloadResult(string sResult, bool bOk)
+        private void ApplyReloadResult(string sResult, bool bOk)
         {
             lblKey.Text = sResult;
             if (bOk)
@@ -1357,10 +1354,10 @@ namespace VMMSHOW
         private void Timer1_Tick(object sender, EventArgs e)
         {
             // tick
-            iCount = iCount + 20;
-            if (iCount < 101)
+            iProgress = iProgress + 20;
+            if (iProgress < 101)
             {
-                ProgressBar1.Value = iCount;
+                ProgressBar1.Value = iProgress;
             }
             else
             {
@@ -1417,20 +1414,18 @@ namespace VMMSHOW
             }
         }
 
-        private delegate void _DisplayError(string sErrMsg);
-
         private void DisplayError(string serrmsg)
         {
             try
             {
                 // Called from receiver/ other threads ...
                 if (this.IsDisposed || !this.IsHandleCreated) return;
-                this.BeginInvoke(new _DisplayError(__DisplayError), new object[] { serrmsg });
+                this.BeginInvoke(new Action<string>(ShowError), new object[] { serrmsg });
             }
             catch { }
         }
 
-        private void __DisplayError(string sErrMsg)
+        private void ShowError(string sErrMsg)
         {
             lblError.Text = sErrMsg;
             lblError.Visible = !string.IsNullOrEmpty(sErrMsg);
