@@ -1,5 +1,3 @@
-using Microsoft.VisualBasic.CompilerServices;
-
 namespace VMMSHOW;
 
 [global::Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
@@ -61,7 +59,7 @@ public partial class frmColorPick : global::System.Windows.Forms.Form
         lblSample.AutoEllipsis = true;
         lblSample.BackColor = global::System.Drawing.Color.Black;
         lblSample.Dock = global::System.Windows.Forms.DockStyle.Top;
-        lblSample.Font = new global::System.Drawing.Font("Segoe UI", 24f, global::System.Drawing.FontStyle.Regular, global::System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        lblSample.Font = new global::System.Drawing.Font("Segoe UI", 24f, global::System.Drawing.FontStyle.Regular, global::System.Drawing.GraphicsUnit.Point, (byte)177);
         lblSample.ForeColor = global::System.Drawing.Color.Orange;
         lblSample.Location = new global::System.Drawing.Point(0, 0);
         lblSample.Margin = new global::System.Windows.Forms.Padding(4, 0, 4, 0);
@@ -212,7 +210,7 @@ public partial class frmColorPick : global::System.Windows.Forms.Form
         Controls.Add(colorB);
         Controls.Add(colorF);
         Controls.Add(lblSample);
-        Font = new global::System.Drawing.Font("Segoe UI", 12f, global::System.Drawing.FontStyle.Regular, global::System.Drawing.GraphicsUnit.Point, Conversions.ToByte(0));
+        Font = new global::System.Drawing.Font("Segoe UI", 12f, global::System.Drawing.FontStyle.Regular, global::System.Drawing.GraphicsUnit.Point, (byte)0);
         FormBorderStyle = global::System.Windows.Forms.FormBorderStyle.FixedToolWindow;
         Icon = (global::System.Drawing.Icon)resources.GetObject("$this.Icon");
         Margin = new global::System.Windows.Forms.Padding(4);

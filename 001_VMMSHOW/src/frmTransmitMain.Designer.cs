@@ -1,4 +1,3 @@
-using Microsoft.VisualBasic.CompilerServices;
 using VMMSHOW;
 
 namespace VMMSHOW
@@ -647,7 +646,7 @@ namespace VMMSHOW
             this.Controls.Add(this.grpMsgs);
             this.Controls.Add(this.MenuStrip1);
             this.Cursor = System.Windows.Forms.Cursors.Default;
-            this.Font = new System.Drawing.Font("Segoe UI", 9f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(0));
+            this.Font = new System.Drawing.Font("Segoe UI", 9f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, (byte)0);
             this.Icon = (System.Drawing.Icon)resources.GetObject("$this.Icon");
             this.MainMenuStrip = this.MenuStrip1;
             this.MaximizeBox = false;
