@@ -44,14 +44,14 @@ namespace VMMSHOW
         {
             int result = 0;
             result = Default;
-            string text = "0";
+            string sValue = "0";
             if (this.sdSettings.ContainsKey(Section + "/" + Key))
             {
-                text = this.sdSettings[Section + "/" + Key];
+                sValue = this.sdSettings[Section + "/" + Key];
                 try
                 {
                     // A value that cannot be converted falls back to Default instead of throwing.
-                    result = Conversions.ToInteger(text);
+                    result = Conversions.ToInteger(sValue);
                 }
                 catch (Exception ex)
                 {
@@ -65,15 +65,15 @@ namespace VMMSHOW
         {
             bool result = false;
             result = Default;
-            string text = "";
+            string sValue = "";
             if (this.sdSettings.ContainsKey(Section + "/" + Key))
             {
-                text = this.sdSettings[Section + "/" + Key];
+                sValue = this.sdSettings[Section + "/" + Key];
                 try
                 {
                     // This accepts "True"/"False", which WriteBoolean writes, and numeric text,
                     // where any nonzero value is true.
-                    result = Conversions.ToBoolean(text);
+                    result = Conversions.ToBoolean(sValue);
                 }
                 catch (Exception ex)
                 {
@@ -121,50 +121,50 @@ namespace VMMSHOW
         /// </summary>
         public void Flush()
         {
-            string str = "";
-            string str2 = "";
-            int num = 0;
-            string str3 = "";
-            string key = "";
-            string name = this.strFilename + ".tmp";
+            string sSection = "";
+            string sLastSection = "";
+            int iSections = 0;
+            string sKey = "";
+            string sValue = "";
+            string sTmpFile = this.strFilename + ".tmp";
             try
             {
                 // Concurrent Flush calls on the same instance are serialized.
                 lock (this)
                 {
-                    using (StreamWriter sw = new StreamWriter(name, false, Encoding.UTF8))
+                    using (StreamWriter sw = new StreamWriter(sTmpFile, false, Encoding.UTF8))
                     {
                         foreach (KeyValuePair<string, string> item in this.sdSettings)
                         {
                             string[] parts = item.Key.Split(new char[]{'/'});
-                            str = parts[0];
-                            str3 = parts[1];
-                            key = item.Value;
+                            sSection = parts[0];
+                            sKey = parts[1];
+                            sValue = item.Value;
                             // A [section] header is written whenever the section part changes from
                             // the previous entry, with a blank line before every header except the
                             // first.
-                            if ((str ?? "") != (str2 ?? ""))
+                            if ((sSection ?? "") != (sLastSection ?? ""))
                             {
-                                if (num > 0)
+                                if (iSections > 0)
                                 {
                                     sw.WriteLine();
                                 }
-                                num = checked (num + 1);
-                                str2 = str;
-                                sw.WriteLine("[" + str + "]");
+                                iSections = checked (iSections + 1);
+                                sLastSection = sSection;
+                                sw.WriteLine("[" + sSection + "]");
                             }
-                            sw.WriteLine(str3 + "=" + key);
+                            sw.WriteLine(sKey + "=" + sValue);
                         }
                     }
                     // File.Replace needs an existing destination, so the first save uses Move
                     // instead.
                     if (System.IO.File.Exists(this.strFilename))
                     {
-                        System.IO.File.Replace(name, this.strFilename, null);
+                        System.IO.File.Replace(sTmpFile, this.strFilename, null);
                     }
                     else
                     {
-                        System.IO.File.Move(name, this.strFilename);
+                        System.IO.File.Move(sTmpFile, this.strFilename);
                     }
                 }
             }
@@ -188,32 +188,32 @@ namespace VMMSHOW
             {
                 using (StreamReader streamReader = Microsoft.VisualBasic.FileIO.FileSystem.OpenTextFileReader(this.strFilename))
                 {
-                    string text = null;
+                    string sLine = null;
                     int num = 0;
                     string sectionName = "";
                     string key = "";
                     string value = "";
-                    int num2 = 0;
+                    int iEquals = 0;
                     while (streamReader.Peek() != -1)
                     {
-                        text = streamReader.ReadLine();
+                        sLine = streamReader.ReadLine();
                         // Lines that come before any header are stored under the empty section "".
-                        if (text.StartsWith("["))
+                        if (sLine.StartsWith("["))
                         {
-                            sectionName = this.DoCleanSectionName(text);
+                            sectionName = this.DoCleanSectionName(sLine);
                             num = checked(num + 1);
                         }
-                        else if (!string.IsNullOrEmpty(text))
+                        else if (!string.IsNullOrEmpty(sLine))
                         {
                             num = checked(num + 1);
                             // The line is split at the first "=", so "Mode=a=b" gives key "Mode"
                             // and value "a=b". A line without "=" is ignored, and nothing is
                             // trimmed.
-                            num2 = text.IndexOf("=");
-                            if (num2 > -1)
+                            iEquals = sLine.IndexOf("=");
+                            if (iEquals > -1)
                             {
-                                key = text.Substring(0, num2);
-                                value = text.Substring(checked(num2 + 1));
+                                key = sLine.Substring(0, iEquals);
+                                value = sLine.Substring(checked(iEquals + 1));
                                 this.WriteString(sectionName, key, value);
                             }
                         }
