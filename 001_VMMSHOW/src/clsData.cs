@@ -14,7 +14,7 @@ namespace VMMSHOW
             get { return l_szConnection; }
 
             // Values of any type are stored as their text form.
-            set { l_szConnection = (string)Conversions.ToString(value); }
+            set { l_szConnection = Conversions.ToString(value); }
         }
 
     }
