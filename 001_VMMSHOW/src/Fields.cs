@@ -55,9 +55,8 @@ namespace VMMSHOW
         {
             // Clearing first keeps repeated calls from adding duplicate entries.
             this.ccdFields.Clear();
-            foreach (object obj in this.Doc.SelectNodes("/QUAMENO/Field/Name"))
+            foreach (XmlElement xmlElement in this.Doc.SelectNodes("/QUAMENO/Field/Name"))
             {
-                XmlElement xmlElement = (XmlElement)obj;
                 this.ccdFields.Add(xmlElement.InnerText);
             }
         }
