@@ -84,42 +84,42 @@ public class frmFonts : Form
 
     private void CommitChanges()
     {
-        // The ref makes every assignment land on the shared Module1 field rather than on a local
-        // copy.
-        ref MyFontProperties reference = ref Module1._MyFontProperties;
-        reference.TitleFont = SampleFont(lblTitleBig);
-        reference.TitleForecolor = lblTitleBig.ForeColor;
-        reference.TitleBackcolor = lblTitleBig.BackColor;
-        reference.SmallTitleFont = SampleFont(lblTitleSmall);
-        reference.TitleSmallForecolor = lblTitleSmall.ForeColor;
-        reference.TitleSmallBackcolor = lblTitleSmall.BackColor;
-        reference.SubtitleFont = SampleFont(lblSubTitle);
-        reference.SubTitleForecolor = lblSubTitle.ForeColor;
-        reference.SubtitleBackcolor = lblSubTitle.BackColor;
-        reference.DataFieldFont = SampleFont(lblDataField);
-        reference.DataFieldForecolor = lblDataField.ForeColor;
-        reference.DataFieldBackcolor = lblDataField.BackColor;
-        reference.DataValueFont = SampleFont(lblDataValue);
-        reference.DataValueForecolor = lblDataValue.ForeColor;
-        reference.DataValueBackcolor = lblDataValue.BackColor;
-        reference.LyricsFont = SampleFont(lblLyrics);
-        reference.LyricsForecolor = lblLyrics.ForeColor;
-        reference.LyricsBackcolor = lblLyrics.BackColor;
-        reference.TickerFont = SampleFont(lblTickerText);
-        reference.TickerForecolor = lblTickerText.ForeColor;
-        reference.TickerBackcolor = lblTickerText.BackColor;
-        reference.CurtainForecolor = lblCurtainText.ForeColor;
-        reference.CurtainBackcolor = lblCurtainText.BackColor;
+        // MyFontProperties is a class, so objFonts is the shared Module1 object itself and every
+        // assignment lands on it rather than on a copy.
+        MyFontProperties objFonts = Module1._MyFontProperties;
+        objFonts.TitleFont = SampleFont(lblTitleBig);
+        objFonts.TitleForecolor = lblTitleBig.ForeColor;
+        objFonts.TitleBackcolor = lblTitleBig.BackColor;
+        objFonts.SmallTitleFont = SampleFont(lblTitleSmall);
+        objFonts.TitleSmallForecolor = lblTitleSmall.ForeColor;
+        objFonts.TitleSmallBackcolor = lblTitleSmall.BackColor;
+        objFonts.SubtitleFont = SampleFont(lblSubTitle);
+        objFonts.SubTitleForecolor = lblSubTitle.ForeColor;
+        objFonts.SubtitleBackcolor = lblSubTitle.BackColor;
+        objFonts.DataFieldFont = SampleFont(lblDataField);
+        objFonts.DataFieldForecolor = lblDataField.ForeColor;
+        objFonts.DataFieldBackcolor = lblDataField.BackColor;
+        objFonts.DataValueFont = SampleFont(lblDataValue);
+        objFonts.DataValueForecolor = lblDataValue.ForeColor;
+        objFonts.DataValueBackcolor = lblDataValue.BackColor;
+        objFonts.LyricsFont = SampleFont(lblLyrics);
+        objFonts.LyricsForecolor = lblLyrics.ForeColor;
+        objFonts.LyricsBackcolor = lblLyrics.BackColor;
+        objFonts.TickerFont = SampleFont(lblTickerText);
+        objFonts.TickerForecolor = lblTickerText.ForeColor;
+        objFonts.TickerBackcolor = lblTickerText.BackColor;
+        objFonts.CurtainForecolor = lblCurtainText.ForeColor;
+        objFonts.CurtainBackcolor = lblCurtainText.BackColor;
         // With nothing selected (-1), the previously stored line setting is kept.
         if (cboCurtainLines.SelectedIndex >= 0)
         {
-            reference.CurtainLines = cboCurtainLines.SelectedIndex;
+            objFonts.CurtainLines = cboCurtainLines.SelectedIndex;
         }
 
-        reference.CurtainLineColor = clrCurtainLine.Color;
+        objFonts.CurtainLineColor = clrCurtainLine.Color;
         // The settings are saved before the RTF files are written. A failure writing those files
         // is only logged and cannot undo the save.
-        reference.SaveToFile();
+        objFonts.SaveToFile();
         DoWriteRTFBackups();
     }
 
@@ -224,15 +224,15 @@ public class frmFonts : Form
         // The scale is the smaller of the width and height ratios, with 8 px and 4 px of slack.
         // For example, a 358x54 label and a 500x60 measured text give min(350/500, 50/60) = 0.7,
         // so a 30 pt font is previewed at 21 pt.
-        float num = Math.Min((clientSize.Width - 8f) / size.Width, (clientSize.Height - 4f) / size.Height);
-        if (num >= 1f)
+        float fScale = Math.Min((clientSize.Width - 8f) / size.Width, (clientSize.Height - 4f) / size.Height);
+        if (fScale >= 1f)
         {
             return real;
         }
 
         // The preview never goes below 6 pt, even if the text still overflows. Family, style and
         // charset are kept so only the size differs from the stored font.
-        return new Font(real.FontFamily, Math.Max(6f, real.SizeInPoints * num), real.Style, GraphicsUnit.Point, real.GdiCharSet);
+        return new Font(real.FontFamily, Math.Max(6f, real.SizeInPoints * fScale), real.Style, GraphicsUnit.Point, real.GdiCharSet);
     }
 
     private void DoModalFont(System.Windows.Forms.Label objTarget, string sSampleText, ref bool bTrans, ref bool bShadow)
@@ -266,23 +266,23 @@ public class frmFonts : Form
         } // frm is disposed here
     }
 
-    private void cmdEditTitle_Click(object sender, System.EventArgs e) { bool temp = Module1._MyFontProperties.TitleTransparent, tempS = Module1._MyFontProperties.TitleShadow; DoModalFont(lblTitleBig, "Title", ref temp, ref tempS); Module1._MyFontProperties.TitleTransparent = temp; Module1._MyFontProperties.TitleShadow = tempS; }
-    private void cmdEditSmall_Click(object sender, System.EventArgs e) { bool temp = Module1._MyFontProperties.TitleSmallTransparent, tempS = Module1._MyFontProperties.TitleSmallShadow; DoModalFont(lblTitleSmall, "Small Title", ref temp, ref tempS); Module1._MyFontProperties.TitleSmallTransparent = temp; Module1._MyFontProperties.TitleSmallShadow= tempS; }
-    private void cmdEditSubtitle_Click(object sender, System.EventArgs e) { bool temp = Module1._MyFontProperties.SubtitleTransparent, tempS = Module1._MyFontProperties.SubtitleShadow; DoModalFont(lblSubTitle, "Subtitle", ref temp, ref tempS); Module1._MyFontProperties.SubtitleTransparent = temp; Module1._MyFontProperties.SubtitleShadow = tempS; }
-    private void cmdEditDataF_Click(object sender, System.EventArgs e) { bool temp = Module1._MyFontProperties.DataFieldTransparent, tempS = Module1._MyFontProperties.DataFieldShadow; DoModalFont(lblDataField, "Database Field", ref temp, ref tempS); Module1._MyFontProperties.DataFieldTransparent = temp; Module1._MyFontProperties.DataFieldShadow = tempS; }
-    private void cmdEditDataV_Click(object sender, System.EventArgs e) { bool temp = Module1._MyFontProperties.DataValueTransparent, tempS = Module1._MyFontProperties.DataValueShadow; DoModalFont(lblDataValue, "Database Value", ref temp, ref tempS); Module1._MyFontProperties.DataValueTransparent = temp; Module1._MyFontProperties.DataValueShadow = tempS; }
+    private void cmdEditTitle_Click(object sender, System.EventArgs e) { bool bTrans = Module1._MyFontProperties.TitleTransparent, bShadow = Module1._MyFontProperties.TitleShadow; DoModalFont(lblTitleBig, "Title", ref bTrans, ref bShadow); Module1._MyFontProperties.TitleTransparent = bTrans; Module1._MyFontProperties.TitleShadow = bShadow; }
+    private void cmdEditSmall_Click(object sender, System.EventArgs e) { bool bTrans = Module1._MyFontProperties.TitleSmallTransparent, bShadow = Module1._MyFontProperties.TitleSmallShadow; DoModalFont(lblTitleSmall, "Small Title", ref bTrans, ref bShadow); Module1._MyFontProperties.TitleSmallTransparent = bTrans; Module1._MyFontProperties.TitleSmallShadow= bShadow; }
+    private void cmdEditSubtitle_Click(object sender, System.EventArgs e) { bool bTrans = Module1._MyFontProperties.SubtitleTransparent, bShadow = Module1._MyFontProperties.SubtitleShadow; DoModalFont(lblSubTitle, "Subtitle", ref bTrans, ref bShadow); Module1._MyFontProperties.SubtitleTransparent = bTrans; Module1._MyFontProperties.SubtitleShadow = bShadow; }
+    private void cmdEditDataF_Click(object sender, System.EventArgs e) { bool bTrans = Module1._MyFontProperties.DataFieldTransparent, bShadow = Module1._MyFontProperties.DataFieldShadow; DoModalFont(lblDataField, "Database Field", ref bTrans, ref bShadow); Module1._MyFontProperties.DataFieldTransparent = bTrans; Module1._MyFontProperties.DataFieldShadow = bShadow; }
+    private void cmdEditDataV_Click(object sender, System.EventArgs e) { bool bTrans = Module1._MyFontProperties.DataValueTransparent, bShadow = Module1._MyFontProperties.DataValueShadow; DoModalFont(lblDataValue, "Database Value", ref bTrans, ref bShadow); Module1._MyFontProperties.DataValueTransparent = bTrans; Module1._MyFontProperties.DataValueShadow = bShadow; }
     /// <summary>
     /// The lyrics and ticker text have no transparency or shadow settings here. These flags only
     /// satisfy DoModalFont's parameters, and any changes to them are dropped.
     /// </summary>
-    private void cmdEditLyrics_Click(object sender, System.EventArgs e) { bool temp = false, tempS = false; DoModalFont(lblLyrics, "Lyrics Text", ref temp, ref tempS); }
-    private void cmdEditTicker_Click(object sender, System.EventArgs e) { bool temp = false, tempS = false; DoModalFont(lblTickerText, "Ticker Text", ref temp, ref tempS); }
+    private void cmdEditLyrics_Click(object sender, System.EventArgs e) { bool bTrans = false, bShadow = false; DoModalFont(lblLyrics, "Lyrics Text", ref bTrans, ref bShadow); }
+    private void cmdEditTicker_Click(object sender, System.EventArgs e) { bool bTrans = false, bShadow = false; DoModalFont(lblTickerText, "Ticker Text", ref bTrans, ref bShadow); }
     private void cmdEditCurtain_Click(object sender, System.EventArgs e)
     {
-        bool temp = Module1._MyFontProperties.CurtainTransparent, tempS = Module1._MyFontProperties.CurtainShadow;
-        DoModalFont(lblCurtainText, "Announcement Text", ref temp, ref tempS);
-        Module1._MyFontProperties.CurtainTransparent = temp;
-        Module1._MyFontProperties.CurtainShadow = tempS;
+        bool bTrans = Module1._MyFontProperties.CurtainTransparent, bShadow = Module1._MyFontProperties.CurtainShadow;
+        DoModalFont(lblCurtainText, "Announcement Text", ref bTrans, ref bShadow);
+        Module1._MyFontProperties.CurtainTransparent = bTrans;
+        Module1._MyFontProperties.CurtainShadow = bShadow;
         // CommitChanges does not copy the announcement fonts, so they are stored here as soon as
         // the picker returns.
         Module1._MyFontProperties.CurtainFont = SampleFont(lblCurtainText);
@@ -291,10 +291,10 @@ public class frmFonts : Form
     }
     private void cmdEditCurtainSubTitle_Click(object sender, System.EventArgs e)
     {
-        bool temp = Module1._MyFontProperties.CurtainSubTitleTransparent, tempS = Module1._MyFontProperties.CurtainSubTitleShadow;
-        DoModalFont(lblCurtainSubTitleText, "Announcement Subtitle", ref temp, ref tempS);
-        Module1._MyFontProperties.CurtainSubTitleTransparent = temp;
-        Module1._MyFontProperties.CurtainSubTitleShadow = tempS;
+        bool bTrans = Module1._MyFontProperties.CurtainSubTitleTransparent, bShadow = Module1._MyFontProperties.CurtainSubTitleShadow;
+        DoModalFont(lblCurtainSubTitleText, "Announcement Subtitle", ref bTrans, ref bShadow);
+        Module1._MyFontProperties.CurtainSubTitleTransparent = bTrans;
+        Module1._MyFontProperties.CurtainSubTitleShadow = bShadow;
         Module1._MyFontProperties.CurtainSubTitleFont = SampleFont(lblCurtainSubTitleText);
         Module1._MyFontProperties.CurtainSubTitleForecolor = lblCurtainSubTitleText.ForeColor;
         Module1._MyFontProperties.CurtainSubtitleBackcolor = lblCurtainSubTitleText.BackColor;
@@ -315,7 +315,7 @@ public class frmFonts : Form
     {
         // The folder is fixed. If it is missing or the file is locked, the exception is logged
         // quietly and the remaining files are still attempted.
-        string obj = "C:\\AMPS\\quameno\\xml\\" + sFile + ".rtf";
+        string sRtfPath = "C:\\AMPS\\quameno\\xml\\" + sFile + ".rtf";
         try
         {
             // The hidden rich text box only serves to produce RTF. Clearing it first stops the
@@ -324,7 +324,7 @@ public class frmFonts : Form
             rtb1.Text = sText;
             rtb1.SelectAll();
             rtb1.SelectionFont = fontTemp;
-            rtb1.SaveFile(obj);
+            rtb1.SaveFile(sRtfPath);
         }
         catch (Exception ex)
         {
