@@ -79,20 +79,19 @@ public partial class frmBanner : System.Windows.Forms.Form
 
     private bool TestPicExtension(string strEx)
     {
-        bool TestPicExtensionRet = default;
-        TestPicExtensionRet = false;
+        bool bIsPicture = false;
         // The match ignores case, and a null extension matches nothing.
-        switch ((strEx ?? "").ToLower() ?? "")
+        switch ((strEx ?? "").ToLower())
         {
             case ".bmp":
             case ".jpg":
                 {
-                    TestPicExtensionRet = true;
+                    bIsPicture = true;
                     break;
                 }
         }
 
-        return TestPicExtensionRet;
+        return bIsPicture;
     }
 
     private void lvwFiles_SelectedIndexChanged(object sender, EventArgs e)
