@@ -93,12 +93,12 @@ namespace VMMSHOW
             // settings.
             CheckUserSettings();
             AppDomain.CurrentDomain.UnhandledException += DomainUnhandledException;
-            string sCommandExt;
+            string sPath;
             // A case-insensitive substring match, so "/LANG=HE" anywhere in an argument also
             // selects Hebrew and skips the INI setting.
-            foreach (string text in e.CommandLine)
+            foreach (string sArg in e.CommandLine)
             {
-                if (text.ToLower().Contains("/lang=he"))
+                if (sArg.ToLower().Contains("/lang=he"))
                 {
                     Module1.sDisplayLanguage  = "HEB";
                     Module1.bLanguageOverride = true;
@@ -124,27 +124,27 @@ namespace VMMSHOW
                 // runs, so the folders and startup.txt are created even on "No".
                 e.Cancel = true;
             }
-            sCommandExt = "C:\\AMPS\\";
-            if (!Directory.Exists(sCommandExt))
+            sPath = "C:\\AMPS\\";
+            if (!Directory.Exists(sPath))
             {
-                Microsoft.VisualBasic.FileIO.FileSystem.CreateDirectory(sCommandExt);
+                Microsoft.VisualBasic.FileIO.FileSystem.CreateDirectory(sPath);
             }
-            sCommandExt = "C:\\AMPS\\quameno\\";
-            if (!Directory.Exists(sCommandExt))
+            sPath = "C:\\AMPS\\quameno\\";
+            if (!Directory.Exists(sPath))
             {
-                Microsoft.VisualBasic.FileIO.FileSystem.CreateDirectory(sCommandExt);
+                Microsoft.VisualBasic.FileIO.FileSystem.CreateDirectory(sPath);
             }
-            sCommandExt = "C:\\AMPS\\quameno\\xml\\";
-            if (!Directory.Exists(sCommandExt))
+            sPath = "C:\\AMPS\\quameno\\xml\\";
+            if (!Directory.Exists(sPath))
             {
-                Microsoft.VisualBasic.FileIO.FileSystem.CreateDirectory(sCommandExt);
+                Microsoft.VisualBasic.FileIO.FileSystem.CreateDirectory(sPath);
             }
-            sCommandExt = "C:\\AMPS\\quameno\\xml\\startup.txt";
+            sPath = "C:\\AMPS\\quameno\\xml\\startup.txt";
             try
             {
                 // This creates or empties startup.txt and releases the handle at once; a failure
                 // is logged and startup continues.
-                File.Create(sCommandExt).Dispose();
+                File.Create(sPath).Dispose();
             }
             catch (Exception ex)
             {
@@ -158,9 +158,9 @@ namespace VMMSHOW
                 {
                     modDependencies.CheckDependencies();
                 }
-                catch (Exception ex2)
+                catch (Exception ex)
                 {
-                    Module1.LogQuietly(ex2);
+                    Module1.LogQuietly(ex);
                 }
             }
         }
@@ -176,20 +176,20 @@ namespace VMMSHOW
             }
             catch (ConfigurationErrorsException ex)
             {
-                string text = ex.Filename;
+                string sConfigFile = ex.Filename;
                 // Sometimes only the inner exception carries the file name.
-                if (string.IsNullOrEmpty(text) && ex.InnerException is ConfigurationErrorsException ex2)
+                if (string.IsNullOrEmpty(sConfigFile) && ex.InnerException is ConfigurationErrorsException exInner)
                 {
-                    text = ex2.Filename;
+                    sConfigFile = exInner.Filename;
                 }
                 try
                 {
-                    if (!string.IsNullOrEmpty(text) && File.Exists(text))
+                    if (!string.IsNullOrEmpty(sConfigFile) && File.Exists(sConfigFile))
                     {
                         // The bad file is kept as ".bad", overwriting any earlier one, before it
                         // is deleted so that Reload falls back to defaults.
-                        File.Copy(text, text + ".bad", true);
-                        File.Delete(text);
+                        File.Copy(sConfigFile, sConfigFile + ".bad", true);
+                        File.Delete(sConfigFile);
                     }
                 }
                 catch
