@@ -74,7 +74,7 @@ namespace VMMSHOW
         public static bool bNewTransition = false;
         public static int iNewTransition = 0;
         public static bool bDebug = false;
-        public static int iLog = 3;
+        public static int iLog = (int)LogLevels.Information;
         public static int iModeSet = 0;
         public static int iModeCurrent = 0;
         public static int iModeLast = -1;
@@ -494,19 +494,19 @@ namespace VMMSHOW
 
             // Retry the bind for as long as the process lives: another program may hold
             // the port for a while.
-            UdpClient sckECCserver = null;
+            UdpClient udpServer = null;
             bool listenFailed = false;
             int bindAttempts = 0;
-            while (sckECCserver == null)
+            while (udpServer == null)
             {
                 try
                 {
                     // Binding without an address listens on every interface, which lets it hear
                     // LAN multicast as well as loopback.
-                    sckECCserver = new UdpClient(iUDPPort);
+                    udpServer = new UdpClient(iUDPPort);
                     // The 4 MB buffer lets bursts queue in the kernel while a message is being
                     // handled under the lock. If the size is refused, the default buffer is kept.
-                    try { sckECCserver.Client.ReceiveBufferSize = 4194304; }
+                    try { udpServer.Client.ReceiveBufferSize = 4194304; }
                     catch (Exception) { }
                 }
                 catch (Exception ex)
@@ -527,7 +527,7 @@ namespace VMMSHOW
                 try
                 {
                     IPEndPoint RemoteIpEndPoint = null;
-                    byte[] content = sckECCserver.Receive(ref RemoteIpEndPoint);
+                    byte[] content = udpServer.Receive(ref RemoteIpEndPoint);
                     // Stamp the arrival as soon as the packet comes off the socket.
                     long received = modLrcClock.LrcNow();
                     ProcUDPCommand(Encoding.UTF8.GetString(content), true, received);
@@ -648,7 +648,7 @@ namespace VMMSHOW
 
         // No DTD processing and no resolver, whatever the .NET version's defaults; network
         // input is also capped in size.
-        private static XmlDocument LoadMessage(string sOutput, bool bFromNetwork)
+        private static XmlDocument LoadMessage(string sMessage, bool bFromNetwork)
         {
             var settings = new XmlReaderSettings
             {
@@ -657,7 +657,7 @@ namespace VMMSHOW
                 MaxCharactersInDocument = (bFromNetwork ? 200000 : 0)
             };
             var doc = new XmlDocument { XmlResolver = null };
-            using (var sr = new StringReader(sOutput))
+            using (var sr = new StringReader(sMessage))
             using (var xr = XmlReader.Create(sr, settings))
             {
                 doc.Load(xr);
@@ -693,18 +693,18 @@ namespace VMMSHOW
         private static readonly object _procLock = new object();
         internal static readonly object RulesSwapLock = new object();
 
-        private static void ProcUDPCommand(string sOutput, bool bFromNetwork, long receivedTicks = 0)
+        private static void ProcUDPCommand(string sMessage, bool bFromNetwork, long receivedTicks = 0)
         {
-            lock (_procLock) ProcUDPCommandCore(sOutput, bFromNetwork, receivedTicks);
+            lock (_procLock) ProcUDPCommandCore(sMessage, bFromNetwork, receivedTicks);
         }
 
         // receivedTicks is the Stopwatch reading taken when the packet came off the
         // socket; zero for local messages.
-        private static void ProcUDPCommandCore(string sOutput, bool bFromNetwork, long receivedTicks = 0)
+        private static void ProcUDPCommandCore(string sMessage, bool bFromNetwork, long receivedTicks = 0)
         {
             // A malformed document throws out of here. The network loop logs the exception and
             // pauses, and the local loops log it and move on.
-            XmlDocument xmlDocument = LoadMessage(sOutput, bFromNetwork);
+            XmlDocument xmlDocument = LoadMessage(sMessage, bFromNetwork);
             XmlElement documentElement = xmlDocument.DocumentElement;
             // Messages carry the SystemID of the transmitter that sent them, and only those
             // matching this display's SID are handled. A message without the attribute is compared
@@ -736,7 +736,7 @@ namespace VMMSHOW
                         return;
                     }
                     // Stamp this song with when AMPS4 fired it.
-                    XmlNode lrcIdNode = xmlNode.SelectSingleNode("Field[@Key='" + 19.ToString() + "']");
+                    XmlNode lrcIdNode = xmlNode.SelectSingleNode("Field[@Key='" + ((int)StateSongKeys.ID).ToString() + "']");
                     if (lrcIdNode != null && long.TryParse(lrcIdNode.InnerText, System.Globalization.NumberStyles.Integer,
                         System.Globalization.CultureInfo.InvariantCulture, out long lrcSongId))
                     {
@@ -1008,12 +1008,12 @@ namespace VMMSHOW
                 iStationID = 1;
             bNoBanner = objQuamenoIni.GetBoolean("Banner", "HideBanner", false);
             bNoTicker = objQuamenoIni.GetBoolean("Ticker", "HideTicker", false);
-            DirectoryInfo directoryInfo1 = new DirectoryInfo(PATH_EXTRA);
-            if (!directoryInfo1.Exists)
-                directoryInfo1.Create();
-            DirectoryInfo directoryInfo2 = new DirectoryInfo(PATH_BANNERS);
-            if (!directoryInfo2.Exists)
-                directoryInfo2.Create();
+            DirectoryInfo diExtra = new DirectoryInfo(PATH_EXTRA);
+            if (!diExtra.Exists)
+                diExtra.Create();
+            DirectoryInfo diBanners = new DirectoryInfo(PATH_BANNERS);
+            if (!diBanners.Exists)
+                diBanners.Create();
             sBannerPath = PATH_BANNERS;
             sBannerFile = objQuamenoIni.GetString("Banner", "BannerFile", "banner.bmp");
             sTickerMessage = objQuamenoIni.GetString("Ticker", "TickerMessage", "AMPSvmm by Sample Media Co");
@@ -1045,7 +1045,7 @@ namespace VMMSHOW
             if (iTickerPPS < 5f) iTickerPPS = 5f;
             if (iTickerPPS > 500f) iTickerPPS = 500f;
             bAnnounce = objQuamenoIni.GetBoolean("Options", "Announce", true);
-            iLog = objQuamenoIni.GetInteger("System", "LogLevel", 3);
+            iLog = objQuamenoIni.GetInteger("System", "LogLevel", (int)LogLevels.Information);
             bBannerBottom = objQuamenoIni.GetBoolean("Banner", "BannerBottom", true);
             int iMode = objQuamenoIni.GetInteger("Display", "Mode", 0);
             // Mode is held to 0 to 9, the same range accepted from mode messages.
