@@ -14,18 +14,18 @@ namespace VMMSHOW
             CheckMakePath("c:\\AMPS\\");
 
             // RootPath from the ini is concatenated directly, so it must end with a backslash.
-            var buffer = Module1.objQuamenoIni.GetString("System", "RootPath", "C:\\AMPS\\quameno\\");
+            var sRootPath = Module1.objQuamenoIni.GetString("System", "RootPath", "C:\\AMPS\\quameno\\");
             CheckMakePath(@"C:\AMPS\vmmart\banners\");
             CheckMakePath(@"C:\AMPS\vmmart\backgrounds-announce\");
             CheckMakePath(@"C:\AMPS\vmmart\backgrounds\");
             CheckMakePath(@"C:\AMPS\vmmart\extra\");
-            CheckMakePath(buffer + @"html-cache\");
-            CheckMakePath(buffer + @"html-cache\lyrics1");
-            CheckMakePath(buffer + @"html-cache\lyrics2");
-            CheckMakePath(buffer + @"lyrics\");
-            CheckMakePath(buffer + @"pictures\");
-            CheckMakePath(buffer + @"media\");
-            CheckMakePath(buffer + @"xml\");
+            CheckMakePath(sRootPath + @"html-cache\");
+            CheckMakePath(sRootPath + @"html-cache\lyrics1");
+            CheckMakePath(sRootPath + @"html-cache\lyrics2");
+            CheckMakePath(sRootPath + @"lyrics\");
+            CheckMakePath(sRootPath + @"pictures\");
+            CheckMakePath(sRootPath + @"media\");
+            CheckMakePath(sRootPath + @"xml\");
         }
 
         public static void CheckMakePath(string sPath)
