@@ -80,7 +80,7 @@ namespace VMMSHOW
             try
             {
                 // Read the raw RTF bytes.
-                byte[] byRtfLyricsFilepath = File.ReadAllBytes(RtfPath);
+                byte[] byRtf = File.ReadAllBytes(RtfPath);
                 // The file is read before taking the lock, so disk I/O does not hold up other
                 // conversions.
                 lock (ConvertLock)
@@ -88,14 +88,14 @@ namespace VMMSHOW
                     if (stillWanted != null && !stillWanted())
                         return null;
                     RtfToHtml.SetLicense(LICENSE_KEY);
-                    RtfToHtml rtfToHtmlLyricsFilepath = new RtfToHtml();
-                    using (MemoryStream rawRtfLyricsFilepath = new MemoryStream(byRtfLyricsFilepath, false))
-                    using (MemoryStream rawHtmlLyricsFilepath = new MemoryStream())
+                    RtfToHtml rtfToHtml = new RtfToHtml();
+                    using (MemoryStream rawRtfMs = new MemoryStream(byRtf, false))
+                    using (MemoryStream rawHtmlMs = new MemoryStream())
                     {
                         var options = new RtfToHtml.HtmlFlowingSaveOptions();
                         options.EmbedImages = true;
-                        rtfToHtmlLyricsFilepath.Convert(rawRtfLyricsFilepath, rawHtmlLyricsFilepath, options);
-                        htmlString = Encoding.UTF8.GetString(rawHtmlLyricsFilepath.ToArray());
+                        rtfToHtml.Convert(rawRtfMs, rawHtmlMs, options);
+                        htmlString = Encoding.UTF8.GetString(rawHtmlMs.ToArray());
                     }
                 }
                 if (!string.IsNullOrEmpty(htmlString))
@@ -127,22 +127,22 @@ namespace VMMSHOW
             try
             {
                 // Read the DocX lyrics bytes
-                byte[] picFilepath = File.ReadAllBytes(DocPath);
+                byte[] byDocX = File.ReadAllBytes(DocPath);
                 lock (ConvertLock)
                 {
                     if (stillWanted != null && !stillWanted())
                         return null;
                     RtfToHtml.SetLicense(LICENSE_KEY);
                     // Convert .docx data to .html
-                    RtfToHtml rtfToHtmlDocFilepath = new RtfToHtml();
+                    RtfToHtml rtfToHtml = new RtfToHtml();
                     // The DocX bytes go through the same RtfToHtml conversion as RTF.
-                    using (MemoryStream rawRtfDocFilepath = new MemoryStream(picFilepath, false))
-                    using (MemoryStream rawHtmlDocFilepath = new MemoryStream())
+                    using (MemoryStream rawDocXMs = new MemoryStream(byDocX, false))
+                    using (MemoryStream rawHtmlMs = new MemoryStream())
                     {
                         var options = new RtfToHtml.HtmlFlowingSaveOptions();
                         options.EmbedImages = true;
-                        rtfToHtmlDocFilepath.Convert(rawRtfDocFilepath, rawHtmlDocFilepath, options);
-                        htmlString = Encoding.UTF8.GetString(rawHtmlDocFilepath.ToArray());
+                        rtfToHtml.Convert(rawDocXMs, rawHtmlMs, options);
+                        htmlString = Encoding.UTF8.GetString(rawHtmlMs.ToArray());
                     }
                 }
 
