@@ -194,15 +194,15 @@ namespace VMMSHOW
             using (GraphicsPath path = RoundedRect(rect, radius))
             {
                 using (SolidBrush fb = new SolidBrush(fill)) g.FillPath(fb, path);
-                using (Pen top = new Pen(usedBorder, 1f)) g.DrawPath(top, path);
+                using (Pen border = new Pen(usedBorder, 1f)) g.DrawPath(border, path);
                 if (spareBorder != usedBorder)
                 {
-                    using (Pen bottom = new Pen(spareBorder, 1f))
+                    using (Pen edge = new Pen(spareBorder, 1f))
                     {
                         float y = p.EdgeOnTop ? rect.Top : rect.Bottom;
                         // The edge line stops one radius short of each side so it never crosses
                         // the corner arcs.
-                        g.DrawLine(bottom, rect.Left + radius, y, rect.Right - radius, y);
+                        g.DrawLine(edge, rect.Left + radius, y, rect.Right - radius, y);
                     }
                 }
             }
@@ -702,8 +702,8 @@ namespace VMMSHOW
             double scale = System.Math.Min((double)cw / img.Width, (double)ch / img.Height);
             // Each side is at least 1 pixel, so a very small scale never yields an empty
             // destination.
-            int w = System.Math.Max(1, (int)System.Math.Round(System.Math.Round(img.Width * scale)));
-            int h = System.Math.Max(1, (int)System.Math.Round(System.Math.Round(img.Height * scale)));
+            int w = System.Math.Max(1, (int)System.Math.Round(img.Width * scale));
+            int h = System.Math.Max(1, (int)System.Math.Round(img.Height * scale));
             return new Rectangle((cw - w) / 2, (ch - h) / 2, w, h);
         }
 
