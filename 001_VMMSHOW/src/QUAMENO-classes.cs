@@ -65,14 +65,14 @@ namespace VMMSHOW
                 // becomes the raw value.
                 try
                 {
-                    FileInfo fileInfo = Microsoft.VisualBasic.FileIO.FileSystem.GetFileInfo(Conversions.ToString(value));
+                    FileInfo fileInfo = Microsoft.VisualBasic.FileIO.FileSystem.GetFileInfo(this.mFullPath);
                     this.mFolder   = fileInfo.DirectoryName;
                     this.mFileName = fileInfo.Name;
                 }
                 catch (Exception ex)
                 {
                     this.mFolder  = "";
-                    this.mFileName = Conversions.ToString(value);
+                    this.mFileName = this.mFullPath;
                 }
                 // Setting FullPath always overwrites any Title set earlier.
                 this.mTitle = this.mFileName;
@@ -150,14 +150,14 @@ namespace VMMSHOW
     {
         private void Load()
         {
-            string text = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=C:\\AMPS\\database\\quameno\\data2020.mdb";
+            string sConnection = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=C:\\AMPS\\database\\quameno\\data2020.mdb";
             DataTable dataTable = new DataTable();
             DataSet dataSet = new DataSet();
             System.Data.OleDb.OleDbDataAdapter oleDbDataAdapter = new System.Data.OleDb.OleDbDataAdapter();
-            System.Data.OleDb.OleDbDataAdapter oleDbDataAdapter2 = new System.Data.OleDb.OleDbDataAdapter("Select ID, Valid, FilePath, FileName, FileExt, Created, Modified, FileSize, video_length, video_start, video_duration, rule FROM quamenoMedia ORDER BY FileName", text);
+            System.Data.OleDb.OleDbDataAdapter daMedia = new System.Data.OleDb.OleDbDataAdapter("Select ID, Valid, FilePath, FileName, FileExt, Created, Modified, FileSize, video_length, video_start, video_duration, rule FROM quamenoMedia ORDER BY FileName", sConnection);
             dataSet.Tables.Add(dataTable);
             // Fill opens and closes the connection itself when it is not already open.
-            int rowCount = oleDbDataAdapter2.Fill(dataTable);
+            int rowCount = daMedia.Fill(dataTable);
         }
     }
 }
