@@ -4,7 +4,6 @@ using System.IO;
 using System.Runtime.InteropServices;
 using System.ComponentModel;
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.Web.WebView2.Core;
 using Microsoft.Win32;
 
@@ -79,7 +78,7 @@ namespace VMMSHOW
                     object v = key == null ? null : key.GetValue("VerifiedAndReputablePolicyState");
                     // Only a DWORD value is trusted; a missing key, another value type or any
                     // registry error gives -1.
-                    if (v is int) return Conversions.ToInteger(v);
+                    if (v is int iState) return iState;
                 }
             }
             catch { }
