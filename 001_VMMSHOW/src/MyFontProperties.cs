@@ -348,11 +348,8 @@ namespace VMMSHOW
             _CurtainSubTitleFont = VMMSHOW.Properties.Settings.Default.CurtainSubTitleFont;
             // Each colour falls back to its named default when the key is missing, and testColor
             // maps unreadable text to Black.
-            string TempColor = "";
-            TempColor = Module1.objQuamenoIni.GetString("Colors", "TitleFG", "Black");
-            _TitleForeColor = testColor(TempColor);
-            TempColor = Module1.objQuamenoIni.GetString("Colors", "TitleBG", "Silver");
-            _TitleBackColor = testColor(TempColor);
+            _TitleForeColor = testColor(Module1.objQuamenoIni.GetString("Colors", "TitleFG", "Black"));
+            _TitleBackColor = testColor(Module1.objQuamenoIni.GetString("Colors", "TitleBG", "Silver"));
             _TitleSmallForeColor = testColor(Module1.objQuamenoIni.GetString("Colors", "TitleSmFG", "Black"));
             _TitleSmallBackColor = testColor(Module1.objQuamenoIni.GetString("Colors", "TitleSmBG", "Silver"));
             _SubtitleForeColor = testColor(Module1.objQuamenoIni.GetString("Colors", "SubTitleFG", "Black"));
