@@ -15,16 +15,15 @@ public partial class frmColorPick : System.Windows.Forms.Form
 
     private void DoEditFont()
     {
-        var fontDlg = FontDialog1;      // convenience
-        fontDlg.AllowVerticalFonts = false;
-        fontDlg.FontMustExist = true;
+        FontDialog1.AllowVerticalFonts = false;
+        FontDialog1.FontMustExist = true;
         // The dialog opens on the sample's current font.
-        fontDlg.Font = lblSample.Font;
+        FontDialog1.Font = lblSample.Font;
         try
         {
             // A font the dialog can't represent throws ArgumentException. It is logged, the user
             // is told, and the sample keeps its font.
-            if (fontDlg.ShowDialog(this) != DialogResult.OK)
+            if (FontDialog1.ShowDialog(this) != DialogResult.OK)
                 return;
         }
         catch (ArgumentException oe)
@@ -79,7 +78,6 @@ public partial class frmColorPick : System.Windows.Forms.Form
     private void DoShowFontProperties()
     {
         string sTemp;
-        sTemp = "";
         // For example, this gives "24pt, Bold, Italic".
         sTemp = lblSample.Font.SizeInPoints.ToString() + "pt";
         if (lblSample.Font.Bold)
