@@ -225,13 +225,13 @@ namespace VMMSHOW
 
                     var rulesI = Module1.rulesImages.GetAllRules();
                     w.WriteLine("[Image rules: " + rulesI.Count.ToString() + "]");
-                    for (int i = 0, loopTo = rulesI.Count - 1; i <= loopTo; i++)
+                    for (int i = 0; i < rulesI.Count; i++)
                         w.WriteLine(RuleLine(rulesI[i]));
                     w.WriteLine();
 
                     var rulesV = Module1.rulesVideos.GetAllRules();
                     w.WriteLine("[Video rules: " + rulesV.Count.ToString() + "]");
-                    for (int i = 0, loopTo1 = rulesV.Count - 1; i <= loopTo1; i++)
+                    for (int i = 0; i < rulesV.Count; i++)
                     {
                         var r = rulesV[i];
                         w.WriteLine("PlayAt=" + r.PlayAt + " PlayEnd=" + r.PlayEnd + " " + RuleLine(r));
