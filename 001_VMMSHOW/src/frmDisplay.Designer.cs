@@ -88,7 +88,7 @@ namespace VMMSHOW
       Bitmap cached = null;
       if (_bgCache.TryGetValue(cacheKey, out cached))
       {
-        return new Bitmap((Image)cached);
+        return new Bitmap(cached);
       }
 
       Bitmap resized = RenderBackgroundBitmapNow(imagePath, imageMode, solidColor, sz);
@@ -100,7 +100,7 @@ namespace VMMSHOW
         _bgCache.Clear();
       }
       _bgCache[cacheKey] = resized;
-      return new Bitmap((Image)resized);
+      return new Bitmap(resized);
     }
 
     private Bitmap RenderBackgroundBitmapNow(string imagePath, Module1.BackImageMode imageMode, Color solidColor, Size sz)
@@ -123,7 +123,7 @@ namespace VMMSHOW
               switch (imageMode)
               {
                 case Module1.BackImageMode.Center:
-                  g.DrawImage(src, (int)((resized.Width - src.Width) / 2), (int)((resized.Height - src.Height) / 2), src.Width, src.Height);
+                  g.DrawImage(src, (resized.Width - src.Width) / 2, (resized.Height - src.Height) / 2, src.Width, src.Height);
                   break;
                 case Module1.BackImageMode.Fill:
                   g.DrawImage(src, 0, 0, resized.Width, resized.Height);
@@ -193,7 +193,6 @@ namespace VMMSHOW
       {
         return;
       }
-      string tmpFilespec = "";
       if (Module1._RuleListV is null)
       {
         return;
@@ -204,19 +203,19 @@ namespace VMMSHOW
       {
         return;
       }
-      tmpFilespec = nextVideo.File;
-      int n = ClipMarkMs(nextVideo.PlayAt);
-      int k = ClipMarkMs(nextVideo.PlayEnd);
-      LiveTrack.FullPath = tmpFilespec;
-      tsClipStartTime = new System.TimeSpan(0, 0, 0, 0, n);
-      tsClipEndTime = new System.TimeSpan(0, 0, 0, 0, k);
+      string sVideoFile = nextVideo.File;
+      int iStartMs = ClipMarkMs(nextVideo.PlayAt);
+      int iEndMs = ClipMarkMs(nextVideo.PlayEnd);
+      LiveTrack.FullPath = sVideoFile;
+      tsClipStartTime = new System.TimeSpan(0, 0, 0, 0, iStartMs);
+      tsClipEndTime = new System.TimeSpan(0, 0, 0, 0, iEndMs);
       LiveTrack.ClipEnd = tsClipEndTime;
       bActiveVideoShow = true;
-      Module1.ShowDebug(Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject("DoMediaPlay(", LiveTrack.FullPath), ")")));
-      Module1.ShowDebug("Start " + n.ToString());
-      Module1.ShowDebug("End " + k.ToString());
+      Module1.ShowDebug("DoMediaPlay(" + sVideoFile + ")");
+      Module1.ShowDebug("Start " + iStartMs.ToString());
+      Module1.ShowDebug("End " + iEndMs.ToString());
       pnlVideo.Visible = true;
-      DoMediaPlay(Conversions.ToString(LiveTrack.FullPath));
+      DoMediaPlay(sVideoFile);
     }
 
     private void FireNextVideo()
@@ -244,28 +243,28 @@ namespace VMMSHOW
         DisplayFormat();
         return;
       }
-      string eventVideoFile = nextVideo.File;
+      string sVideoFile = nextVideo.File;
       int startMs = ClipMarkMs(nextVideo.PlayAt);
       int endMs = ClipMarkMs(nextVideo.PlayEnd);
-      Module1.ShowDebug(eventVideoFile);
-      LiveTrack.FullPath = eventVideoFile;
+      Module1.ShowDebug(sVideoFile);
+      LiveTrack.FullPath = sVideoFile;
       tsClipStartTime = new System.TimeSpan(0, 0, 0, 0, startMs);
       tsClipEndTime = new System.TimeSpan(0, 0, 0, 0, endMs);
       LiveTrack.ClipEnd = tsClipEndTime;
       pnlVideo.Visible = true;
-      DoMediaPlay(Conversions.ToString(LiveTrack.FullPath));
+      DoMediaPlay(sVideoFile);
     }
 
     /// <summary>Reads a clip mark as a number of milliseconds, clamped to the
     /// range 0..Int32.MaxValue.</summary>
     private static int ClipMarkMs(string sMark)
     {
-      double totalSeconds = Conversion.Val(sMark);
-      if (double.IsNaN(totalSeconds) || totalSeconds <= 0)
+      double dMs = Conversion.Val(sMark);
+      if (double.IsNaN(dMs) || dMs <= 0)
         return 0;
-      if (totalSeconds >= int.MaxValue)
+      if (dMs >= int.MaxValue)
         return int.MaxValue;
-      return (int)Math.Round(totalSeconds);
+      return (int)Math.Round(dMs);
     }
 
     /// <summary>
@@ -457,11 +456,11 @@ namespace VMMSHOW
           int stageWidth = this.Width;
           if (stageWidth < 1280)
             stageWidth = 1280; // encompass basic TV width
-          int y = stageWidth - 16 - pnlLyrics1.Width;
-          int x = (int)Math.Round(y / 2.0);
-          int qx = (int)Math.Round(stageWidth - y / 2.0);
-          pnlVideo.Width = y;
-          pnlVideo.Height = (int)Math.Round(y / 16.0 * 9.0);
+          int iVideoWidth = stageWidth - 16 - pnlLyrics1.Width;
+          int iLeftCenter = (int)Math.Round(iVideoWidth / 2.0);
+          int iRightCenter = (int)Math.Round(stageWidth - iVideoWidth / 2.0);
+          pnlVideo.Width = iVideoWidth;
+          pnlVideo.Height = (int)Math.Round(iVideoWidth / 16.0 * 9.0);
           int maxRowHeight = Math.Max(pnlData1.Height, pnlData2.Height);
           int availableHeight = GetLyricsHeight(4) - 8 - maxRowHeight;
           if (availableHeight > 0 && pnlVideo.Height > availableHeight)
@@ -472,7 +471,7 @@ namespace VMMSHOW
           if (Operators.CompareString(Module1.sPublicLanguage, "HEB", false) == 0)
           {
             pnlVideo.Top = 4;
-            pnlVideo.Left = (int)Math.Round(x - pnlVideo.Width / 2.0);
+            pnlVideo.Left = (int)Math.Round(iLeftCenter - pnlVideo.Width / 2.0);
             pnlTitle2.Width = (int)Math.Round(480 * BaseScaleFactor);
             pnlTitle2.Left = (int)Math.Round(stageWidth - 12 - pnlLyrics2.Width / 2.0 - pnlTitle2.Width / 2.0);
             pnlTitle2.Top = 4;
@@ -491,7 +490,7 @@ namespace VMMSHOW
           else
           {
             pnlVideo.Top = 4;
-            pnlVideo.Left = (int)Math.Round(qx - pnlVideo.Width / 2.0);
+            pnlVideo.Left = (int)Math.Round(iRightCenter - pnlVideo.Width / 2.0);
             pnlTitle1.Width = (int)Math.Round(480 * BaseScaleFactor);
             pnlTitle1.Top = 4;
             pnlTitle1.Left = (int)Math.Round(12 + pnlLyrics1.Width / 2.0 - pnlTitle1.Width / 2.0);
@@ -563,17 +562,17 @@ namespace VMMSHOW
       }
     }
 
-    private void Phantom(string val, Label obj1, Label obj2)
+    private void Phantom(string val, Label lblField, Label lblValue)
     {
       if (string.IsNullOrEmpty(val))
       {
-        obj1.Visible = false;
-        obj2.Visible = false;
+        lblField.Visible = false;
+        lblValue.Visible = false;
       }
       else
       {
-        obj1.Visible = true;
-        obj2.Visible = true;
+        lblField.Visible = true;
+        lblValue.Visible = true;
       }
     }
 
