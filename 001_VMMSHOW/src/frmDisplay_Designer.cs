@@ -30,14 +30,13 @@ namespace VMMSHOW
 			// This is the horizontal centre of the form. Example: at width 1920 and scale 1, the
 			// centre is 960. Modes 1 and 3 put the 480-wide title at 720; modes 2 and 4 put it at
 			// 450.
-			int num = (int)Round((double)Width / 2.0);
-			int num2 = Module1.iModeCurrent;
+			int center = (int)Round(Width / 2.0);
 			// Modes other than 1 to 4 leave the layout unchanged.
-			switch (num2)
+			switch (Module1.iModeCurrent)
 			{
 			case 1:
 				pnlTitle2.Width = (int)Round(480f * ScreenScaleFactor);
-				pnlTitle2.Left = (int)Round((double)num - (double)pnlTitle2.Width / 2.0);
+				pnlTitle2.Left = (int)Round(center - pnlTitle2.Width / 2.0);
 				pnlTitle2.Top = 150;
 				pnlTitle1.Visible = false;
 				pnlTitle2.Visible = true;
@@ -53,7 +52,7 @@ namespace VMMSHOW
 				pnlTitle2.Width = (int)Round(480f * ScreenScaleFactor);
 				// Modes 2 and 4 keep the title 30 px left of centre and the lyrics 5 px right of
 				// it.
-				pnlTitle2.Left = num - pnlTitle2.Width - 30;
+				pnlTitle2.Left = center - pnlTitle2.Width - 30;
 				pnlTitle2.Top = 150;
 				pnlTitle1.Visible = false;
 				pnlTitle2.Visible = true;
@@ -63,7 +62,7 @@ namespace VMMSHOW
 				pnlData2.Visible = true;
 				pnlLyrics2.Top = 15;
 				pnlLyrics2.Width = (int)Round(500f * ScreenScaleFactor);
-				pnlLyrics2.Left = checked(num + 5);
+				pnlLyrics2.Left = checked(center + 5);
 				pnlLyrics2.Height = GetLyricsHeight(pnlLyrics2.Top);
 				pnlLyrics1.Visible = false;
 				pnlLyrics2.Visible = true;
@@ -71,7 +70,7 @@ namespace VMMSHOW
 				break;
 			case 3:
 				pnlTitle2.Width = (int)Round(480f * ScreenScaleFactor);
-				pnlTitle2.Left = (int)Round((double)num - (double)pnlTitle2.Width / 2.0);
+				pnlTitle2.Left = (int)Round(center - pnlTitle2.Width / 2.0);
 				pnlTitle2.Top = 15;
 				pnlTitle1.Visible = false;
 				pnlTitle2.Visible = true;
@@ -81,13 +80,13 @@ namespace VMMSHOW
 				pnlData2.Visible = true;
 				pnlLyrics1.Visible = false;
 				pnlLyrics2.Visible = false;
-				picBoxD.Left = checked((int)Round((double)num - (double)picBoxD.Width / 2.0));
+				picBoxD.Left = checked((int)Round(center - picBoxD.Width / 2.0));
 				picBoxD.Top = (int)Round(290f * ScreenScaleFactor);
 				picBoxD.Visible = true;
 				break;
 			case 4:
 				pnlTitle2.Width = (int)Round(480f * ScreenScaleFactor);
-				pnlTitle2.Left = num - pnlTitle2.Width - 30;
+				pnlTitle2.Left = center - pnlTitle2.Width - 30;
 				pnlTitle2.Top = 15;
 				pnlTitle1.Visible = false;
 				pnlTitle2.Visible = true;
@@ -97,11 +96,11 @@ namespace VMMSHOW
 				pnlData2.Visible = true;
 				pnlLyrics2.Top = 15;
 				pnlLyrics2.Width = (int)Round(500f * ScreenScaleFactor);
-				pnlLyrics2.Left = checked(num + 5);
+				pnlLyrics2.Left = checked(center + 5);
 				pnlLyrics2.Height = GetLyricsHeight(pnlLyrics2.Top);
 				pnlLyrics1.Visible = false;
 				pnlLyrics2.Visible = true;
-				picBoxD.Left = checked(num - picBoxD.Width - 5);
+				picBoxD.Left = checked(center - picBoxD.Width - 5);
 				picBoxD.Top = (int)Round(290f * ScreenScaleFactor);
 				picBoxD.Visible = true;
 				break;
@@ -110,14 +109,14 @@ namespace VMMSHOW
 
 		private int GetLyricsHeight(int topPosition)
 		{
-			int num = ClientRectangle.Height;
+			int iHeight = ClientRectangle.Height;
 			if (pnlBottom.Visible)
 			{
-				num -= pnlBottom.Height;
+				iHeight -= pnlBottom.Height;
 			}
 			// Example: client height 1080, a visible 60 px bottom panel and top 15 give 1080 - 60
 			// - 15 - 5 = 1000.
-			return checked(num - topPosition - 5);
+			return checked(iHeight - topPosition - 5);
 		}
 
 		private void TimerAnnounce_Tick(object sender, EventArgs e)
@@ -142,15 +141,15 @@ namespace VMMSHOW
 
 		private void PublishLyrics(string filename = "")
 		{
-			string text = ScreenScaleFactor.ToString(CultureInfo.InvariantCulture);
+			string sPublishKey = ScreenScaleFactor.ToString(CultureInfo.InvariantCulture);
 			// A second call with the same scale factor text returns here without touching either
 			// side. The filename argument plays no part in this check.
-			if ((_lyricsPublishKey ?? "") == (text ?? ""))
+			if ((_lyricsPublishKey ?? "") == (sPublishKey ?? ""))
 			{
 				Module1.ShowDebug("PublishLyrics(): unchanged");
 				return;
 			}
-			_lyricsPublishKey = text;
+			_lyricsPublishKey = sPublishKey;
 			Module1.ShowDebug("PublishLyrics()");
 			if (lyricsPane1 != null)
 			{
@@ -161,25 +160,25 @@ namespace VMMSHOW
 			// stale, since its token no longer matches the side's current path. Each side gets its
 			// own token, such as "1#7" and "2#7".
 			_lyricsRequest = checked(_lyricsRequest + 1);
-			_currentLyricsPath1 = "1#" + Conversions.ToString(_lyricsRequest);
-			_currentLyricsPath2 = "2#" + Conversions.ToString(_lyricsRequest);
+			_currentLyricsPath1 = "1#" + _lyricsRequest;
+			_currentLyricsPath2 = "2#" + _lyricsRequest;
 			rText1.Clear();
 			rText2.Clear();
 			// The valid flag is cleared first, so it ends up true only when this call finds a
 			// file, notes or timed lines.
 			bLyricsValid = false;
-			LrcLyrics lrcLyrics = GetDisplayLrc(bHebrew: false);
-			LrcLyrics lrcLyrics2 = GetDisplayLrc(bHebrew: true);
+			LrcLyrics lrcEng = GetDisplayLrc(bHebrew: false);
+			LrcLyrics lrcHeb = GetDisplayLrc(bHebrew: true);
 			// The LRC views are shown or hidden before the web panes are published.
 			// PublishLyricsPane leaves a side alone when it has timed lines.
-			ShowLrc(bHebrew: false, lrcLyrics);
-			ShowLrc(bHebrew: true, lrcLyrics2);
-			if (Module1.oDisplay.LyricsFile | Module1.oDisplay.hLyricsFile | Module1.oDisplay.Notes | Module1.oDisplay.hNotes | lrcLyrics != null | lrcLyrics2 != null)
+			ShowLrc(bHebrew: false, lrcEng);
+			ShowLrc(bHebrew: true, lrcHeb);
+			if (Module1.oDisplay.LyricsFile | Module1.oDisplay.hLyricsFile | Module1.oDisplay.Notes | Module1.oDisplay.hNotes | lrcEng != null | lrcHeb != null)
 			{
 				bLyricsValid = true;
 			}
-			PublishLyricsPane(bHebrew: false, lrcLyrics, _currentLyricsPath1);
-			PublishLyricsPane(bHebrew: true, lrcLyrics2, _currentLyricsPath2);
+			PublishLyricsPane(bHebrew: false, lrcEng, _currentLyricsPath1);
+			PublishLyricsPane(bHebrew: true, lrcHeb, _currentLyricsPath2);
 			if (bLyricsValid)
 			{
 				Module1.oDisplay.HasLyrics = true;
@@ -188,62 +187,57 @@ namespace VMMSHOW
 
 		private void PublishLyricsPane(bool bHebrew, LrcLyrics lrc, string sToken)
 		{
-			LyricsWebPane lyricsWebPane = ((!bHebrew) ? lyricsPane1 : lyricsPane2);
-			RichTextBox richTextBox = ((!bHebrew) ? rText1 : rText2);
-			bool flag = (bHebrew ? Module1.oDisplay.hLyricsFile : Module1.oDisplay.LyricsFile);
-			string text = ((!bHebrew) ? Module1.oDisplay.LyricsDoc : Module1.oDisplay.hLyricsDoc);
-			if (text == null)
-			{
-				text = "";
-			}
-			string sDoc = text;
-			bool flag2 = (bHebrew ? Module1.oDisplay.hNotes : Module1.oDisplay.Notes);
-			string text2 = (bHebrew ? "H-" : "");
+			LyricsWebPane pane = ((!bHebrew) ? lyricsPane1 : lyricsPane2);
+			RichTextBox rtbLyrics = ((!bHebrew) ? rText1 : rText2);
+			bool bLyricsFile = (bHebrew ? Module1.oDisplay.hLyricsFile : Module1.oDisplay.LyricsFile);
+			string sDoc = ((!bHebrew) ? Module1.oDisplay.LyricsDoc : Module1.oDisplay.hLyricsDoc) ?? "";
+			bool bNotes = (bHebrew ? Module1.oDisplay.hNotes : Module1.oDisplay.Notes);
+			string sSidePrefix = (bHebrew ? "H-" : "");
 			if (lrc != null)
 			{
 				// LRC lyrics are rendered by LrcView, not into the web pane.
 				return;
 			}
-			if (flag && FileReady(sDoc))
+			if (bLyricsFile && FileReady(sDoc))
 			{
-				string text3 = sDoc.ToLower();
-				if (text3.EndsWith(".htm") | text3.EndsWith(".html"))
+				string sDocLower = sDoc.ToLower();
+				if (sDocLower.EndsWith(".htm") | sDocLower.EndsWith(".html"))
 				{
 					try
 					{
-						lyricsWebPane.ShowFile(sDoc);
+						pane.ShowFile(sDoc);
 						SetBrowserBlank(bHebrew, bBlank: false);
 					}
 					catch (Exception ex)
 					{
-						Module1.ShowDebug(text2 + "HTML Load Fail: " + ex.Message);
+						Module1.ShowDebug(sSidePrefix + "HTML Load Fail: " + ex.Message);
 					}
 				}
-				else if (text3.EndsWith(".rtf"))
+				else if (sDocLower.EndsWith(".rtf"))
 				{
 					ClearBrowser(bHebrew);
 					// Colour and scale are read here on the UI thread and captured, because the
 					// conversion runs on a worker thread.
-					string locBackColor = richTextBox.BackColor.Name;
+					string locBackColor = rtbLyrics.BackColor.Name;
 					float scale = ScreenScaleFactor;
 					try
 					{
 						Task.Run(() => IfStillWanted(bHebrew, sToken, (System.Func<bool> wanted) => modLyrics.GetHtmlFromRtfFile(sDoc, locBackColor, bHebrew, scale, wanted)))
 							.ContinueWith(delegate(Task<string> t)
 							{
-								PostLyricsResult(bHebrew, sToken, t, text2 + "RTF Task Faulted", "");  // apply only if this request is still current - see PostLyricsResult
+								PostLyricsResult(bHebrew, sToken, t, sSidePrefix + "RTF Task Faulted", "");  // apply only if this request is still current - see PostLyricsResult
 							});
 					}
-					catch (Exception ex3)
+					catch (Exception ex)
 					{
-						Module1.ShowDebug(text2 + "RTF Load Fail: " + ex3.Message);
+						Module1.ShowDebug(sSidePrefix + "RTF Load Fail: " + ex.Message);
 					}
 				}
 				else
 				{
-					if (text3.EndsWith(".docx"))
+					if (sDocLower.EndsWith(".docx"))
 					{
-						string locBackColor = richTextBox.BackColor.Name;
+						string locBackColor = rtbLyrics.BackColor.Name;
 						float scale = ScreenScaleFactor;
 						if (bHebrew)
 						{
@@ -260,21 +254,21 @@ namespace VMMSHOW
 							{
 								// On failure the Hebrew side gets an empty fail page, which shows
 								// nothing; the English side shows an error page.
-								PostLyricsResult(bHebrew, sToken, t, text2 + "DocX Task Faulted", bHebrew ? "" : "<html><body><h3 style='color:red;'>Error loading lyrics</h3></body></html>"); // apply only if this request is still current - see PostLyricsResult
+								PostLyricsResult(bHebrew, sToken, t, sSidePrefix + "DocX Task Faulted", bHebrew ? "" : "<html><body><h3 style='color:red;'>Error loading lyrics</h3></body></html>"); // apply only if this request is still current - see PostLyricsResult
 							});
 						return;
 					}
 					// A .lrc file with no timed lines reaches here and is shown as plain text.
-					if (text3.EndsWith(".txt") | text3.EndsWith(".lrc"))
+					if (sDocLower.EndsWith(".txt") | sDocLower.EndsWith(".lrc"))
 					{
 						try
 						{
 							ClearBrowser(bHebrew);
 							PublishPlainLyrics(bHebrew, modLyrics.ReadTextLyrics(sDoc), sToken);
 						}
-						catch (Exception ex4)
+						catch (Exception ex)
 						{
-							Module1.ShowDebug(text2 + "TXT Load Fail: " + ex4.Message);
+							Module1.ShowDebug(sSidePrefix + "TXT Load Fail: " + ex.Message);
 						}
 					}
 					else
@@ -283,16 +277,16 @@ namespace VMMSHOW
 					}
 				}
 			}
-			else if (flag2)
+			else if (bNotes)
 			{
 				try
 				{
 					ClearBrowser(bHebrew);
 					PublishPlainLyrics(bHebrew, Conversions.ToString(bHebrew ? Module1.oDisplay.hNotesData : Module1.oDisplay.NotesData), sToken);
 				}
-				catch (Exception ex5)
+				catch (Exception ex)
 				{
-					Module1.ShowDebug(text2 + "Notes Load Fail: " + ex5.Message);
+					Module1.ShowDebug(sSidePrefix + "Notes Load Fail: " + ex.Message);
 				}
 			}
 			else
@@ -454,7 +448,7 @@ namespace VMMSHOW
 			pnlLyrics2.Controls.Add(lrcView2);
 			// The stored offset is clamped to LrcOffsetMin..LrcOffsetMax. If it is missing, the
 			// default is 100 ms.
-			_lrcOffsetMs = Math.Max(LrcOffsetMin, Math.Min(LrcOffsetMax, Module1.objQuamenoIni.GetInteger("Lyrics", "LrcOffsetMs", 100)));
+			_lrcOffsetMs = Math.Max(LrcOffsetMin, Math.Min(LrcOffsetMax, Module1.objQuamenoIni.GetInteger("Lyrics", "LrcOffsetMs", LrcOffsetDefault)));
 			lrcView1.LeadMs = _lrcOffsetMs;
 			lrcView2.LeadMs = _lrcOffsetMs;
 			AddLrcTimingMenu();
@@ -468,18 +462,18 @@ namespace VMMSHOW
 				return;
 			}
 			mnuLrcTiming = new ToolStripMenuItem();
-			mnuLrcTiming.DropDownItems.Add("Show lyrics earlier (+" + Conversions.ToString(100) + " ms)", null, delegate
+			mnuLrcTiming.DropDownItems.Add("Show lyrics earlier (+" + LrcOffsetStep + " ms)", null, delegate
 			{
-				SetLrcOffset(checked(_lrcOffsetMs + 100));
+				SetLrcOffset(checked(_lrcOffsetMs + LrcOffsetStep));
 			});
-			mnuLrcTiming.DropDownItems.Add("Show lyrics later (-" + Conversions.ToString(100) + " ms)", null, delegate
+			mnuLrcTiming.DropDownItems.Add("Show lyrics later (-" + LrcOffsetStep + " ms)", null, delegate
 			{
-				SetLrcOffset(checked(_lrcOffsetMs - 100));
+				SetLrcOffset(checked(_lrcOffsetMs - LrcOffsetStep));
 			});
-			mnuLrcTiming.DropDownItems.Add("Reset lyrics timing (+" + Conversions.ToString(100) + " ms)", null, delegate
+			mnuLrcTiming.DropDownItems.Add("Reset lyrics timing (+" + LrcOffsetDefault + " ms)", null, delegate
 			{
 				// Reset returns to 100 ms, the same default used when the ini has no value.
-				SetLrcOffset(100);
+				SetLrcOffset(LrcOffsetDefault);
 			});
 			// Stamp the shared RClickMenu colors onto the fly-out's items so the
 			// sub-menu matches the rest of the right-click menu.
@@ -492,21 +486,21 @@ namespace VMMSHOW
 			UpdateLrcTimingText();
 			// The fly-out goes just before ToolStripSeparator3, or at the end of the menu when
 			// that separator is not in it.
-			int num = RClickMenu.Items.IndexOf(ToolStripSeparator3);
-			if (num < 0)
+			int iInsertAt = RClickMenu.Items.IndexOf(ToolStripSeparator3);
+			if (iInsertAt < 0)
 			{
-				num = RClickMenu.Items.Count;
+				iInsertAt = RClickMenu.Items.Count;
 			}
-			RClickMenu.Items.Insert(num, mnuLrcTiming);
+			RClickMenu.Items.Insert(iInsertAt, mnuLrcTiming);
 		}
 
 		private void UpdateLrcTimingText()
 		{
-			if (!(mnuLrcTiming == null))
+			if (mnuLrcTiming != null)
 			{
 				// Zero and positive offsets get an explicit "+"; negative ones already carry "-".
 				// Example: "Lyrics timing (-200 ms)".
-				mnuLrcTiming.Text = "Lyrics timing (" + ((_lrcOffsetMs >= 0) ? "+" : "") + Conversions.ToString(_lrcOffsetMs) + " ms)";
+				mnuLrcTiming.Text = "Lyrics timing (" + ((_lrcOffsetMs >= 0) ? "+" : "") + _lrcOffsetMs + " ms)";
 			}
 		}
 
@@ -523,7 +517,7 @@ namespace VMMSHOW
 				lrcView2.LeadMs = _lrcOffsetMs;
 			}
 			UpdateLrcTimingText();
-			Module1.ShowDebug("LRC lyrics timing: " + Conversions.ToString(_lrcOffsetMs) + " ms ahead");
+			Module1.ShowDebug("LRC lyrics timing: " + _lrcOffsetMs + " ms ahead");
 			try
 			{
 				// An ini write failure is logged only; the new offset stays in effect.
@@ -540,25 +534,20 @@ namespace VMMSHOW
 		// Returns the parsed timed lines, or null (content not in LRC format).
 		private LrcLyrics GetDisplayLrc(bool bHebrew)
 		{
-			string text = (bHebrew ? Module1.oDisplay.hLrcText : Module1.oDisplay.LrcText);
-			if (string.IsNullOrEmpty(text))
+			string sLrcText = (bHebrew ? Module1.oDisplay.hLrcText : Module1.oDisplay.LrcText);
+			if (string.IsNullOrEmpty(sLrcText))
 			{
-				bool flag = (bHebrew ? Module1.oDisplay.hLyricsFile : Module1.oDisplay.LyricsFile);
-				string text2 = (bHebrew ? Module1.oDisplay.hLyricsDoc : Module1.oDisplay.LyricsDoc);
-				if (text2 == null)
-				{
-					text2 = "";
-				}
-				string text3 = text2;
+				bool bLyricsFile = (bHebrew ? Module1.oDisplay.hLyricsFile : Module1.oDisplay.LyricsFile);
+				string sDoc = (bHebrew ? Module1.oDisplay.hLyricsDoc : Module1.oDisplay.LyricsDoc) ?? "";
 				// The file is used only when no inline LRC text exists and the side is flagged as
 				// a lyrics file with a .lrc extension, in any case.
-				if (flag && text3.EndsWith(".lrc", StringComparison.OrdinalIgnoreCase))
+				if (bLyricsFile && sDoc.EndsWith(".lrc", StringComparison.OrdinalIgnoreCase))
 				{
 					try
 					{
-						if (FileReady(text3))
+						if (FileReady(sDoc))
 						{
-							text = LrcLyrics.ReadTextFile(text3);
+							sLrcText = LrcLyrics.ReadTextFile(sDoc);
 						}
 					}
 					catch (Exception ex)
@@ -567,11 +556,11 @@ namespace VMMSHOW
 					}
 				}
 			}
-			if (string.IsNullOrEmpty(text))
+			if (string.IsNullOrEmpty(sLrcText))
 			{
 				return null;
 			}
-			LrcLyrics lrcLyrics = LrcLyrics.Parse(text);
+			LrcLyrics lrcLyrics = LrcLyrics.Parse(sLrcText);
 			if (!lrcLyrics.HasTimedLines)
 			{
 				return null;  // a plain .txt - falls through to the WebView path
@@ -583,26 +572,26 @@ namespace VMMSHOW
 		{
 			EnsureLrcViews();
 			LrcView lrcView = (bHebrew ? lrcView2 : lrcView1);
-			Control control = (bHebrew ? lyricsBrowser2 : lyricsBrowser1);
+			Control browser = (bHebrew ? lyricsBrowser2 : lyricsBrowser1);
 			if (lrc == null)
 			{
 				lrcView.ClearLyrics();
 				lrcView.Visible = false;
-				control.Visible = true;
+				browser.Visible = true;
 				return;
 			}
 			Font lyricsFont = Module1._MyFontProperties.LyricsFont;
 			// Example: a 24 pt font at scale 1.5 with LrcFontPercent 100 gives 36 pt. An 8 pt font
 			// at scale 1 and 50% gives 4 pt, which is raised to the 6 pt floor.
-			float num = (float)Math.Max(1.0, ScreenScaleFactor) * (float)Module1.objQuamenoIni.GetInteger("Lyrics", "LrcFontPercent", 100) / 100f;
+			float fScale = (float)Math.Max(1.0, ScreenScaleFactor) * (float)Module1.objQuamenoIni.GetInteger("Lyrics", "LrcFontPercent", 100) / 100f;
 			// The scaled font is disposed as soon as LoadLyrics returns.
-			using (Font newFont = new Font(lyricsFont.FontFamily, Math.Max(6f, lyricsFont.Size * num), lyricsFont.Style, lyricsFont.Unit))
+			using (Font newFont = new Font(lyricsFont.FontFamily, Math.Max(6f, lyricsFont.Size * fScale), lyricsFont.Style, lyricsFont.Unit))
 			{
 				lrcView.LoadLyrics(lrc, Module1.oDisplay.dbKey, newFont, Module1._MyFontProperties.LyricsForecolor, Module1._MyFontProperties.LyricsBackcolor);
 			}
 			lrcView.Visible = true;
 			lrcView.BringToFront();
-			control.Visible = false;
+			browser.Visible = false;
 		}
 
 		private void PublishPlainLyrics(bool bHebrew, string sContent, string sToken)
@@ -701,8 +690,8 @@ namespace VMMSHOW
 			// Example: if scrolling starts at 40% of playback and playback is now at 70%, the
 			// scroll is (0.70 - 0.40) / 0.60 = 0.5. The rest of the song is spread over the whole
 			// document.
-			double num = Math.Max(0.01, 1.0 - fStartPercent);  // 1% floor - avoids dividing by ~0
-			pane.ScrollToFraction((_LyricsPercent - fStartPercent) / num);
+			double dRemaining = Math.Max(0.01, 1.0 - fStartPercent);  // 1% floor - avoids dividing by ~0
+			pane.ScrollToFraction((_LyricsPercent - fStartPercent) / dRemaining);
 		}
 
 		private void DoScrollLyrics()
@@ -748,7 +737,7 @@ namespace VMMSHOW
 		private void mnuPublicLangEng_Click(object sender, EventArgs e)
 		{
 			// Choosing the language already in use does nothing.
-			if (!(Module1.sPublicLanguage == "ENG"))
+			if (Module1.sPublicLanguage != "ENG")
 			{
 				Module1.sPublicLanguage = "ENG";
 				mnuPublicLangEng.Checked = true;
@@ -759,7 +748,7 @@ namespace VMMSHOW
 
 		private void mnuDisplayLangHeb_Click(object sender, EventArgs e)
 		{
-			if (!(Module1.sPublicLanguage == "HEB"))
+			if (Module1.sPublicLanguage != "HEB")
 			{
 				Module1.sPublicLanguage = "HEB";
 				mnuPublicLangEng.Checked = false;
@@ -871,26 +860,24 @@ namespace VMMSHOW
 		// Design-time heights are captured once, so repeated calls never compound.
 		private void ScaleDataPanels()
 		{
-			Control[] array = new Control[8] { pnlTitle1, lblTitle1, lblSubTitle1, pnlTitle2, lblTitle2, lblSubTitle2, pnlData1, pnlData2 };
+			Control[] scaledControls = new Control[8] { pnlTitle1, lblTitle1, lblSubTitle1, pnlTitle2, lblTitle2, lblSubTitle2, pnlData1, pnlData2 };
 			if (_designHeights == null)
 			{
 				_designHeights = new Dictionary<Control, int>();
-				Control[] array2 = array;
-				foreach (Control control in array2)
+				foreach (Control control in scaledControls)
 				{
 					// Design heights are recorded on the first call only. Example: a 40 px design
 					// height at scale 1.25 becomes 50 px on every call.
 					_designHeights[control] = control.Height;
 				}
 			}
-			float num = Math.Max(1f, ScreenScaleFactor);
-			Control[] array3 = array;
-			foreach (Control control2 in array3)
+			float fScale = Math.Max(1f, ScreenScaleFactor);
+			foreach (Control control in scaledControls)
 			{
-				control2.Height = (int)Round((double)(_designHeights[control2] * num));
+				control.Height = (int)Round((double)(_designHeights[control] * fScale));
 			}
 			// Widths are changed only when the scale is above 1.
-			if (!(num <= 1f))
+			if (!(fScale <= 1f))
 			{
 				pnlTitle1.Width = (int)Round(480f * ScreenScaleFactor);
 				pnlTitle2.Width = (int)Round(480f * ScreenScaleFactor);
