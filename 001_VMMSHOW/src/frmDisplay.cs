@@ -71,8 +71,8 @@ namespace VMMSHOW
         int _Lyrics2LastTop = -1;
         double _Lyrics1DocHeight = -1;
         double _Lyrics2DocHeight = -1;
-        string _currentLyricsPath1 = "";
-        string _currentLyricsPath2 = "";
+        string _lyricsToken1 = "";
+        string _lyricsToken2 = "";
         private bool _browserBlank1 = true;
         private bool _browserBlank2 = true;
         private bool _LyricsHot;

@@ -157,11 +157,11 @@ namespace VMMSHOW
 				lyricsPane2.Zoom = Math.Max(1.0, ScreenScaleFactor);
 			}
 			// Bumping the request number makes every conversion still running for an older request
-			// stale, since its token no longer matches the side's current path. Each side gets its
+			// stale, since its token no longer matches the side's current token. Each side gets its
 			// own token, such as "1#7" and "2#7".
 			_lyricsRequest = checked(_lyricsRequest + 1);
-			_currentLyricsPath1 = "1#" + _lyricsRequest;
-			_currentLyricsPath2 = "2#" + _lyricsRequest;
+			_lyricsToken1 = "1#" + _lyricsRequest;
+			_lyricsToken2 = "2#" + _lyricsRequest;
 			rText1.Clear();
 			rText2.Clear();
 			// The valid flag is cleared first, so it ends up true only when this call finds a
@@ -177,8 +177,8 @@ namespace VMMSHOW
 			{
 				bLyricsValid = true;
 			}
-			PublishLyricsPane(bHebrew: false, lrcEng, _currentLyricsPath1);
-			PublishLyricsPane(bHebrew: true, lrcHeb, _currentLyricsPath2);
+			PublishLyricsPane(bHebrew: false, lrcEng, _lyricsToken1);
+			PublishLyricsPane(bHebrew: true, lrcHeb, _lyricsToken2);
 			if (bLyricsValid)
 			{
 				Module1.oDisplay.HasLyrics = true;
@@ -357,7 +357,7 @@ namespace VMMSHOW
 
 		private bool LyricsStillWanted(bool bHebrew, string sToken)
 		{
-			string text = (bHebrew ? _currentLyricsPath2 : _currentLyricsPath1);
+			string text = (bHebrew ? _lyricsToken2 : _lyricsToken1);
 			if (text == null)
 			{
 				text = "";
@@ -398,7 +398,7 @@ namespace VMMSHOW
 					{
 						return;  // window closed after the worker finished
 					}
-					string text = (bHebrew ? _currentLyricsPath2 : _currentLyricsPath1);
+					string text = (bHebrew ? _lyricsToken2 : _lyricsToken1);
 					if (text == null)
 					{
 						text = "";
