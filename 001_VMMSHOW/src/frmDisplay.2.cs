@@ -48,7 +48,7 @@ namespace VMMSHOW
                     picBanner.Image = image;
                     // The old image is disposed only after the new one is assigned, and never when
                     // it is the same object, so the box never shows a disposed bitmap.
-                    if (imgOld != null && !object.ReferenceEquals(imgOld, (Image)image))
+                    if (imgOld != null && !object.ReferenceEquals(imgOld, image))
                     {
                         imgOld.Dispose();
                     }
@@ -198,7 +198,7 @@ namespace VMMSHOW
             }
 
             frmAnnounce fAnnounce = new frmAnnounce();
-            int iRuler = this.Height;
+            int iCurtainHeight = this.Height;
 
             if (Module1.sDisplayLanguage == "HEB")
             {
@@ -208,7 +208,7 @@ namespace VMMSHOW
             // Backdrop under the curtain while it goes up; it closes when the
             // curtain has faded in.
             var backdrop = new CurtainBackdrop();
-            backdrop.Bounds = new Rectangle(this.Left, this.Top + pnlBody.Top, this.Width, iRuler);
+            backdrop.Bounds = new Rectangle(this.Left, this.Top + pnlBody.Top, this.Width, iCurtainHeight);
             backdrop.Show();
             // This handler can run more than once (fade-in, Disposed, failure path). The
             // IsDisposed check makes the later calls do nothing.
@@ -221,7 +221,7 @@ namespace VMMSHOW
             // close the backdrop, release the curtain, re-show whatever was live.
             try
             {
-                PrepareCurtain(fAnnounce, iRuler, sInfo, sInfo2);
+                PrepareCurtain(fAnnounce, iCurtainHeight, sInfo, sInfo2);
             }
             catch (Exception ex)
             {
@@ -251,7 +251,7 @@ namespace VMMSHOW
         /// <summary>
         /// Configure an announcement curtain's background, size and text, then show it.
         /// </summary>
-        private void PrepareCurtain(frmAnnounce fAnnounce, int iRuler, string sInfo, string sInfo2)
+        private void PrepareCurtain(frmAnnounce fAnnounce, int iCurtainHeight, string sInfo, string sInfo2)
         {
             fAnnounce.Top = this.Top + pnlBody.Top;
 
@@ -274,7 +274,7 @@ namespace VMMSHOW
                 }
                 else
                 {
-                    fAnnounce.BackgroundImage = Module1.LoadImageFitted(Module1.sCurtainBackgroundImage, this.Width, iRuler);
+                    fAnnounce.BackgroundImage = Module1.LoadImageFitted(Module1.sCurtainBackgroundImage, this.Width, iCurtainHeight);
                 }
 
                 // Free the previous curtain image.
@@ -305,7 +305,7 @@ namespace VMMSHOW
 
             fAnnounce.Width = this.Width;
             fAnnounce.Left = this.Left;
-            fAnnounce.Height = iRuler;
+            fAnnounce.Height = iCurtainHeight;
             // Starts fully transparent so the curtain can fade in after Show.
             fAnnounce.Opacity = 0;
 
@@ -317,10 +317,10 @@ namespace VMMSHOW
             else { fAnnounce.lblInfo2.Visible = true; }
 
             // The two lines sit above and below the midpoint.
-            fAnnounce.lblInfo.Top = (int)Math.Round((double)(iRuler / 2.0 - fAnnounce.lblInfo.Height));
+            fAnnounce.lblInfo.Top = (int)Math.Round(iCurtainHeight / 2.0 - fAnnounce.lblInfo.Height);
             fAnnounce.lblInfo.Left = 0;
             fAnnounce.lblInfo.Width = fAnnounce.Width;
-            fAnnounce.lblInfo2.Top = (int)Math.Round((double)(iRuler / 2.0));
+            fAnnounce.lblInfo2.Top = (int)Math.Round(iCurtainHeight / 2.0);
             fAnnounce.lblInfo2.Left = 0;
             fAnnounce.lblInfo2.Width = fAnnounce.Width;
             fAnnounce.Timer1.Interval = 50;
@@ -579,7 +579,7 @@ namespace VMMSHOW
         {
             // Field selected by XPath; an absent field returns null.
             var node = Song.SelectSingleNode("Field[@Name=" + XPathLit(Name) + "]");
-            return node == null ? (string)null : node.InnerText;
+            return node == null ? null : node.InnerText;
         }
 
         /// <summary>
@@ -607,10 +607,10 @@ namespace VMMSHOW
         private string GetCurtainTitleValue(System.Xml.XmlNode Song, string Name)
         {
             var node = Song.SelectSingleNode("Field[@Name=" + XPathLit(Name) + "]");
-            if (node == null) { return (string)null; }
+            if (node == null) { return null; }
             string sKey = node.Attributes?["Key"]?.Value;
             // Key is compared as text, so only exactly "1" or "21" is cleaned with TitleGen.
-            if (sKey == Conversions.ToString(1) || sKey == Conversions.ToString(21))
+            if (sKey == ((int)modAMPS4.FieldKeyValue.Title).ToString() || sKey == ((int)modAMPS4.FieldKeyValue.TitleHEB).ToString())
             {
                 return TitleGen(node.InnerText);
             }
@@ -621,7 +621,7 @@ namespace VMMSHOW
         private string GetValueByKey(System.Xml.XmlNode Song, string Name)
         {
             var node = Song.SelectSingleNode("Field[@Key=" + XPathLit(Name) + "]");
-            return node == null ? (string)null : node.InnerText;
+            return node == null ? null : node.InnerText;
         }
 
         /// <summary>
@@ -746,8 +746,7 @@ namespace VMMSHOW
             Module1._RuleList = localRules;
             Module1._RuleListV = localVideoRules;
             bBlanked = false;
-            int iValue = 0;
-            iValue = Module1._RuleList.Count;
+            int iValue = Module1._RuleList.Count;
             if (iValue == 1)
             {
                 Module1.ShowDebug("1 slide");
@@ -759,9 +758,8 @@ namespace VMMSHOW
             int i;
             string sTitle;
             string sTitleH;
-            int loopTo = Module1._RuleList.Count;
             // The list index is zero-based, so the 1-based counter reads item i - 1.
-            for (i = 1; i <= loopTo; i++)
+            for (i = 1; i <= Module1._RuleList.Count; i++)
             {
                 Module1.ShowDebug(Module1._RuleList[i - 1].File);
             }
@@ -774,16 +772,15 @@ namespace VMMSHOW
             {
                 Module1.ShowDebug(Conversions.ToString(iValue) + " videos");
             }
-            int loopTo1 = Module1._RuleListV.Count;
-            for (i = 1; i <= loopTo1; i++)
+            for (i = 1; i <= Module1._RuleListV.Count; i++)
             {
                 Module1.ShowDebug(Module1._RuleListV[i - 1].File);
             }
             Module1._RuleList.Order = QUAMENORules.RuleListOrder.SortOrder;
             Module1._RuleListV.Order = QUAMENORules.RuleListOrder.SortOrder;
             
-            sTitle = GetValueByKey(Song, Conversions.ToString(38));
-            sTitleH = GetValueByKey(Song, Conversions.ToString(39));
+            sTitle = GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.quameno_Display).ToString());
+            sTitleH = GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.quameno_DisplayH).ToString());
 
             // Hide title if key is "-"
             if (sTitle == "-" | sTitleH == "-")
@@ -793,13 +790,13 @@ namespace VMMSHOW
             }
 
             // Fallback: if the display title fields are missing/empty, use the English and Hebrew titles
-            if (string.IsNullOrEmpty(sTitle)) { sTitle = TitleGen(GetValueByKey(Song, Conversions.ToString(1))); }
-            if (string.IsNullOrEmpty(sTitleH)) { sTitleH = TitleGen(GetValueByKey(Song, Conversions.ToString(21))); }
+            if (string.IsNullOrEmpty(sTitle)) { sTitle = TitleGen(GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.Title).ToString())); }
+            if (string.IsNullOrEmpty(sTitleH)) { sTitleH = TitleGen(GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.TitleHEB).ToString())); }
 
             Module1.oDisplay.Title = sTitle;
             Module1.oDisplay.hTitle = sTitleH;
             // Song number; blank/missing/garbage = -1 (no song).
-            Module1.oDisplay.dbKey = ParseSongNumber(GetValueByKey(Song, Conversions.ToString(19)), -1L);
+            Module1.oDisplay.dbKey = ParseSongNumber(GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.ID).ToString()), -1L);
             Module1.oDisplay.DisplayTitle = Module1.oDisplay.Title;
             Module1.oDisplay.hDisplayTitle = Module1.oDisplay.hTitle;
             if (string.IsNullOrEmpty(Module1.sCurtainTitleE)) { Module1.oDisplay.CurtainTitle = ""; } else { Module1.oDisplay.CurtainTitle = GetCurtainTitleValue(Song, Module1.sCurtainTitleE); }
@@ -821,24 +818,24 @@ namespace VMMSHOW
             if (string.IsNullOrEmpty(Module1.sV4H4)) { Module1.oDisplay.valH4 = ""; } else { Module1.oDisplay.valH4 = GetValueByName(Song, Module1.sV4H4); }
             if (string.IsNullOrEmpty(Module1.sV4H5)) { Module1.oDisplay.valH5 = ""; } else { Module1.oDisplay.valH5 = GetValueByName(Song, Module1.sV4H5); }
 
-            Module1.oDisplay.NotesData = GetValueByKey(Song, Conversions.ToString(16));
+            Module1.oDisplay.NotesData = GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.Notes).ToString());
             // Strings.Len counts null as 0. Notes need more than 2 characters, and a lyrics
             // document path needs more than 5.
             if (Strings.Len(Module1.oDisplay.NotesData) > 2)
             {
                 Module1.oDisplay.Notes = true;
             }
-            Module1.oDisplay.LyricsDoc = GetValueByKey(Song, Conversions.ToString(17));
+            Module1.oDisplay.LyricsDoc = GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.Lyrics).ToString());
             if ((Module1.oDisplay.LyricsDoc?.Length ?? 0) > 5)
             {
                 Module1.oDisplay.LyricsFile = true;
             }
-            Module1.oDisplay.hNotesData = GetValueByKey(Song, Conversions.ToString(24));
+            Module1.oDisplay.hNotesData = GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.NotesHEB).ToString());
             if (Strings.Len(Module1.oDisplay.hNotesData) > 2)
             {
                 Module1.oDisplay.hNotes = true;
             }
-            Module1.oDisplay.hLyricsDoc = GetValueByKey(Song, Conversions.ToString(25));
+            Module1.oDisplay.hLyricsDoc = GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.LyricsHEB).ToString());
             if ((Module1.oDisplay.hLyricsDoc?.Length ?? 0) > 5)
             {
                 Module1.oDisplay.hLyricsFile = true;
@@ -853,23 +850,23 @@ namespace VMMSHOW
             if (string.IsNullOrEmpty(Module1.oDisplay.LrcText)
                 && (!Module1.oDisplay.LyricsFile || !FileReady(Module1.oDisplay.LyricsDoc)))
             {
-                string sFallback = FindFolderLyrics(GetValueByKey(Song, Conversions.ToString(8)),
-                    GetValueByKey(Song, Conversions.ToString(1)), false);
+                string sFallback = FindFolderLyrics(GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.Type).ToString()),
+                    GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.Title).ToString()), false);
                 if (!string.IsNullOrEmpty(sFallback)) { Module1.oDisplay.LyricsDoc = sFallback; Module1.oDisplay.LyricsFile = true; }
             }
             if (string.IsNullOrEmpty(Module1.oDisplay.hLrcText)
                 && (!Module1.oDisplay.hLyricsFile || !FileReady(Module1.oDisplay.hLyricsDoc)))
             {
-                string sFallbackH = FindFolderLyrics(GetValueByKey(Song, Conversions.ToString(43)),
-                    GetValueByKey(Song, Conversions.ToString(21)), true);
+                string sFallbackH = FindFolderLyrics(GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.TypeHebrew).ToString()),
+                    GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.TitleHEB).ToString()), true);
                 if (!string.IsNullOrEmpty(sFallbackH)) { Module1.oDisplay.hLyricsDoc = sFallbackH; Module1.oDisplay.hLyricsFile = true; }
             }
 
             // Set the lyrics clock's song length before publishing the display.
-            modLrcClock.LrcClockSetLength(Module1.oDisplay.dbKey, SongLengthSeconds(GetValueByKey(Song, Conversions.ToString(6)), 0L) * 1000L);
+            modLrcClock.LrcClockSetLength(Module1.oDisplay.dbKey, SongLengthSeconds(GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.Length).ToString()), 0L) * 1000L);
             PublishDisplay();
 
-            Module1.oDisplay.Length = SongLengthSeconds(GetValueByKey(Song, Conversions.ToString(6)), 10L);
+            Module1.oDisplay.Length = SongLengthSeconds(GetValueByKey(Song, ((int)modAMPS4.FieldKeyValue.Length).ToString()), 10L);
             Module1.lPlayTotal = Module1.oDisplay.Length;
             iMasterTick = 0L;
 
@@ -905,23 +902,22 @@ namespace VMMSHOW
         private string TitleGen(string sInput)
         {
             if (string.IsNullOrEmpty(sInput)) { return ""; }
-            string TitleGen = "";
-            TitleGen = sInput;
+            string sTitle = sInput;
             // Cuts at the first "-", then "(", then "_", each only when it is not the first
             // character. "Hello - Live (x)" gives "Hello", while "-abc" is kept whole.
-            if (TitleGen.IndexOf("-") > 0)
+            if (sTitle.IndexOf("-") > 0)
             {
-                TitleGen = TitleGen.Substring(0, TitleGen.IndexOf("-"));
+                sTitle = sTitle.Substring(0, sTitle.IndexOf("-"));
             }
-            if (TitleGen.IndexOf("(") > 0)
+            if (sTitle.IndexOf("(") > 0)
             {
-                TitleGen = TitleGen.Substring(0, TitleGen.IndexOf("("));
+                sTitle = sTitle.Substring(0, sTitle.IndexOf("("));
             }
-            if (TitleGen.IndexOf("_") > 0)
+            if (sTitle.IndexOf("_") > 0)
             {
-                TitleGen = TitleGen.Substring(0, TitleGen.IndexOf("_"));
+                sTitle = sTitle.Substring(0, sTitle.IndexOf("_"));
             }
-            return TitleGen.Trim();
+            return sTitle.Trim();
         }
 
         
