@@ -469,7 +469,7 @@ namespace VMMSHOW
 
             // Modes 8 and 9 overlay lyrics, and they always swap the slide directly with no
             // transition.
-            bool _lyricsOverlay = (Module1.iModeCurrent == 8 || Module1.iModeCurrent == 9);
+            bool bLyricsOverlay = (Module1.iModeCurrent == 8 || Module1.iModeCurrent == 9);
             Module1.PicFadeMode myFade = Module1.mySlideFade;
             if (myFade == Module1.PicFadeMode.Random)
             {
@@ -478,13 +478,13 @@ namespace VMMSHOW
 
             try
             {
-                if (!_lyricsOverlay && (myFade == Module1.PicFadeMode.Fade))
+                if (!bLyricsOverlay && (myFade == Module1.PicFadeMode.Fade))
                 {
                     // crossfade runs on picBoxD's own dissolve, straight to
                     // newImage
                     picBoxD.DissolveToImage(modPictures.newImage, 700);
                 }
-                else if (!_lyricsOverlay && myFade != 0)
+                else if (!bLyricsOverlay && myFade != Module1.PicFadeMode.None)
                 {
                     // stop any running dissolve before touching image state;
                     // the outgoing composite it held is released below
@@ -544,7 +544,7 @@ namespace VMMSHOW
                     try { et.Cancel(); } catch { }
                     et = null;
                 }
-                System.Drawing.Image viewBackups = picBoxD.StopDissolve();
+                System.Drawing.Image imgDissolve = picBoxD.StopDissolve();
                 // release the composite the dissolve held once the new
                 // image is in place
                 picBoxD.Image = modPictures.newImage;
@@ -552,9 +552,9 @@ namespace VMMSHOW
                 // The composite is kept for release unless a transition image is already queued,
                 // in which case it is disposed here. It is never disposed if it is the new image
                 // itself.
-                if (viewBackups != null && viewBackups != modPictures.newImage)
+                if (imgDissolve != null && imgDissolve != modPictures.newImage)
                 {
-                    if (imgOldTransition == null) { imgOldTransition = viewBackups; } else { viewBackups.Dispose(); }
+                    if (imgOldTransition == null) { imgOldTransition = imgDissolve; } else { imgDissolve.Dispose(); }
                 }
             }
 
@@ -568,16 +568,16 @@ namespace VMMSHOW
         /// the picture box or by modPictures</summary>
         private void ReleaseSlideImages(params System.Drawing.Image[] images)
         {
-            foreach (System.Drawing.Image oil in images) {
+            foreach (System.Drawing.Image imgOld in images) {
                 // The same image can be passed more than once, for example the old background is
                 // usually also modPictures.oldImage. A second Dispose on a System.Drawing.Image
                 // does nothing.
-                if (oil != null
-                    && !object.ReferenceEquals(oil, picBoxD.Image)
-                    && !object.ReferenceEquals(oil, picBoxD.BackgroundImage)
-                    && !object.ReferenceEquals(oil, modPictures.oldImage)
-                    && !object.ReferenceEquals(oil, modPictures.newImage)) {
-                    oil.Dispose();
+                if (imgOld != null
+                    && !object.ReferenceEquals(imgOld, picBoxD.Image)
+                    && !object.ReferenceEquals(imgOld, picBoxD.BackgroundImage)
+                    && !object.ReferenceEquals(imgOld, modPictures.oldImage)
+                    && !object.ReferenceEquals(imgOld, modPictures.newImage)) {
+                    imgOld.Dispose();
                 }
             }
         }
@@ -596,16 +596,16 @@ namespace VMMSHOW
                     || FileReady(Module1.sBackgroundImage)) {
                     // A solid color needs no file, so only an image background has to pass
                     // FileReady first. Otherwise the background is cleared.
-                    System.Drawing.Bitmap _bg = RenderBackgroundBitmap(Module1.sBackgroundImage, Module1.myBackImageMode, Module1.colorStageBackground);
+                    System.Drawing.Bitmap bmpBackground = RenderBackgroundBitmap(Module1.sBackgroundImage, Module1.myBackImageMode, Module1.colorStageBackground);
                     // && binds tighter than ||, so this reads as a solid blank card, or a blank
                     // image that is both configured and currently on screen. It only dissolves
                     // when there is something to dissolve from and announce mode is off.
                     if (Module1.bHighPerfFade && !Module1.bAnnounce && (Module1.myBlankScreenImageMode == Module1.BackImageMode.SolidColor || !string.IsNullOrEmpty(Module1.sBlankScreenImage) && this.picBackground.Image != null)) {
                         // the blank-to-active transition: one timed dissolve
                         // on the display's own background card
-                        picBackground.DissolveToImage(_bg, 800);
+                        picBackground.DissolveToImage(bmpBackground, 800);
                     } else {
-                        SetBackgroundNow(_bg);
+                        SetBackgroundNow(bmpBackground);
                     }
                 } else {
                     SetBackgroundNow(null);
@@ -621,7 +621,7 @@ namespace VMMSHOW
             }
             // A single slide isn't re-decoded and re-shown on every period. Only a show start
             // loads it.
-            if (first == false && Module1._RuleList.Count < 2) {
+            if (!first && Module1._RuleList.Count < 2) {
                 // one picture in a timed show: nothing to advance to
                 iSlideTick = 0;
                 return;
@@ -640,23 +640,23 @@ namespace VMMSHOW
             // shrinks to empty and ends on the placeholder.
             while (Module1._RuleList.Count > 0) {
                 // With one rule left it is taken directly instead of through NextRule.
-                Rule _r = Module1._RuleList.Count == 1 ? Module1._RuleList[0] : Module1._RuleList.NextRule;
-                if (_r is null) break;
+                Rule ruleNext = Module1._RuleList.Count == 1 ? Module1._RuleList[0] : Module1._RuleList.NextRule;
+                if (ruleNext is null) break;
 
                 System.Drawing.Image src = null;
-                switch (LoadSlideSource(_r.File, ref src)) {
+                switch (LoadSlideSource(ruleNext.File, ref src)) {
                     case SlideLoad.Loaded:
-                        LoadQUAMENOImage(_r.File, _r.Attribution, src);
+                        LoadQUAMENOImage(ruleNext.File, ruleNext.Attribution, src);
                         return;
                     case SlideLoad.Unavailable:
                         // share or disk temporarily down: leave the show
                         // alone, the placeholder is right for this moment
-                        LoadQUAMENOImage(_r.File, _r.Attribution);
+                        LoadQUAMENOImage(ruleNext.File, ruleNext.Attribution);
                         return;
                 }
 
                 // Missing and Failed both end up here. Only Unavailable keeps the rule.
-                DropSlide(_r);
+                DropSlide(ruleNext);
             }
 
             LoadQUAMENOImage("", "", null);
@@ -822,8 +822,7 @@ namespace VMMSHOW
 
                 if (LiveTrack.IsClip) {
                     // For a clip the duration is the clip span, not the length of the file.
-                    TimeSpan ts = ClipDuration();
-                    LiveTrack.Duration = ts.TotalSeconds;
+                    LiveTrack.Duration = ClipDuration().TotalSeconds;
                 } else {
                     LiveTrack.Duration = myPlayer.Media.Duration.TotalSeconds;
                 }
