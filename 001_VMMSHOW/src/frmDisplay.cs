@@ -252,13 +252,13 @@ namespace VMMSHOW
         /// The stage is designed at 1024x768, and the smaller ratio keeps it inside both edges. At
         /// 1920x1080 that is min(1.875, 1.40625) = 1.40625.
         /// </summary>
-        private float BaseScaleFactor => Math.Min((float)this.Width / 1024f, (float)this.Height / 768f);
+        private float BaseScaleFactor => Math.Min(this.Width / 1024f, this.Height / 768f);
 
         private float ZoomFactor {
             get {
-                float z = (float)this._zoomPercent / 100f;
+                float z = this._zoomPercent / 100f;
                 float f = BaseScaleFactor;
-                if ((double)f > 0.0 && Width > 10) {
+                if (f > 0.0 && Width > 10) {
                     // Caps the zoom so the 1010-unit stage plus 10 px fits the width. At 1024x768,
                     // f = 1 and the cap is 1014/1010 ≈ 1.004, so 125% is held to 100%. At
                     // 1920x1080, f = 1.40625 and the cap is ≈ 1.345, so 125% stands.
@@ -299,7 +299,7 @@ namespace VMMSHOW
             Module1.ShowDebug("Zoom " + iPercent + "%");
 
             /* The zoom is capped so the whole stage still fits left to right: say so. */
-            if ((double)Math.Abs(ZoomFactor - iPercent / 100.0f) > 0.005) {
+            if (Math.Abs(ZoomFactor - iPercent / 100.0f) > 0.005) {
                 LogQuietly("Zoom " + iPercent + "% held to "
                     + (int)Math.Round(ZoomFactor * 100.0f)
                     + "% so the stage fits this screen's width", LogLevels.Information);
