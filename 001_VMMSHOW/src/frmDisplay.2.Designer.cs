@@ -1,4 +1,3 @@
-using Microsoft.VisualBasic.CompilerServices;
 using System.Diagnostics;
 
 namespace VMMSHOW;
@@ -177,7 +176,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.rText1.BackColor = System.Drawing.Color.White;
         this.rText1.BorderStyle = System.Windows.Forms.BorderStyle.None;
         this.rText1.ContextMenuStrip = this.RClickMenu;
-        this.rText1.Font = new System.Drawing.Font("Segoe UI", 16.2f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.rText1.Font = new System.Drawing.Font("Segoe UI", 16.2f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.rText1.Location = new System.Drawing.Point(33, 555);
         this.rText1.Name = "rText1";
         this.rText1.RightToLeft = System.Windows.Forms.RightToLeft.No;
@@ -308,7 +307,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.rText2.BackColor = System.Drawing.Color.White;
         this.rText2.BorderStyle = System.Windows.Forms.BorderStyle.None;
         this.rText2.ContextMenuStrip = this.RClickMenu;
-        this.rText2.Font = new System.Drawing.Font("Segoe UI", 16.2f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.rText2.Font = new System.Drawing.Font("Segoe UI", 16.2f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.rText2.Location = new System.Drawing.Point(193, 554);
         this.rText2.Name = "rText2";
         this.rText2.RightToLeft = System.Windows.Forms.RightToLeft.Yes;
@@ -350,7 +349,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblD1.AutoSize = true;
         this.lblD1.DrawShadow = false;
         this.lblD1.EnableTransparent = false;
-        this.lblD1.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblD1.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblD1.ForeColor = System.Drawing.Color.White;
         this.lblD1.Location = new System.Drawing.Point(378, 1);
         this.lblD1.Margin = new System.Windows.Forms.Padding(1);
@@ -367,7 +366,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblC1.AutoSize = true;
         this.lblC1.DrawShadow = false;
         this.lblC1.EnableTransparent = false;
-        this.lblC1.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblC1.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblC1.ForeColor = System.Drawing.Color.White;
         this.lblC1.Location = new System.Drawing.Point(415, 1);
         this.lblC1.Margin = new System.Windows.Forms.Padding(1);
@@ -384,7 +383,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblD2.AutoSize = true;
         this.lblD2.DrawShadow = false;
         this.lblD2.EnableTransparent = false;
-        this.lblD2.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblD2.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblD2.ForeColor = System.Drawing.Color.White;
         this.lblD2.Location = new System.Drawing.Point(378, 28);
         this.lblD2.Margin = new System.Windows.Forms.Padding(1);
@@ -401,7 +400,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblC2.AutoSize = true;
         this.lblC2.DrawShadow = false;
         this.lblC2.EnableTransparent = false;
-        this.lblC2.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblC2.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblC2.ForeColor = System.Drawing.Color.White;
         this.lblC2.Location = new System.Drawing.Point(415, 28);
         this.lblC2.Margin = new System.Windows.Forms.Padding(1);
@@ -418,7 +417,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblD3.AutoSize = true;
         this.lblD3.DrawShadow = false;
         this.lblD3.EnableTransparent = false;
-        this.lblD3.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblD3.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblD3.ForeColor = System.Drawing.Color.White;
         this.lblD3.Location = new System.Drawing.Point(378, 55);
         this.lblD3.Margin = new System.Windows.Forms.Padding(1);
@@ -435,7 +434,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblC3.AutoSize = true;
         this.lblC3.DrawShadow = false;
         this.lblC3.EnableTransparent = false;
-        this.lblC3.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblC3.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblC3.ForeColor = System.Drawing.Color.White;
         this.lblC3.Location = new System.Drawing.Point(415, 55);
         this.lblC3.Margin = new System.Windows.Forms.Padding(1);
@@ -452,7 +451,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblD4.AutoSize = true;
         this.lblD4.DrawShadow = false;
         this.lblD4.EnableTransparent = false;
-        this.lblD4.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblD4.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblD4.ForeColor = System.Drawing.Color.White;
         this.lblD4.Location = new System.Drawing.Point(378, 82);
         this.lblD4.Margin = new System.Windows.Forms.Padding(1);
@@ -469,7 +468,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblC4.AutoSize = true;
         this.lblC4.DrawShadow = false;
         this.lblC4.EnableTransparent = false;
-        this.lblC4.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblC4.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblC4.ForeColor = System.Drawing.Color.White;
         this.lblC4.Location = new System.Drawing.Point(415, 82);
         this.lblC4.Margin = new System.Windows.Forms.Padding(1);
@@ -487,7 +486,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblD5.BackColor = System.Drawing.Color.Transparent;
         this.lblD5.DrawShadow = false;
         this.lblD5.EnableTransparent = false;
-        this.lblD5.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblD5.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblD5.ForeColor = System.Drawing.Color.White;
         this.lblD5.Location = new System.Drawing.Point(378, 109);
         this.lblD5.Margin = new System.Windows.Forms.Padding(1);
@@ -505,7 +504,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblC5.BackColor = System.Drawing.Color.Transparent;
         this.lblC5.DrawShadow = false;
         this.lblC5.EnableTransparent = false;
-        this.lblC5.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblC5.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblC5.ForeColor = System.Drawing.Color.White;
         this.lblC5.Location = new System.Drawing.Point(415, 109);
         this.lblC5.Margin = new System.Windows.Forms.Padding(1);
@@ -550,7 +549,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblA5.AutoSize = true;
         this.lblA5.DrawShadow = false;
         this.lblA5.EnableTransparent = false;
-        this.lblA5.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblA5.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblA5.ForeColor = System.Drawing.Color.White;
         this.lblA5.Location = new System.Drawing.Point(1, 109);
         this.lblA5.Margin = new System.Windows.Forms.Padding(1);
@@ -567,7 +566,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblA1.AutoSize = true;
         this.lblA1.DrawShadow = false;
         this.lblA1.EnableTransparent = false;
-        this.lblA1.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblA1.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblA1.ForeColor = System.Drawing.Color.White;
         this.lblA1.Location = new System.Drawing.Point(1, 1);
         this.lblA1.Margin = new System.Windows.Forms.Padding(1);
@@ -584,7 +583,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblB1.AutoSize = true;
         this.lblB1.DrawShadow = false;
         this.lblB1.EnableTransparent = false;
-        this.lblB1.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblB1.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblB1.ForeColor = System.Drawing.Color.White;
         this.lblB1.Location = new System.Drawing.Point(37, 1);
         this.lblB1.Margin = new System.Windows.Forms.Padding(1);
@@ -601,7 +600,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblA2.AutoSize = true;
         this.lblA2.DrawShadow = false;
         this.lblA2.EnableTransparent = false;
-        this.lblA2.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblA2.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblA2.ForeColor = System.Drawing.Color.White;
         this.lblA2.Location = new System.Drawing.Point(1, 28);
         this.lblA2.Margin = new System.Windows.Forms.Padding(1);
@@ -618,7 +617,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblA3.AutoSize = true;
         this.lblA3.DrawShadow = false;
         this.lblA3.EnableTransparent = false;
-        this.lblA3.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblA3.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblA3.ForeColor = System.Drawing.Color.White;
         this.lblA3.Location = new System.Drawing.Point(1, 55);
         this.lblA3.Margin = new System.Windows.Forms.Padding(1);
@@ -635,7 +634,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblA4.AutoSize = true;
         this.lblA4.DrawShadow = false;
         this.lblA4.EnableTransparent = false;
-        this.lblA4.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblA4.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblA4.ForeColor = System.Drawing.Color.White;
         this.lblA4.Location = new System.Drawing.Point(1, 82);
         this.lblA4.Margin = new System.Windows.Forms.Padding(1);
@@ -652,7 +651,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblB2.AutoSize = true;
         this.lblB2.DrawShadow = false;
         this.lblB2.EnableTransparent = false;
-        this.lblB2.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblB2.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblB2.ForeColor = System.Drawing.Color.White;
         this.lblB2.Location = new System.Drawing.Point(37, 28);
         this.lblB2.Margin = new System.Windows.Forms.Padding(1);
@@ -669,7 +668,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblB3.AutoSize = true;
         this.lblB3.DrawShadow = false;
         this.lblB3.EnableTransparent = false;
-        this.lblB3.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblB3.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblB3.ForeColor = System.Drawing.Color.White;
         this.lblB3.Location = new System.Drawing.Point(37, 55);
         this.lblB3.Margin = new System.Windows.Forms.Padding(1);
@@ -686,7 +685,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblB4.AutoSize = true;
         this.lblB4.DrawShadow = false;
         this.lblB4.EnableTransparent = false;
-        this.lblB4.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblB4.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblB4.ForeColor = System.Drawing.Color.White;
         this.lblB4.Location = new System.Drawing.Point(37, 82);
         this.lblB4.Margin = new System.Windows.Forms.Padding(1);
@@ -703,7 +702,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblB5.AutoSize = true;
         this.lblB5.DrawShadow = false;
         this.lblB5.EnableTransparent = false;
-        this.lblB5.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblB5.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblB5.ForeColor = System.Drawing.Color.White;
         this.lblB5.Location = new System.Drawing.Point(37, 109);
         this.lblB5.Margin = new System.Windows.Forms.Padding(1);
@@ -744,7 +743,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblSubTitle2.Dock = System.Windows.Forms.DockStyle.Bottom;
         this.lblSubTitle2.DrawShadow = false;
         this.lblSubTitle2.EnableTransparent = false;
-        this.lblSubTitle2.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblSubTitle2.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblSubTitle2.ForeColor = System.Drawing.Color.Black;
         this.lblSubTitle2.Location = new System.Drawing.Point(0, 39);
         this.lblSubTitle2.Name = "lblSubTitle2";
@@ -760,7 +759,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblTitle2.Dock = System.Windows.Forms.DockStyle.Top;
         this.lblTitle2.DrawShadow = false;
         this.lblTitle2.EnableTransparent = false;
-        this.lblTitle2.Font = new System.Drawing.Font("Segoe UI", 19.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblTitle2.Font = new System.Drawing.Font("Segoe UI", 19.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblTitle2.ForeColor = System.Drawing.Color.Black;
         this.lblTitle2.Location = new System.Drawing.Point(0, 0);
         this.lblTitle2.Name = "lblTitle2";
@@ -785,7 +784,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblSubTitle1.Dock = System.Windows.Forms.DockStyle.Bottom;
         this.lblSubTitle1.DrawShadow = false;
         this.lblSubTitle1.EnableTransparent = false;
-        this.lblSubTitle1.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblSubTitle1.Font = new System.Drawing.Font("Segoe UI", 13.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblSubTitle1.ForeColor = System.Drawing.Color.Black;
         this.lblSubTitle1.Location = new System.Drawing.Point(0, 39);
         this.lblSubTitle1.Name = "lblSubTitle1";
@@ -800,7 +799,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblTitle1.BackColor = System.Drawing.Color.Transparent;
         this.lblTitle1.DrawShadow = false;
         this.lblTitle1.EnableTransparent = false;
-        this.lblTitle1.Font = new System.Drawing.Font("Segoe UI", 19.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblTitle1.Font = new System.Drawing.Font("Segoe UI", 19.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblTitle1.ForeColor = System.Drawing.Color.Black;
         this.lblTitle1.Location = new System.Drawing.Point(0, 0);
         this.lblTitle1.Name = "lblTitle1";
@@ -839,7 +838,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblTitleSmall.BackColor = System.Drawing.Color.DarkGray;
         this.lblTitleSmall.DrawShadow = false;
         this.lblTitleSmall.EnableTransparent = false;
-        this.lblTitleSmall.Font = new System.Drawing.Font("Segoe UI", 19.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblTitleSmall.Font = new System.Drawing.Font("Segoe UI", 19.8f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblTitleSmall.ForeColor = System.Drawing.Color.Black;
         this.lblTitleSmall.Location = new System.Drawing.Point(413, 84);
         this.lblTitleSmall.Name = "lblTitleSmall";
@@ -855,7 +854,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.lblTitleBig.BackColor = System.Drawing.Color.DarkGray;
         this.lblTitleBig.DrawShadow = false;
         this.lblTitleBig.EnableTransparent = false;
-        this.lblTitleBig.Font = new System.Drawing.Font("Segoe UI", 24.0F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.lblTitleBig.Font = new System.Drawing.Font("Segoe UI", 24.0F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.lblTitleBig.ForeColor = System.Drawing.Color.Black;
         this.lblTitleBig.Location = new System.Drawing.Point(413, 5);
         this.lblTitleBig.Name = "lblTitleBig";
@@ -915,7 +914,7 @@ public partial class frmDisplay : System.Windows.Forms.Form
         this.ContextMenuStrip = this.RClickMenu;
         this.Controls.Add(this.picBackground);
         this.DoubleBuffered = true;
-        this.Font = new System.Drawing.Font("Segoe UI", 10.2f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, Conversions.ToByte(177));
+        this.Font = new System.Drawing.Font("Segoe UI", 10.2f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(177)));
         this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None;
         this.Icon = (System.Drawing.Icon)resources.GetObject("$this.Icon");
         this.Name = "frmDisplay";
