@@ -2,7 +2,6 @@ using System;
 using System.Drawing;
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 using QUAMENORules;
 
 namespace VMMSHOW
@@ -151,7 +150,7 @@ namespace VMMSHOW
       {
         string newTitle;
         string newSubTitle;
-        if (Operators.CompareString(Module1.sPublicLanguage, "HEB", false) == 0)
+        if (Module1.sPublicLanguage == "HEB")
         {
           newTitle = Module1.oDisplay.hCurtainTitle;
           if (string.IsNullOrEmpty(newTitle))
@@ -426,7 +425,7 @@ namespace VMMSHOW
       if (Module1.iModeCurrent < 5)
       {
         pnlVideo.Visible = false;
-        if (Operators.CompareString(Module1.sPublicLanguage, "HEB", false) == 0)
+        if (Module1.sPublicLanguage == "HEB")
         {
           DisplayFormatHeb();
         }
@@ -468,7 +467,7 @@ namespace VMMSHOW
             pnlVideo.Height = availableHeight;
             pnlVideo.Width = (int)Math.Round(availableHeight / 9.0 * 16.0);
           }
-          if (Operators.CompareString(Module1.sPublicLanguage, "HEB", false) == 0)
+          if (Module1.sPublicLanguage == "HEB")
           {
             pnlVideo.Top = 4;
             pnlVideo.Left = (int)Math.Round(iLeftCenter - pnlVideo.Width / 2.0);
