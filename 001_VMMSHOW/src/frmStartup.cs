@@ -22,7 +22,7 @@ namespace VMMSHOW
 
         private NavItem selectedLabel;
 
-        private int iCount;
+        private int iFadeMs;
 
         private bool bPreviewLive;
 
@@ -356,8 +356,8 @@ namespace VMMSHOW
                 return;
             // Each tick at the 50 ms interval adds 50, so the fade covers 20 ticks, about one
             // second; opacity steps down by 0.05 each tick, e.g. 0.75 after 250 ms.
-            this.iCount += 50;
-            if (this.iCount >= 1000)
+            this.iFadeMs += 50;
+            if (this.iFadeMs >= 1000)
             {
                 this.Timer1.Enabled = false;
                 this.bDone = true;
@@ -368,7 +368,7 @@ namespace VMMSHOW
                 ActivateDisplay();
             }
             else
-                this.Opacity = (double)(1000 - this.iCount) / 1000.0;
+                this.Opacity = (1000 - this.iFadeMs) / 1000.0;
         }
 
         private void mnuFileExit_Click(object sender, EventArgs e)
@@ -385,10 +385,10 @@ namespace VMMSHOW
 
         private void DoFadeOut()
         {
-            // Hides Go so the fade cannot be started twice; iCount is reset so the fade always
+            // Hides Go so the fade cannot be started twice; iFadeMs is reset so the fade always
             // starts from full opacity.
             this.btnGo.Visible = false;
-            this.iCount = 0;
+            this.iFadeMs = 0;
             this.Timer1.Interval = 50;
             this.Timer1.Enabled = true;
         }
@@ -445,7 +445,7 @@ namespace VMMSHOW
             Module1.objQuamenoIni.WriteString("Ticker", "TickerLanguage", Module1.sTickerLanguage);
             Module1.objQuamenoIni.WriteString("Display", "PublicLanguage", Module1.sPublicLanguage);
             // Rounds to the nearest whole number before writing the speed as an integer key.
-            Module1.objQuamenoIni.WriteInteger("Ticker", "TickerPPS", (int)Math.Round((double)Module1.iTickerPPS));
+            Module1.objQuamenoIni.WriteInteger("Ticker", "TickerPPS", (int)Math.Round(Module1.iTickerPPS));
 
             // Banner Options
             Module1.objQuamenoIni.WriteString("Banner", "BannerFile", Module1.sBannerFile);
@@ -475,7 +475,7 @@ namespace VMMSHOW
                 Module1.objQuamenoIni.WriteBoolean("Ticker", "HideTicker", false);
 
             // Slideshow Options
-            Module1.iSlideDuration = (int)Math.Round(Conversion.Val(this.sliderSlideDuration.Value));
+            Module1.iSlideDuration = this.sliderSlideDuration.Value;
             Module1.objQuamenoIni.WriteInteger("Options", "SlideDuration", Module1.iSlideDuration);
             // Transitions Settings
             switch (Module1.mySlideFade)
