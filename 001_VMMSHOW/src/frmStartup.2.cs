@@ -221,7 +221,7 @@ namespace VMMSHOW
                 {
                     // Rounding and clamping to the slider's own Minimum and Maximum avoids the
                     // exception an out-of-range Value would raise.
-                    int speedVal = (int)Math.Round((double)iTickerPPS);
+                    int speedVal = (int)Math.Round(iTickerPPS);
                     if (speedVal < sliderTickerSpeed.Minimum) speedVal = sliderTickerSpeed.Minimum;
                     if (speedVal > sliderTickerSpeed.Maximum) speedVal = sliderTickerSpeed.Maximum;
                     sliderTickerSpeed.Value = speedVal;
@@ -1072,7 +1072,7 @@ namespace VMMSHOW
 
         private void SetWindowTitle()
         {
-            string sVersion = Application.ProductVersion.ToString();
+            string sVersion = Application.ProductVersion;
             // Trim off text after version number (usually Revision 0)
             if (sVersion.Length > 2)
                 sVersion = sVersion.Remove(sVersion.Length - 2);
