@@ -106,9 +106,9 @@ namespace VMMSHOW
         private void FontsToolStripMenuItem_Click(object sender, EventArgs e)
         {
             frmFonts fn = new frmFonts();
-            // Passing false makes this a case-sensitive binary comparison, so only exactly "HEB"
-            // switches the dialog to right-to-left.
-            if (Operators.CompareString(Module1.sDisplayLanguage, "HEB", false) == 0)
+            // The string comparison is case-sensitive, so only exactly "HEB" switches the dialog to
+            // right-to-left.
+            if (Module1.sDisplayLanguage == "HEB")
                 fn.RightToLeft = RightToLeft.Yes;
             fn.cmdApply.Visible = false;
             fn.ShowDialog();
@@ -165,7 +165,7 @@ namespace VMMSHOW
         private void mnuOptionsData_Click(object sender, EventArgs e)
         {
             frmDataOptions df = new frmDataOptions();
-            if (Operators.CompareString(Module1.sDisplayLanguage, "HEB", false) == 0)
+            if (Module1.sDisplayLanguage == "HEB")
                 df.RightToLeft = RightToLeft.Yes;
             df.txtSub1.Text = Module1.sV4ES;
             df.txtCurtainTitleE.Text = Module1.sCurtainTitleE;
@@ -341,16 +341,16 @@ namespace VMMSHOW
             ReleaseSlidePreview();
 
             // Both samples match the preview box size, so the transition covers it exactly.
-            Bitmap redSample = new Bitmap(picSlidePreview.Width, picSlidePreview.Height);
-            using (Graphics g = Graphics.FromImage(redSample))
-                g.Clear(Color.Black);
             Bitmap blackSample = new Bitmap(picSlidePreview.Width, picSlidePreview.Height);
             using (Graphics g = Graphics.FromImage(blackSample))
+                g.Clear(Color.Black);
+            Bitmap whiteSample = new Bitmap(picSlidePreview.Width, picSlidePreview.Height);
+            using (Graphics g = Graphics.FromImage(whiteSample))
                 g.Clear(Color.White);
             // The samples are tracked here so a later release disposes them even if the chosen
             // path never assigns them to the box.
-            previewBitmaps.Add(redSample);
             previewBitmaps.Add(blackSample);
+            previewBitmaps.Add(whiteSample);
 
             // Random picks an effect; preview one of them.
             Module1.PicFadeMode previewFade = Module1.mySlideFade;
@@ -362,20 +362,20 @@ namespace VMMSHOW
                 case Module1.PicFadeMode.Fade:
                     {
                         // Dissolve from the first sample to the second over 700 ms.
-                        picSlidePreview.Image = redSample;
-                        picSlidePreview.DissolveToImage(blackSample, 700);
+                        picSlidePreview.Image = blackSample;
+                        picSlidePreview.DissolveToImage(whiteSample, 700);
                         break;
                     }
 
                 case Module1.PicFadeMode.None:
                     {
-                        picSlidePreview.Image = blackSample;
+                        picSlidePreview.Image = whiteSample;
                         break;
                     }
 
                 default:
                     {
-                        picSlidePreview.BackgroundImage = redSample;
+                        picSlidePreview.BackgroundImage = blackSample;
                         if (etPreview != null)
                             etPreview.Cancel();
                         etPreview = null;
@@ -408,7 +408,7 @@ namespace VMMSHOW
                                 previewMode = modPictures.PicFade_Mode.BlindsVertical;
                                 break;
                         }
-                        etPreview = new clsPicFade(blackSample, picSlidePreview, "Image", previewMode, 25);
+                        etPreview = new clsPicFade(whiteSample, picSlidePreview, "Image", previewMode, 25);
                         etPreview.Start();
                         break;
                     }
@@ -493,7 +493,7 @@ namespace VMMSHOW
                 // combo box if a display was removed.
                 if (cboTargetScreen.SelectedIndex > -1 && cboTargetScreen.SelectedIndex < Screen.AllScreens.Length)
                 {
-                    Screen item = Screen.AllScreens[cboTargetScreen.SelectedIndex];
+                    Screen targetScreen = Screen.AllScreens[cboTargetScreen.SelectedIndex];
 
                     // Full-screen black backdrop so the chrome-less announce window
                     // blocks the desktop/background while testing
@@ -501,7 +501,7 @@ namespace VMMSHOW
                     backdrop.FormBorderStyle = FormBorderStyle.None;
                     backdrop.BackColor = Color.Black;
                     backdrop.StartPosition = FormStartPosition.Manual;
-                    backdrop.Bounds = item.Bounds;
+                    backdrop.Bounds = targetScreen.Bounds;
                     backdrop.Show();
                     // This lets the backdrop paint before the announce form appears over it.
                     Application.DoEvents();
@@ -521,10 +521,10 @@ namespace VMMSHOW
                     announceForm.Disposed += cleanup;
 
                     announceForm.bIsPreview = true;
-                    announceForm.Width = item.Bounds.Width;
-                    announceForm.Height = item.Bounds.Height;
-                    announceForm.Left = item.Bounds.Left;
-                    announceForm.Top = item.Bounds.Top;
+                    announceForm.Width = targetScreen.Bounds.Width;
+                    announceForm.Height = targetScreen.Bounds.Height;
+                    announceForm.Left = targetScreen.Bounds.Left;
+                    announceForm.Top = targetScreen.Bounds.Top;
                     announceForm.Opacity = 1.0;
                     announceForm.lblInfo.Text = "Display Screen";
                     announceForm.lblInfo2.Text = "";
