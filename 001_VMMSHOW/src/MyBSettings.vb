@@ -199,6 +199,7 @@ Public Class MyBSettings
 
 				'-- update value --
 				Setting = DirectCast(m_Preferences(Hash), SettingData)
+				If Persist Then Setting.Persist = True
 				If Setting.Value = Data Then
 					'-- nothing to write --
 					Exit Sub
@@ -253,6 +254,10 @@ Public Class MyBSettings
 			Try
 				Data = DirectCast(Formatter.Deserialize(FStream), PersistData())
 			Catch ex As Exception
+				Try
+					FStream.Close()
+				Catch
+				End Try
 				Throw New Exception("Unable to deserialize: " & ex.Message, ex)
 			End Try
 			Try
@@ -321,6 +326,11 @@ Public Class MyBSettings
 			Try
 				Formatter.Serialize(FStream, Data)
 			Catch ex As Exception
+				Try
+					FStream.Close()
+					File.Delete(FileName)
+				Catch
+				End Try
 				Throw New Exception("Serialization failed: " & ex.Message, ex)
 			End Try
 			Try
