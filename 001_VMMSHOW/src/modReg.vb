@@ -28,11 +28,14 @@ Module modReg
 	End Function
 
 	Private Function fnGetSubKey(regKey As Microsoft.Win32.RegistryKey, strKey As String) As Microsoft.Win32.RegistryKey
-		Dim RK1 As Microsoft.Win32.RegistryKey
+		Dim RK1 As Microsoft.Win32.RegistryKey = Nothing
 		' if strKey consist \ means hierarchy, then do recursive function
 		If InStr(strKey, "\") > 0 Then
-			RK1 = regKey.OpenSubKey(Left(strKey, InStr(strKey, "\") - 1))
-			RK1 = fnGetAddSubKey(RK1, Mid(strKey, InStr(strKey, "\") + 1))
+			Dim RK0 As Microsoft.Win32.RegistryKey = regKey.OpenSubKey(Left(strKey, InStr(strKey, "\") - 1))
+			If RK0 IsNot Nothing Then
+				RK1 = fnGetSubKey(RK0, Mid(strKey, InStr(strKey, "\") + 1))
+				RK0.Close()
+			End If
 		Else
 			RK1 = regKey.OpenSubKey(strKey)
 		End If
@@ -44,14 +47,17 @@ Module modReg
 		' if strKey consist \ means hierarchy, then do recursive function
 		If InStr(strKey, "\") > 0 Then
 			If fnSubKeyExist(regKey, Left(strKey, InStr(strKey, "\") - 1)) Then
-				RK1 = regKey.OpenSubKey(Left(strKey, InStr(strKey, "\") - 1), True) ' open the key, open all subkey need writable
-				RK1 = fnGetAddSubKey(RK1, Mid(strKey, InStr(strKey, "\") + 1))
+				Dim RK0 As Microsoft.Win32.RegistryKey = regKey.OpenSubKey(Left(strKey, InStr(strKey, "\") - 1), True) ' open the key, open all subkey need writable
+				RK1 = fnGetAddSubKey(RK0, Mid(strKey, InStr(strKey, "\") + 1))
+				RK0.Close()
 			Else
-				RK1 = regKey.CreateSubKey(Left(strKey, InStr(strKey, "\") - 1))
-				RK1 = fnGetAddSubKey(RK1, Mid(strKey, InStr(strKey, "\") + 1))
+				Dim RK0 As Microsoft.Win32.RegistryKey = regKey.CreateSubKey(Left(strKey, InStr(strKey, "\") - 1))
+				RK1 = fnGetAddSubKey(RK0, Mid(strKey, InStr(strKey, "\") + 1))
+				RK0.Close()
 			End If
 		Else
 			RK1 = regKey.OpenSubKey(strKey) ' else just open the key
+			If RK1 IsNot Nothing Then RK1.Close()
 			If fnSubKeyExist(regKey, strKey) Then
 				RK1 = regKey.OpenSubKey(strKey, True)
 			Else
@@ -73,6 +79,7 @@ Module modReg
 		End Select
 		If RK1 Is Nothing Then Return strDef
 		Dim strVal As String = RK1.GetValue(strItem)
+		RK1.Close()
 		If strVal = "" Then strVal = strDef
 		Return strVal
 	End Function
@@ -89,6 +96,7 @@ Module modReg
 
 		End Select
 		RK1.SetValue(strItem, strVal)
+		RK1.Close()
 	End Sub
 
 End Module
