@@ -200,7 +200,7 @@ Public Class Rule
 
             Dim eParent As XmlElement = GetField(FieldName)
             Dim eVals As XmlNodeList = eParent.SelectNodes("Value")
-            For Each VElement As XmlElement In eVals
+            For Each VElement As XmlElement In eVals.Cast(Of XmlElement)().ToList()
                 eParent.RemoveChild(VElement)
             Next
 
@@ -247,7 +247,7 @@ Public Class Rule
     End Sub
 
     Public Sub Clear()
-        For Each fld As XmlElement In RuleNode.SelectNodes("/Rule/Field")
+        For Each fld As XmlElement In RuleNode.SelectNodes("/Rule/Field").Cast(Of XmlElement)().ToList()
             RuleNode.RemoveChild(fld)
         Next
     End Sub
@@ -272,6 +272,7 @@ Public Class Rule
     End Function
 
     Public Sub Add(ByVal FieldName As String, ByVal Val As Value)
+        QUAMENORules.Value.doc = Me.doc
         GetField(FieldName).AppendChild(Val.toElement)
     End Sub
 
@@ -288,7 +289,7 @@ Public Class Rule
             Else
                 vRet &= vbCrLf & " AND "
             End If
-            If Advanced Then
+            If Advanced AndAlso f.SelectSingleNode("RE") IsNot Nothing Then
                 vRet &= "[" & f.SelectSingleNode("Name").InnerText & "] = " & f.SelectSingleNode("RE").InnerText
             Else
                 Dim FirstValue As Boolean = True
