@@ -79,7 +79,7 @@ Class CStopWatch
     Public ReadOnly Property Elapsed() As Integer
         Get
             ' Milliseconds since construction or the last clk_Reset.
-            Elapsed = timeGetTime() - m_StartTime
+            Elapsed = CInt(((CLng(timeGetTime()) - m_StartTime + &H80000000L) And &HFFFFFFFFL) - &H80000000L)
         End Get
     End Property ' clk_ElapsedTime
 
