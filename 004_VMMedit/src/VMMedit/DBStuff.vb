@@ -158,6 +158,11 @@ Module DBStuff
             myCmd.Parameters.Add("@p8", OleDb.OleDbType.VarChar).Value = v.clip_end
             myCmd.Parameters.Add("@p9", OleDb.OleDbType.Integer).Value = v.ID
             myCmd.ExecuteScalar()
+            If v.ID <= 0 Then
+                myCmd.Parameters.Clear()
+                myCmd.commandtext = "select @@IDENTITY"
+                v.ID = CInt(myCmd.ExecuteScalar)
+            End If
         Finally
             myCon.Release()
         End Try
