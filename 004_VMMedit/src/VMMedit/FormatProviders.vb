@@ -19,8 +19,8 @@ Public Class MsgSizeFormatProvider
         If arg Is Nothing Then
             Return ""
         End If
-        Dim filesize As Long = CLng(arg)
         Try
+            Dim filesize As Long = CLng(arg)
             ' The tiers are powers of 1024, and each value is shown with two decimals. For
             ' example, 1572864 gives "1.50 MB" and 512 gives "512.00 bytes". Negative sizes give
             ' an empty string.
