@@ -35,8 +35,8 @@ Public Class PooledConnection
     ''' </summary>
     Private Shared DBConn1 As System.Data.IDbConnection = Nothing
     ''' <summary>
-    ''' Taken only in MakeNew, where it guards Pool, Outstanding and nextID while an object is
-    ''' handed out.
+    ''' Taken in MakeNew and Release, where it guards Pool, Outstanding and nextID while an object
+    ''' is handed out or returned.
     ''' </summary>
     Private Shared mutex As New System.Threading.Mutex()
 
@@ -350,17 +350,22 @@ Public Class PooledConnection
     ''' </summary>
     Public Sub Release()
         ' return myself to the pool
-        Outstanding.Remove(ID.ToString)
-        ' Closing the reader and clearing the parameters and text leaves the command ready for the
-        ' next borrower.
-        If Not reader Is Nothing Then
-            reader.Close()
-            reader = Nothing
-        End If
-        command.Parameters.Clear() ' should also release them, but I don't think so...
-        command.CommandText = ""
+        mutex.WaitOne()
+        Try
+            Outstanding.Remove(ID.ToString)
+            ' Closing the reader and clearing the parameters and text leaves the command ready for the
+            ' next borrower.
+            If Not reader Is Nothing Then
+                reader.Close()
+                reader = Nothing
+            End If
+            command.Parameters.Clear() ' should also release them, but I don't think so...
+            command.CommandText = ""
 
-        Pool.Add(Me)
+            Pool.Add(Me)
+        Finally
+            mutex.ReleaseMutex()
+        End Try
     End Sub
 
     ' place for keeping state so that we know what and where this object was
