@@ -235,8 +235,8 @@ Namespace VMMedit
                     Dim gridRow As iGRow = iGridLibrary.Rows(i)
                     Select Case gridRow.Type
                         Case iGRowType.Normal
-                            ' Rows beyond the last filter result stay shown.
-                            Dim show As Boolean = i >= bShown.Length OrElse bShown(i)
+                            ' Before the first filter result, and beyond the last, rows stay shown.
+                            Dim show As Boolean = bShown Is Nothing OrElse i >= bShown.Length OrElse bShown(i)
                             If gridRow.Visible <> show Then
                                 gridRow.Visible = show
                                 showChanged = True
