@@ -159,6 +159,13 @@ Public Class LibraryJobsTests
                             Assert.Equal(1, CInt(Editor.Sql(Editor.DB2026, "select count(*) from quamenoMedia")))
                             Assert.True(File.Exists(Path.Combine(sPics, "live.png")))
                             Assert.Equal("0", Editor.CallModule("modReg", "fnGetRegKey", Nothing, "SOFTWARE\SYMEDOR\AMPS4\Options", "RemovePrompt", "1"))
+
+                            ' Removing the last row leaves no visible rows to validate.
+                            Row(ed, "gold.jpg")
+                            ed.Click("mnuEditRemove")
+                            ed.Click("mnuToolsValidate")
+                            Assert.Empty(ed.VisibleFileNames())
+                            Assert.Contains(ed.Shown, Function(s) s.Contains("Validate only works with visible rows"))
                         End Using
                     End Sub)
     End Sub

@@ -420,10 +420,6 @@ Partial Public Class frmMain
 
                 myAnswer = dlg.DialogResult
 
-                If dlg.chkHideDialog.Checked Then
-                    fnSaveRegKey(enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\SYMEDOR\AMPS4\Options", "id3v1Prompt", "0")
-                End If
-
                 dlg.Dispose()
 
             Else
@@ -478,7 +474,11 @@ Partial Public Class frmMain
             ' Keeps the selection near where it was. With 8 rows, deleting rows 5 to 7 leaves 5
             ' rows, so index 5 is pulled back to 4.
             If iSelectedIndex >= iGridLibrary.Rows.Count Then
-                If iGridLibrary.Rows.Count = 0 Then Exit Sub
+                If iGridLibrary.Rows.Count = 0 Then
+                    PrepareSearchCollection()
+                    DoFilterRequest()
+                    Exit Sub
+                End If
                 iSelectedIndex = iGridLibrary.Rows.Count - 1
             End If
 
