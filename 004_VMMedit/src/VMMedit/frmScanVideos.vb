@@ -246,7 +246,10 @@ Public Class frmScanVideos
         Dim sPath As String = txtSourcePath.Text
 
         FolderBrowser.ShowNewFolderButton = False
-        FolderBrowser.ShowDialog()
+        If FolderBrowser.ShowDialog() <> DialogResult.OK Then
+            txtSourcePath.Focus()
+            Exit Sub
+        End If
 
         If FolderBrowser.SelectedPath = "" Then
             txtSourcePath.Focus()
