@@ -326,7 +326,7 @@ Partial Class frmVideoBrowse
         Me.UltraSplitter2.BackColor = System.Drawing.SystemColors.Control
         Me.UltraSplitter2.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.UltraSplitter2.Location = New System.Drawing.Point(0, 244)
-        Me.UltraSplitter2.Name = "UltraSplitter1"
+        Me.UltraSplitter2.Name = "UltraSplitter2"
         Me.UltraSplitter2.RestoreExtent = 254
         Me.UltraSplitter2.Size = New System.Drawing.Size(1167, 6)
         Me.UltraSplitter2.TabIndex = 11
