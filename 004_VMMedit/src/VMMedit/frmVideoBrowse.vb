@@ -376,6 +376,7 @@ Public Class frmVideoBrowse
 
         If My.Settings.myLayoutVideos <> "" Then
         End If
+        iGridVid.ResumeLayout()
 
 
     End Sub
@@ -463,6 +464,7 @@ Public Class frmVideoBrowse
         '-------------------
 
 
+        iGridClips.ResumeLayout()
     End Sub
     Private Sub btnRescan_Click(sender As System.Object, e As System.EventArgs) Handles btnRescan.Click
         CheckCancelPreview()
