@@ -108,10 +108,9 @@ Public Class frmVideoTimeEdit
         If tsStartTime >= tsEndTime Then
             tsStartTime = New TimeSpan(0)
             ShowTimeMarkers()
-        Else
-            lblStartTime.Text = tsStartTime.ToString("g")
-            RefreshStatus()
         End If
+        lblStartTime.Text = tsStartTime.ToString("g")
+        RefreshStatus()
     End Sub
     Private Sub DoCalcEndTime()
         tsEndTime = New TimeSpan(0, 0, CInt(Val(txtEndMinutes.Text)), CInt(Val(txtEndSeconds.Text)), CInt(Val(txtEndMs.Text)))
