@@ -282,10 +282,7 @@ Public Class frmScanPictures
     Dim sOldPath As String = txtSourcePath.Text
 
     FolderBrowser.ShowNewFolderButton = False
-    FolderBrowser.ShowDialog()
-    ' A cancelled dialog keeps the preset SelectedPath, which CheckSourcePath set to the current
-    ' text, so it counts as unchanged.
-    If FolderBrowser.SelectedPath = "" Then
+    If FolderBrowser.ShowDialog() <> DialogResult.OK OrElse FolderBrowser.SelectedPath = "" Then
       txtSourcePath.Focus()
     ElseIf FolderBrowser.SelectedPath = sOldPath Then
       txtSourcePath.Focus()
