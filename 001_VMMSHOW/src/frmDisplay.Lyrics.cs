@@ -357,12 +357,12 @@ namespace VMMSHOW
 
 		private bool LyricsStillWanted(bool bHebrew, string sToken)
 		{
-			string text = (bHebrew ? _lyricsToken2 : _lyricsToken1);
-			if (text == null)
+			string sCurrentToken = (bHebrew ? _lyricsToken2 : _lyricsToken1);
+			if (sCurrentToken == null)
 			{
-				text = "";
+				sCurrentToken = "";
 			}
-			return (text ?? "") == (sToken ?? "");
+			return (sCurrentToken ?? "") == (sToken ?? "");
 		}
 
 		// Apply a background result only while it is still the current request - a stale
@@ -373,8 +373,8 @@ namespace VMMSHOW
 			bool bFaulted = t.IsFaulted;
 			if (bFaulted)
 			{
-				string text3 = ((t.Exception != null && t.Exception.InnerException != null) ? t.Exception.InnerException.Message : "");
-				sFailDebug += ((!string.IsNullOrEmpty(text3)) ? (": " + text3) : "");
+				string sInnerError = ((t.Exception != null && t.Exception.InnerException != null) ? t.Exception.InnerException.Message : "");
+				sFailDebug += ((!string.IsNullOrEmpty(sInnerError)) ? (": " + sInnerError) : "");
 			}
 			else
 			{
@@ -398,12 +398,12 @@ namespace VMMSHOW
 					{
 						return;  // window closed after the worker finished
 					}
-					string text = (bHebrew ? _lyricsToken2 : _lyricsToken1);
-					if (text == null)
+					string sCurrentToken = (bHebrew ? _lyricsToken2 : _lyricsToken1);
+					if (sCurrentToken == null)
 					{
-						text = "";
+						sCurrentToken = "";
 					}
-					if (!((text ?? "") != (sToken ?? "")))
+					if ((sCurrentToken ?? "") == (sToken ?? ""))
 					{
 						if (bFaulted)
 						{
