@@ -189,7 +189,7 @@ namespace VMMSHOW
                 using (StreamReader streamReader = Microsoft.VisualBasic.FileIO.FileSystem.OpenTextFileReader(this.strFilename))
                 {
                     string sLine = null;
-                    int num = 0;
+                    int iLineCount = 0;
                     string sectionName = "";
                     string key = "";
                     string value = "";
@@ -201,11 +201,11 @@ namespace VMMSHOW
                         if (sLine.StartsWith("["))
                         {
                             sectionName = this.DoCleanSectionName(sLine);
-                            num = checked(num + 1);
+                            iLineCount = checked(iLineCount + 1);
                         }
                         else if (!string.IsNullOrEmpty(sLine))
                         {
-                            num = checked(num + 1);
+                            iLineCount = checked(iLineCount + 1);
                             // The line is split at the first "=", so "Mode=a=b" gives key "Mode"
                             // and value "a=b". A line without "=" is ignored, and nothing is
                             // trimmed.
