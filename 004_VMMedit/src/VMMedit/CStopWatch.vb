@@ -51,7 +51,7 @@ Class CStopWatch
         ' matched by a timeEndPeriod with the same value, as in Class_Term.
         timeBeginPeriod(MINRES)
         clk_Reset()
-    End Sub ' Class_Initialize
+    End Sub ' Class_Init
 
     Public Sub New()
         Class_Init()
@@ -66,10 +66,10 @@ Class CStopWatch
     '*****************************************************************************
     Private Sub Class_Term()
         timeEndPeriod(MINRES)
-    End Sub ' Class_Terminate
+    End Sub ' Class_Term
 
     '*****************************************************************************
-    ' Name: clk_ElapsedTime
+    ' Name: Elapsed
     ' Purpose: Time which has elapsed since the timer was initialized or reset
     '          (in milliseconds)
     ' Input: none
@@ -81,10 +81,10 @@ Class CStopWatch
             ' Milliseconds since construction or the last clk_Reset.
             Elapsed = CInt(((CLng(timeGetTime()) - m_StartTime + &H80000000L) And &HFFFFFFFFL) - &H80000000L)
         End Get
-    End Property ' clk_ElapsedTime
+    End Property ' Elapsed
 
     '*****************************************************************************
-    ' Name: clk_Resolution
+    ' Name: MinimumResolution
     ' Purpose: Minimum resolution of low-level timer (in milliseconds)
     ' Input: none
     ' Output: minimum resolution
@@ -94,10 +94,10 @@ Class CStopWatch
         Get
             MinimumResolution = m_PeriodMin
         End Get
-    End Property ' clk_Resolution
+    End Property ' MinimumResolution
 
     '*****************************************************************************
-    ' Name: clk_Resolution
+    ' Name: MaximumResolution
     ' Purpose: Maximum resolution of low-level timer (in milliseconds)
     ' Input: none
     ' Output: maximum resolution
@@ -107,7 +107,7 @@ Class CStopWatch
         Get
             MaximumResolution = m_PeriodMax
         End Get
-    End Property ' clk_Resolution
+    End Property ' MaximumResolution
 
     '*****************************************************************************
     ' Name: clk_Reset
