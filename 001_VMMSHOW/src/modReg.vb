@@ -56,8 +56,6 @@ Module modReg
 				RK0.Close()
 			End If
 		Else
-			RK1 = regKey.OpenSubKey(strKey) ' else just open the key
-			If RK1 IsNot Nothing Then RK1.Close()
 			If fnSubKeyExist(regKey, strKey) Then
 				RK1 = regKey.OpenSubKey(strKey, True)
 			Else
