@@ -246,12 +246,7 @@ Public Class frmScanVideos
         Dim sPath As String = txtSourcePath.Text
 
         FolderBrowser.ShowNewFolderButton = False
-        If FolderBrowser.ShowDialog() <> DialogResult.OK Then
-            txtSourcePath.Focus()
-            Exit Sub
-        End If
-
-        If FolderBrowser.SelectedPath = "" Then
+        If FolderBrowser.ShowDialog() <> DialogResult.OK OrElse FolderBrowser.SelectedPath = "" Then
             txtSourcePath.Focus()
             Exit Sub
         End If
