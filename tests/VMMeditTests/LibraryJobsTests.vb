@@ -110,6 +110,11 @@ Public Class LibraryJobsTests
                             ' A second scan finds no new file and adds no row.
                             Assert.Equal("", Scan(ed, sPics))
                             Assert.Equal(2, CInt(Editor.Sql(Editor.DB2026, "select count(*) from quamenoMedia")))
+
+                            ' A folder with no pictures: the main status bar no longer says it is scanning.
+                            Dim sEmpty As String = Directory.CreateDirectory(Path.Combine(ed.Dir, "Empty")).FullName
+                            Assert.Equal("", Scan(ed, sEmpty))
+                            Assert.Equal("", DirectCast(ed.Part("sbText"), ToolStripStatusLabel).Text)
                         End Using
                     End Sub)
     End Sub

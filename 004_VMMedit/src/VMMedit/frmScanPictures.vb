@@ -54,6 +54,7 @@ Public Class frmScanPictures
     '**** Change Cancel button to Close text
     cmdCancel.Text = "Close"
     bWizardDone = True
+    frmMain.sbText.Text = ""
   End Sub
 
   Private Sub RunScan()

@@ -72,6 +72,7 @@ namespace quamenoEdit
             if (iErrorCount == 0) sbText.Text = "";
             cmdCancel.Text = "Close";
             bWizardDone = true;
+            modCommon.fMain.sbText.Text = "";
         }
 
         private void RunScan()
