@@ -159,9 +159,7 @@ Module DBStuff
             myCmd.Parameters.Add("@p9", OleDb.OleDbType.Integer).Value = v.ID
             myCmd.ExecuteScalar()
             If v.ID <= 0 Then
-                myCmd.Parameters.Clear()
-                myCmd.commandtext = "select @@IDENTITY"
-                v.ID = CInt(myCmd.ExecuteScalar)
+                v.ID = GetLastAccessIndex()
             End If
         Finally
             myCon.Release()
