@@ -398,12 +398,7 @@ namespace VMMSHOW
 					{
 						return;  // window closed after the worker finished
 					}
-					string sCurrentToken = (bHebrew ? _lyricsToken2 : _lyricsToken1);
-					if (sCurrentToken == null)
-					{
-						sCurrentToken = "";
-					}
-					if ((sCurrentToken ?? "") == (sToken ?? ""))
+					if (LyricsStillWanted(bHebrew, sToken))
 					{
 						if (bFaulted)
 						{
