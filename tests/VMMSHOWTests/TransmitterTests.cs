@@ -14,8 +14,9 @@ using Xunit;
 namespace VMMSHOWTests
 {
     /// <summary>
-    /// The transmitter as frmStart0 starts it, with a message loop on a thread of its own. Every
-    /// send goes to 127.0.0.1 on a channel of its own: display.ini says so before the transmitter
+    /// The transmitter as frmStart0 starts it, on the UI thread that also runs the display (Mono's
+    /// X11 caret is one for the whole process, so a second UI thread can crash it). Every send
+    /// goes to 127.0.0.1 on a channel of its own: display.ini says so before the transmitter
     /// reads it.
     /// </summary>
     public sealed class TransmitterFixture : IDisposable
@@ -27,6 +28,8 @@ namespace VMMSHOWTests
 
         public TransmitterFixture()
         {
+            // The tests' UI thread comes first: it starts in a working folder of its own.
+            Ui.Run(() => { });
             // the working folder stands for drive C: (and stays, for the logs of the threads
             // that outlive the tests)
             Directory.CreateDirectory(Dir);
@@ -35,16 +38,11 @@ namespace VMMSHOWTests
             Module1.objQuamenoIni.WriteString("System", "SID", SID);
             Module1.objQuamenoIni.WriteInteger("System", "Port", Port);
             Module1.objQuamenoIni.Flush();
-            var loaded = new ManualResetEvent(false);
-            var ui = new Thread(() =>
+            Ui.Run(() =>
             {
                 Form = new frmTransmitMain();
-                Form.Load += (s, e) => loaded.Set();
-                Application.Run(Form);
-            }) { IsBackground = true };
-            ui.SetApartmentState(ApartmentState.STA);
-            ui.Start();
-            Assert.True(loaded.WaitOne(30000));
+                Form.Show();
+            });
             Assert.Equal("127.0.0.1", ModuleSend.sUDPSendAddress);
         }
 
